@@ -433,5 +433,15 @@ namespace IAXCLIENTCOMLib
         [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [global::System.Runtime.InteropServices.DispIdAttribute(68)]
         public virtual extern void IAXC_set_upd_port([global::System.Runtime.InteropServices.In()] [global::System.Runtime.InteropServices.MarshalAsAttribute(global::System.Runtime.InteropServices.UnmanagedType.I4)] int port);
+
+        public virtual extern event IIAXClientEvent_LevelsEventHandler Levels;
+        public virtual extern event IIAXClientEvent_MessagesEventHandler Messages;
+        public virtual extern event IIAXClientEvent_RegistrationEventHandler Registration;
+        public virtual extern event IIAXClientEvent_TextEventHandler Text;
+        public virtual extern event IIAXClientEvent_ErrorEvEventHandler ErrorEv;
+        public virtual extern event IIAXClientEvent_StateEventHandler State;
+        public virtual extern event IIAXClientEvent_NetstatEventHandler Netstat;
+        public virtual extern event IIAXClientEvent_DTMFEventHandler DTMF;
+        public virtual extern event IIAXClientEvent_LoopstatsEventHandler Loopstats;
     }
 }

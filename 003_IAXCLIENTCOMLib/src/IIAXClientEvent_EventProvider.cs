@@ -46,7 +46,7 @@ namespace IAXCLIENTCOMLib
 		/// <summary>
 		///		add event delegate for IIAXClientEvent.Levels
 		/// </summary>
-		public void add_Levels( IIAXClientEvent_LevelsEventHandler d )
+		public event IIAXClientEvent_LevelsEventHandler Levels { add
 		{
 			// Add and remove lock the same object, so the list, the cookies and the connection
 			// point change together.
@@ -69,7 +69,7 @@ namespace IAXCLIENTCOMLib
 				// The cookie is the only key Unadvise accepts, so it must be stored on the sink it
 				// belongs to.
 				sinkHelper.m_dwCookie = cookie;
-				sinkHelper.m_LevelsDelegate = d;
+				sinkHelper.m_LevelsDelegate = value;
 				m_aEventSinkHelpers.Add( sinkHelper );
 			}
 		}
@@ -77,7 +77,7 @@ namespace IAXCLIENTCOMLib
 		/// <summary>
 		///		remove event delegate for IIAXClientEvent.Levels
 		/// </summary>
-		public void remove_Levels( IIAXClientEvent_LevelsEventHandler d )
+		remove
 		{
 			// Takes the same lock as the add methods, so a remove cannot interleave with Advise or
 			// Init.
@@ -96,7 +96,7 @@ namespace IAXCLIENTCOMLib
 						// Each sink carries exactly one delegate and the others stay null, so this
 						// check skips sinks created for other events. Matching uses delegate
 						// equality, not reference identity.
-						if(  sinkHelper.m_LevelsDelegate != null && sinkHelper.m_LevelsDelegate.Equals( d ) ) 
+						if(  sinkHelper.m_LevelsDelegate != null && sinkHelper.m_LevelsDelegate.Equals( value ) ) 
 						{
 							m_aEventSinkHelpers.RemoveAt( i );
 							m_ConnectionPoint.Unadvise( sinkHelper.m_dwCookie );
@@ -118,13 +118,14 @@ namespace IAXCLIENTCOMLib
 				}
 			}
 		}
+		}
 
 
 
 		/// <summary>
 		///		add event delegate for IIAXClientEvent.Messages
 		/// </summary>
-		public void add_Messages( IIAXClientEvent_MessagesEventHandler d )
+		public event IIAXClientEvent_MessagesEventHandler Messages { add
 		{
 			lock( this )
 			{
@@ -138,7 +139,7 @@ namespace IAXCLIENTCOMLib
 				// Same pattern as add_Levels: one sink and one cookie per handler.
 				m_ConnectionPoint.Advise( sinkHelper, out cookie );
 				sinkHelper.m_dwCookie = cookie;
-				sinkHelper.m_MessagesDelegate = d;
+				sinkHelper.m_MessagesDelegate = value;
 				m_aEventSinkHelpers.Add( sinkHelper );
 			}
 		}
@@ -146,7 +147,7 @@ namespace IAXCLIENTCOMLib
 		/// <summary>
 		///		remove event delegate for IIAXClientEvent.Messages
 		/// </summary>
-		public void remove_Messages( IIAXClientEvent_MessagesEventHandler d )
+		remove
 		{
 			lock( this )
 			{
@@ -156,7 +157,7 @@ namespace IAXCLIENTCOMLib
 					for( int i = 0; i < cnt; i++ )
 					{
 						IIAXClientEvent_SinkHelper sinkHelper = (IIAXClientEvent_SinkHelper)m_aEventSinkHelpers[ i ];
-						if(  sinkHelper.m_MessagesDelegate != null && sinkHelper.m_MessagesDelegate.Equals( d ) ) 
+						if(  sinkHelper.m_MessagesDelegate != null && sinkHelper.m_MessagesDelegate.Equals( value ) ) 
 						{
 							m_aEventSinkHelpers.RemoveAt( i );
 							m_ConnectionPoint.Unadvise( sinkHelper.m_dwCookie );
@@ -175,13 +176,14 @@ namespace IAXCLIENTCOMLib
 				}
 			}
 		}
+		}
 
 
 
 		/// <summary>
 		///		add event delegate for IIAXClientEvent.Registration
 		/// </summary>
-		public void add_Registration( IIAXClientEvent_RegistrationEventHandler d )
+		public event IIAXClientEvent_RegistrationEventHandler Registration { add
 		{
 			lock( this )
 			{
@@ -194,7 +196,7 @@ namespace IAXCLIENTCOMLib
 				int cookie = 0;
 				m_ConnectionPoint.Advise( sinkHelper, out cookie );
 				sinkHelper.m_dwCookie = cookie;
-				sinkHelper.m_RegistrationDelegate = d;
+				sinkHelper.m_RegistrationDelegate = value;
 				m_aEventSinkHelpers.Add( sinkHelper );
 			}
 		}
@@ -202,7 +204,7 @@ namespace IAXCLIENTCOMLib
 		/// <summary>
 		///		remove event delegate for IIAXClientEvent.Registration
 		/// </summary>
-		public void remove_Registration( IIAXClientEvent_RegistrationEventHandler d )
+		remove
 		{
 			lock( this )
 			{
@@ -212,7 +214,7 @@ namespace IAXCLIENTCOMLib
 					for( int i = 0; i < cnt; i++ )
 					{
 						IIAXClientEvent_SinkHelper sinkHelper = (IIAXClientEvent_SinkHelper)m_aEventSinkHelpers[ i ];
-						if(  sinkHelper.m_RegistrationDelegate != null && sinkHelper.m_RegistrationDelegate.Equals( d ) ) 
+						if(  sinkHelper.m_RegistrationDelegate != null && sinkHelper.m_RegistrationDelegate.Equals( value ) ) 
 						{
 							m_aEventSinkHelpers.RemoveAt( i );
 							m_ConnectionPoint.Unadvise( sinkHelper.m_dwCookie );
@@ -231,13 +233,14 @@ namespace IAXCLIENTCOMLib
 				}
 			}
 		}
+		}
 
 
 
 		/// <summary>
 		///		add event delegate for IIAXClientEvent.Text
 		/// </summary>
-		public void add_Text( IIAXClientEvent_TextEventHandler d )
+		public event IIAXClientEvent_TextEventHandler Text { add
 		{
 			lock( this )
 			{
@@ -250,7 +253,7 @@ namespace IAXCLIENTCOMLib
 				int cookie = 0;
 				m_ConnectionPoint.Advise( sinkHelper, out cookie );
 				sinkHelper.m_dwCookie = cookie;
-				sinkHelper.m_TextDelegate = d;
+				sinkHelper.m_TextDelegate = value;
 				m_aEventSinkHelpers.Add( sinkHelper );
 			}
 		}
@@ -258,7 +261,7 @@ namespace IAXCLIENTCOMLib
 		/// <summary>
 		///		remove event delegate for IIAXClientEvent.Text
 		/// </summary>
-		public void remove_Text( IIAXClientEvent_TextEventHandler d )
+		remove
 		{
 			lock( this )
 			{
@@ -268,7 +271,7 @@ namespace IAXCLIENTCOMLib
 					for( int i = 0; i < cnt; i++ )
 					{
 						IIAXClientEvent_SinkHelper sinkHelper = (IIAXClientEvent_SinkHelper)m_aEventSinkHelpers[ i ];
-						if(  sinkHelper.m_TextDelegate != null && sinkHelper.m_TextDelegate.Equals( d ) ) 
+						if(  sinkHelper.m_TextDelegate != null && sinkHelper.m_TextDelegate.Equals( value ) ) 
 						{
 							m_aEventSinkHelpers.RemoveAt( i );
 							m_ConnectionPoint.Unadvise( sinkHelper.m_dwCookie );
@@ -287,13 +290,14 @@ namespace IAXCLIENTCOMLib
 				}
 			}
 		}
+		}
 
 
 
 		/// <summary>
 		///		add event delegate for IIAXClientEvent.ErrorEv
 		/// </summary>
-		public void add_ErrorEv( IIAXClientEvent_ErrorEvEventHandler d )
+		public event IIAXClientEvent_ErrorEvEventHandler ErrorEv { add
 		{
 			lock( this )
 			{
@@ -306,7 +310,7 @@ namespace IAXCLIENTCOMLib
 				int cookie = 0;
 				m_ConnectionPoint.Advise( sinkHelper, out cookie );
 				sinkHelper.m_dwCookie = cookie;
-				sinkHelper.m_ErrorEvDelegate = d;
+				sinkHelper.m_ErrorEvDelegate = value;
 				m_aEventSinkHelpers.Add( sinkHelper );
 			}
 		}
@@ -314,7 +318,7 @@ namespace IAXCLIENTCOMLib
 		/// <summary>
 		///		remove event delegate for IIAXClientEvent.ErrorEv
 		/// </summary>
-		public void remove_ErrorEv( IIAXClientEvent_ErrorEvEventHandler d )
+		remove
 		{
 			lock( this )
 			{
@@ -324,7 +328,7 @@ namespace IAXCLIENTCOMLib
 					for( int i = 0; i < cnt; i++ )
 					{
 						IIAXClientEvent_SinkHelper sinkHelper = (IIAXClientEvent_SinkHelper)m_aEventSinkHelpers[ i ];
-						if(  sinkHelper.m_ErrorEvDelegate != null && sinkHelper.m_ErrorEvDelegate.Equals( d ) ) 
+						if(  sinkHelper.m_ErrorEvDelegate != null && sinkHelper.m_ErrorEvDelegate.Equals( value ) ) 
 						{
 							m_aEventSinkHelpers.RemoveAt( i );
 							m_ConnectionPoint.Unadvise( sinkHelper.m_dwCookie );
@@ -342,13 +346,14 @@ namespace IAXCLIENTCOMLib
 				}
 			}
 		}
+		}
 
 
 
 		/// <summary>
 		///		add event delegate for IIAXClientEvent.State
 		/// </summary>
-		public void add_State( IIAXClientEvent_StateEventHandler d )
+		public event IIAXClientEvent_StateEventHandler State { add
 		{
 			lock( this )
 			{
@@ -361,7 +366,7 @@ namespace IAXCLIENTCOMLib
 				int cookie = 0;
 				m_ConnectionPoint.Advise( sinkHelper, out cookie );
 				sinkHelper.m_dwCookie = cookie;
-				sinkHelper.m_StateDelegate = d;
+				sinkHelper.m_StateDelegate = value;
 				m_aEventSinkHelpers.Add( sinkHelper );
 			}
 		}
@@ -369,7 +374,7 @@ namespace IAXCLIENTCOMLib
 		/// <summary>
 		///		remove event delegate for IIAXClientEvent.State
 		/// </summary>
-		public void remove_State( IIAXClientEvent_StateEventHandler d )
+		remove
 		{
 			lock( this )
 			{
@@ -379,7 +384,7 @@ namespace IAXCLIENTCOMLib
 					for( int i = 0; i < cnt; i++ )
 					{
 						IIAXClientEvent_SinkHelper sinkHelper = (IIAXClientEvent_SinkHelper)m_aEventSinkHelpers[ i ];
-						if(  sinkHelper.m_StateDelegate != null && sinkHelper.m_StateDelegate.Equals( d ) ) 
+						if(  sinkHelper.m_StateDelegate != null && sinkHelper.m_StateDelegate.Equals( value ) ) 
 						{
 							m_aEventSinkHelpers.RemoveAt( i );
 							m_ConnectionPoint.Unadvise( sinkHelper.m_dwCookie );
@@ -397,13 +402,14 @@ namespace IAXCLIENTCOMLib
 				}
 			}
 		}
+		}
 
 
 
 		/// <summary>
 		///		add event delegate for IIAXClientEvent.Netstat
 		/// </summary>
-		public void add_Netstat( IIAXClientEvent_NetstatEventHandler d )
+		public event IIAXClientEvent_NetstatEventHandler Netstat { add
 		{
 			lock( this )
 			{
@@ -416,7 +422,7 @@ namespace IAXCLIENTCOMLib
 				int cookie = 0;
 				m_ConnectionPoint.Advise( sinkHelper, out cookie );
 				sinkHelper.m_dwCookie = cookie;
-				sinkHelper.m_NetstatDelegate = d;
+				sinkHelper.m_NetstatDelegate = value;
 				m_aEventSinkHelpers.Add( sinkHelper );
 			}
 		}
@@ -424,7 +430,7 @@ namespace IAXCLIENTCOMLib
 		/// <summary>
 		///		remove event delegate for IIAXClientEvent.Netstat
 		/// </summary>
-		public void remove_Netstat( IIAXClientEvent_NetstatEventHandler d )
+		remove
 		{
 			lock( this )
 			{
@@ -434,7 +440,7 @@ namespace IAXCLIENTCOMLib
 					for( int i = 0; i < cnt; i++ )
 					{
 						IIAXClientEvent_SinkHelper sinkHelper = (IIAXClientEvent_SinkHelper)m_aEventSinkHelpers[ i ];
-						if(  sinkHelper.m_NetstatDelegate != null && sinkHelper.m_NetstatDelegate.Equals( d ) ) 
+						if(  sinkHelper.m_NetstatDelegate != null && sinkHelper.m_NetstatDelegate.Equals( value ) ) 
 						{
 							m_aEventSinkHelpers.RemoveAt( i );
 							m_ConnectionPoint.Unadvise( sinkHelper.m_dwCookie );
@@ -453,13 +459,14 @@ namespace IAXCLIENTCOMLib
 				}
 			}
 		}
+		}
 
 
 
 		/// <summary>
 		///		add event delegate for IIAXClientEvent.DTMF
 		/// </summary>
-		public void add_DTMF( IIAXClientEvent_DTMFEventHandler d )
+		public event IIAXClientEvent_DTMFEventHandler DTMF { add
 		{
 			lock( this )
 			{
@@ -472,7 +479,7 @@ namespace IAXCLIENTCOMLib
 				int cookie = 0;
 				m_ConnectionPoint.Advise( sinkHelper, out cookie );
 				sinkHelper.m_dwCookie = cookie;
-				sinkHelper.m_DTMFDelegate = d;
+				sinkHelper.m_DTMFDelegate = value;
 				m_aEventSinkHelpers.Add( sinkHelper );
 			}
 		}
@@ -480,7 +487,7 @@ namespace IAXCLIENTCOMLib
 		/// <summary>
 		///		remove event delegate for IIAXClientEvent.DTMF
 		/// </summary>
-		public void remove_DTMF( IIAXClientEvent_DTMFEventHandler d )
+		remove
 		{
 			lock( this )
 			{
@@ -490,7 +497,7 @@ namespace IAXCLIENTCOMLib
 					for( int i = 0; i < cnt; i++ )
 					{
 						IIAXClientEvent_SinkHelper sinkHelper = (IIAXClientEvent_SinkHelper)m_aEventSinkHelpers[ i ];
-						if(  sinkHelper.m_DTMFDelegate != null && sinkHelper.m_DTMFDelegate.Equals( d ) ) 
+						if(  sinkHelper.m_DTMFDelegate != null && sinkHelper.m_DTMFDelegate.Equals( value ) ) 
 						{
 							m_aEventSinkHelpers.RemoveAt( i );
 							m_ConnectionPoint.Unadvise( sinkHelper.m_dwCookie );
@@ -508,13 +515,14 @@ namespace IAXCLIENTCOMLib
 				}
 			}
 		}
+		}
 
 
 
 		/// <summary>
 		///		add event delegate for IIAXClientEvent.Loopstats
 		/// </summary>
-		public void add_Loopstats( IIAXClientEvent_LoopstatsEventHandler d )
+		public event IIAXClientEvent_LoopstatsEventHandler Loopstats { add
 		{
 			lock( this )
 			{
@@ -527,7 +535,7 @@ namespace IAXCLIENTCOMLib
 				int cookie = 0;
 				m_ConnectionPoint.Advise( sinkHelper, out cookie );
 				sinkHelper.m_dwCookie = cookie;
-				sinkHelper.m_LoopstatsDelegate = d;
+				sinkHelper.m_LoopstatsDelegate = value;
 				m_aEventSinkHelpers.Add( sinkHelper );
 			}
 		}
@@ -535,7 +543,7 @@ namespace IAXCLIENTCOMLib
 		/// <summary>
 		///		remove event delegate for IIAXClientEvent.Loopstats
 		/// </summary>
-		public void remove_Loopstats( IIAXClientEvent_LoopstatsEventHandler d )
+		remove
 		{
 			lock( this )
 			{
@@ -545,7 +553,7 @@ namespace IAXCLIENTCOMLib
 					for( int i = 0; i < cnt; i++ )
 					{
 						IIAXClientEvent_SinkHelper sinkHelper = (IIAXClientEvent_SinkHelper)m_aEventSinkHelpers[ i ];
-						if(  sinkHelper.m_LoopstatsDelegate != null && sinkHelper.m_LoopstatsDelegate.Equals( d ) ) 
+						if(  sinkHelper.m_LoopstatsDelegate != null && sinkHelper.m_LoopstatsDelegate.Equals( value ) ) 
 						{
 							m_aEventSinkHelpers.RemoveAt( i );
 							m_ConnectionPoint.Unadvise( sinkHelper.m_dwCookie );
@@ -562,6 +570,7 @@ namespace IAXCLIENTCOMLib
 					}
 				}
 			}
+		}
 		}
 
         /// <summary>

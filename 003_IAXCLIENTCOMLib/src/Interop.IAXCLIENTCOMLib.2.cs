@@ -344,4 +344,29 @@ namespace IAXCLIENTCOMLib
 
   [ComVisible(false)]
   public delegate void IIAXClientEvent_TextEventHandler(int type, int callNo, [MarshalAs(UnmanagedType.BStr)] string msg);
+
+  /// <summary>
+  /// Coclass interface: the engine's methods and its events, as the program types the engine.
+  /// </summary>
+  [ComImport, Guid("20CFA05B-752E-49E0-B2A6-2C094B7F8EB9"), CoClass(typeof(IAXClientClass))]
+  public interface IAXClient : IIAXClient, IIAXClientEvent_Event
+  {
+  }
+
+  /// <summary>
+  /// Managed events of IIAXClientEvent, one per method, raised through the delegates below.
+  /// </summary>
+  [ComEventInterface(typeof(IIAXClientEvent), typeof(IIAXClientEvent_EventProvider)), ComVisible(false)]
+  public interface IIAXClientEvent_Event
+  {
+    event IIAXClientEvent_LevelsEventHandler Levels;
+    event IIAXClientEvent_MessagesEventHandler Messages;
+    event IIAXClientEvent_RegistrationEventHandler Registration;
+    event IIAXClientEvent_TextEventHandler Text;
+    event IIAXClientEvent_ErrorEvEventHandler ErrorEv;
+    event IIAXClientEvent_StateEventHandler State;
+    event IIAXClientEvent_NetstatEventHandler Netstat;
+    event IIAXClientEvent_DTMFEventHandler DTMF;
+    event IIAXClientEvent_LoopstatsEventHandler Loopstats;
+  }
 }

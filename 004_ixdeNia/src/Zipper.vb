@@ -1,7 +1,7 @@
 Imports System.IO
 Imports ICSharpCode.SharpZipLib
 Imports ICSharpCode.SharpZipLib.BZip2
-Imports ICSharpCode.SharpZipLib.Checksums
+Imports ICSharpCode.SharpZipLib.Checksum
 Imports ICSharpCode.SharpZipLib.Core
 Imports ICSharpCode.SharpZipLib.GZip
 Imports ICSharpCode.SharpZipLib.Tar
@@ -22,7 +22,7 @@ Public Class Zipper
 #End Region
 
     Private oZip As ZipOutputStream
-    Private Crc As New ICSharpCode.SharpZipLib.Checksums.Crc32
+    Private Crc As New ICSharpCode.SharpZipLib.Checksum.Crc32
 
     Private mstLastError As String
     Private mstZipFileName As String
@@ -82,8 +82,8 @@ Public Class Zipper
             stRelationshipPath = fiZip.Name
         End If
 
-        ' The entry name is the bare file name, with no folder part.
-        Dim entry As New ZipEntry(fiZip.Name)
+        ' The entry name is the file name under the sub folder, when one is given.
+        Dim entry As New ZipEntry(stRelationshipPath)
 
         entry.DateTime = DateTime.Now
         ' Size is set before PutNextEntry so the entry header carries it.
