@@ -128,6 +128,7 @@ Public Class frmWinDump
                     End If
                 Next
             End If
+            If Not stArg.EndsWith(" or") Then Throw New ArgumentException("Please select port(s) to listen to.")
             stArg = stArg.Substring(0, stArg.Length - 3)
 
             'tcpdump -i 1 -w testing.pcap port 10000 
@@ -636,7 +637,8 @@ Public Class frmWinDump
             Dim stFTPFile As String = txtOpID.Text & "-" & Path.GetFileName(stFile)
 
             Ftp.CurrentDirectory = "/"
-            Ftp.Hostname = "ftpuploads.example"
+            Ftp.Hostname = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\cc4win", "windump_ftp", "ftpuploads.example")
+            If Ftp.Hostname = "" Then Ftp.Hostname = "ftpuploads.example"
             Ftp.Username = "FTPUploads"
             Ftp.Password = "<ftp-password>"
             If Ftp.Upload(stFile, stFTPFile) Then
