@@ -192,15 +192,15 @@ Partial Public Class VoIPHelper
     End Sub
 
     ''' <summary>
-    ''' Starts the seven workers only when the level thread is not running. ThreadState.Running is
-    ''' 0, so an Unstarted thread also passes this test. Only the level thread's state is checked,
-    ''' and it decides for all seven. Reset runs first, so any events still queued are thrown away,
-    ''' not processed.
+    ''' Starts the seven workers only when the level thread is not alive (Unstarted, or ended), so
+    ''' a second call while they run (InitIAX) starts no second set. Only the level thread's state
+    ''' is checked, and it decides for all seven. Reset runs first, so any events still queued are
+    ''' thrown away, not processed.
     ''' </summary>
     Public Sub StartThreads()
         If tProcessLevelQueue IsNot Nothing Then
             Reset()
-            If tProcessLevelQueue.ThreadState <> 0 Then
+            If Not tProcessLevelQueue.IsAlive Then
                 blThreadStop = False
                 ' A Thread object cannot be started twice, so a stopped or aborted set is replaced
                 ' by seven new ones. A fresh Unstarted set is started as it is.
@@ -749,6 +749,78 @@ Partial Public Class VoIPHelper
             frmStats.ClosingDown()
         End If
     End Sub
+#Region "QueueWorkers"
+    ''' <summary>
+    ''' The body of each queue worker: until blThreadStop, takes the next event of its queue in
+    ''' arrival order and hands it to subProcess, sleeping nQueueSleepTime ms while the queue is
+    ''' empty. The queue is read through funQueue on every pass, because Reset replaces the queues.
+    ''' The worker is a background thread, so it never keeps the program from ending.
+    ''' </summary>
+    Private Sub subProcessQueue(Of T)(ByVal funQueue As Func(Of Concurrent.ConcurrentQueue(Of T)), ByVal subProcess As Action(Of T), ByRef fProcessing As Boolean)
+        Dim evItem As T = Nothing
+        Thread.CurrentThread.IsBackground = True
+        Do Until blThreadStop
+            Try
+                If funQueue().TryDequeue(evItem) Then
+                    fProcessing = True
+                    subProcess(evItem)
+                    fProcessing = False
+                Else
+                    Thread.Sleep(nQueueSleepTime)
+                End If
+            Catch ex1 As ThreadAbortException
+                ' Shutdown aborts the workers; the abort ends the loop.
+            Catch ex As Exception
+                fProcessing = False
+                LogEvent("SydaNor", "subProcessQueue: error - " & ex.Message, EventLogEntryType.Error)
+            End Try
+        Loop
+    End Sub
+    ''' <summary>
+    ''' Runs a Set*/Do* method on the UI thread. This control is hidden and has no window handle,
+    ''' so under Mono Me.InvokeRequired is False on a worker thread; the main form has one, so the
+    ''' call is marshalled through it and the method takes its UI-thread branch. The wait ends early
+    ''' when the workers are told to stop, so Shutdown on the UI thread never waits on a worker
+    ''' that waits on the UI thread. Before the main form has a handle the method runs here.
+    ''' </summary>
+    Private Sub subRunOnUIThread(ByVal dMethod As [Delegate], ByVal ParamArray args() As Object)
+        Dim ctlUI As Control = S.frmMain
+        If ctlUI IsNot Nothing AndAlso ctlUI.IsHandleCreated AndAlso ctlUI.InvokeRequired Then
+            Dim arCall As IAsyncResult = ctlUI.BeginInvoke(dMethod, args)
+            Do Until arCall.AsyncWaitHandle.WaitOne(100) OrElse blThreadStop
+            Loop
+        Else
+            dMethod.DynamicInvoke(args)
+        End If
+    End Sub
+    Private Sub subProcessLevelQueue()
+        subProcessQueue(Function() qLevelQueue, Sub(ev As iaxc_ev_levels) subRunOnUIThread(New EventLevelsHandlerInvoker(AddressOf SetEventLevels), CInt(ev.input), CInt(ev.output)), fProcessingLevelQueueItem)
+    End Sub
+    Private Sub subProcessNetStatsQueue()
+        subProcessQueue(Function() qNetStatsQueue, Sub(ev As iaxc_ev_netstats) subRunOnUIThread(New EventNetstatsHandlerInvoker(AddressOf SetEventNetStats), ev.callNo, ev.rtt, ev.local.jitter, ev.local.losscnt, ev.local.losspct, ev.local.packets, ev.local.delay, ev.local.dropped, ev.local.ooo, ev.remote.jitter, ev.remote.losscnt, ev.remote.losspct, ev.remote.packets, ev.remote.delay, ev.remote.dropped, ev.remote.ooo), fProcessingNetStatsQueueItem)
+    End Sub
+    ''' <summary>
+    ''' Step 2 of the EventDebug trace is written when a state leaves the queue.
+    ''' </summary>
+    Private Sub subProcessStateQueue()
+        subProcessQueue(Function() qStateQueue, Sub(ev As iaxc_ev_call_state)
+                                                    If S.frmMain.EventDebug = True Then LogEvent("SydaNor", "2 - state taken from queue: " & ev.state & "; date=" & Date.Now.ToString("dd-MM-yyyy hh:mm:ss.ffff"), EventLogEntryType.Information)
+                                                    subRunOnUIThread(New EventStateHandlerInvoker(AddressOf DoStateEvents), ev.callNo, ev.state, ev.format, ev.remote, ev.remote_name, ev.local, ev.local_context)
+                                                End Sub, fProcessingCurrentStateQueueItem)
+    End Sub
+    Private Sub subProcessTextQueue()
+        subProcessQueue(Function() qTextQueue, Sub(ev As iaxc_ev_text) subRunOnUIThread(New EventTextHandlerInvoker(AddressOf SetEventText), ev.type, ev.callNo, ev.message), fProcessingTextQueueItem)
+    End Sub
+    Private Sub subProcessRegQueue()
+        subProcessQueue(Function() qRegQueue, Sub(ev As iaxc_ev_registration) subRunOnUIThread(New EventRegHandlerInvoker(AddressOf SetRegisterText), ev.id, ev.reply, ev.msgcount), fProcessingRegQueueItem)
+    End Sub
+    Private Sub subProcessErrorQueue()
+        subProcessQueue(Function() qErrorQueue, Sub(ev As iaxc_ev_call_error) subRunOnUIThread(New EventErrorHandlerInvoker(AddressOf DoErrorEvents), ev.errorNo, ev.errorMsg), fProcessingErrorQueueItem)
+    End Sub
+    Private Sub subProcessLoopstatsQueue()
+        subProcessQueue(Function() qLoopstatsQueue, Sub(ev As iaxc_ev_loopstats) subRunOnUIThread(New EventLoopstatsHandlerInvoker(AddressOf SetEventLoopstats), ev.netMic, ev.netSpeaker, ev.paMic, ev.paSpeaker), fProcessingLoopstatsQueueItem)
+    End Sub
+#End Region
     Private tProcessLevelQueue As Thread
     Private tProcessNetStatsQueue As Thread
     Private tProcessStateQueue As Thread

@@ -6,7 +6,7 @@ Partial Public Class widgetex_connection
     Inherits System.Windows.Forms.UserControl
     Implements IWidgetExtension
 
-    Public Sub DesignModeClick() Implements IWidgetExtension.DesignModeClick
+    Public Sub DesignModeClick()
         If S.VoipHelper.InCall Then
             MsgBox("Please end your current call before entering Design Mode.", _
                    MsgBoxStyle.SystemModal + MsgBoxStyle.Exclamation + MsgBoxStyle.MsgBoxSetForeground)

@@ -200,6 +200,7 @@ Public Class clsCC4WebExternalObject
                 Temp = New widgetex_whirligig
             Case "connection"
                 Temp = S.ConnectionWidget
+                Temp.P.WidgetID = WidgetID
                 S.ConnectionWidget.SendCC4winInfo()
             Case "qcl"
                 Temp = New widgetex_QCL

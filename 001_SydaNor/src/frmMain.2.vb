@@ -8,30 +8,6 @@ Imports System.Web
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    ''font smoothing related
-    Private Const SPI_GETFONTSMOOTHING As Integer = &H4A
-    Private Const SPI_SETFONTSMOOTHING As Integer = &H4B
-    Private Const SPI_GETFONTSMOOTHINGTYPE As Integer = &H200A
-    Private Const SPI_SETFONTSMOOTHINGTYPE As Integer = &H200B
-    ''' <summary>
-    ''' The Get form passes the integer ByRef so the API writes into it. The Set form passes the
-    ''' value ByVal in pvParam, as SPI_SETFONTSMOOTHINGTYPE expects.
-    ''' </summary>
-    Public Declare Auto Function SystemParametersInfoGet Lib "user32" Alias "SystemParametersInfo" (ByVal intAction As Integer, ByVal intParam As Integer, ByRef strParam As Integer, ByVal intWinIniFlag As Integer) As Boolean
-    Public Declare Auto Function SystemParametersInfoSet Lib "user32" Alias "SystemParametersInfo" (ByVal intAction As Integer, ByVal intParam As Integer, ByVal strParam As Integer, ByVal intWinIniFlag As Integer) As Boolean
-
-    'WM_HOTKEY for hotkey
-
-    Public Declare Function RegisterHotKey Lib "user32" (ByVal hwnd As IntPtr,
-                                                         ByVal id As Integer,
-                                                         ByVal fsModifiers As Integer,
-                                                         ByVal vk As Integer) As Boolean
-
-    Public Declare Function UnregisterHotKey Lib "user32" (ByVal hwnd As IntPtr,
-                                                          ByVal id As Integer) As Boolean
-
-
-    Const WM_DEVICECHANGE As Int32 = &H219
     Public Shared strLastDeviceArrival As String = ""
     Public Shared strLastDeviceRemoval As String = ""
     Public Shared dtLastDeviceArrival As Date = Date.UtcNow
@@ -302,7 +278,7 @@ Partial Public Class frmMain
 
     Public Sub LogEvent(ByVal strSource As String,
                         ByVal strMsg As String,
-                        ByVal nType As EventLogEntryType)
+                        Optional ByVal nType As EventLogEntryType = EventLogEntryType.Error)
         Try
             Try
                 ' Always writes under the "SydaNor" source, whatever strSource is passed.
@@ -545,7 +521,7 @@ Partial Public Class frmMain
 
         ' Writes back the values captured by GetFontSmoothing. If that never ran, both fields are
         ' 0 and smoothing is switched off.
-        bResult = SystemParametersInfoSet(SPI_SETFONTSMOOTHING, nOriginalFontSmoothing, 0, SPIF_UPDATEINIFILE + SPIF_SENDWININICHANGE)
+        bResult = SystemParametersInfoSet(SPI_SETFONTSMOOTHING, nOriginalFontSmoothing, 0, SPIF_UPDATEINIFILE + SPIF_SENDCHANGE)
         If (bResult = False) Then
             ' Something went wrong
             ' The actual error code can be obtained by calling Marshal.GetLastWin32Error immediately after 
@@ -555,7 +531,7 @@ Partial Public Class frmMain
         Else
 
             ' Runs only when the first call succeeded, so a failure leaves the type unchanged.
-            bResult = SystemParametersInfoSet(SPI_SETFONTSMOOTHINGTYPE, 0, nOriginalFontSmoothingType, SPIF_UPDATEINIFILE + SPIF_SENDWININICHANGE)
+            bResult = SystemParametersInfoSet(SPI_SETFONTSMOOTHINGTYPE, 0, nOriginalFontSmoothingType, SPIF_UPDATEINIFILE + SPIF_SENDCHANGE)
 
             If (bResult = False) Then
                 ' Something went wrong
@@ -578,7 +554,7 @@ Partial Public Class frmMain
 
         ' Turns smoothing on (uiParam 1) and then asks for ClearType. The type is set only when
         ' the first call succeeds.
-        bResult = SystemParametersInfoSet(SPI_SETFONTSMOOTHING, 1, 0, SPIF_UPDATEINIFILE + SPIF_SENDWININICHANGE)
+        bResult = SystemParametersInfoSet(SPI_SETFONTSMOOTHING, 1, 0, SPIF_UPDATEINIFILE + SPIF_SENDCHANGE)
 
         If (bResult = False) Then
             ' Something went wrong
@@ -589,7 +565,7 @@ Partial Public Class frmMain
         Else
 
             'try to set cleartype
-            bResult = SystemParametersInfoSet(SPI_SETFONTSMOOTHINGTYPE, 0, CLEARTYPE, SPIF_UPDATEINIFILE + SPIF_SENDWININICHANGE)
+            bResult = SystemParametersInfoSet(SPI_SETFONTSMOOTHINGTYPE, 0, CLEARTYPE, SPIF_UPDATEINIFILE + SPIF_SENDCHANGE)
 
             If (bResult = False) Then
                 ' Something went wrong

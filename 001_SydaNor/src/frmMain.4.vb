@@ -11,7 +11,6 @@ Imports SydaNor.modSystemInfo
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Delegate Sub LoginEnableInvoker(ByVal state As Boolean, ByVal blBadPwd As Boolean)
 
     ''' <summary>
     ''' Runs on a worker thread. obj converts to Boolean: True returns to the login screen, False
@@ -151,7 +150,6 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Delegate Sub CloseProcessPollingDlgInvoker()
 
     Public Sub CloseProcessPollingDlg()
         If Me.InvokeRequired Then
@@ -166,7 +164,6 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Delegate Sub SetProcessPollingDlgTextInvoker(ByVal stText As String)
 
     Public Sub SetProcessPollingDlgText(ByVal stText As String)
         If Me.InvokeRequired Then

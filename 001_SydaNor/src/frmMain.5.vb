@@ -3,7 +3,7 @@ Imports System.Media
 Imports System.Net.NetworkInformation
 Imports System.Timers
 Imports System.Web.HttpUtility
-Imports Interop.IAXCLIENTCOMLib
+Imports IAXCLIENTCOMLib
 Imports Microsoft.Win32
 Imports System.Runtime.InteropServices
 Imports System.Deployment.Application
@@ -31,7 +31,7 @@ Partial Public Class frmMain
                 ab.Version = My.Application.Info.Version.ToString & " - " + stBitVersion + " bit"
                 ab.VoIPVersion = tst
             Else
-                ab.Version = My.Application.Info.Version.ToString & ":" & My.Application.Deployment.CurrentVersion.ToString + " - " + stBitVersion + " bit"
+                ab.Version = My.Application.Info.Version.ToString & ":" & ApplicationDeployment.CurrentDeployment.CurrentVersion.ToString + " - " + stBitVersion + " bit"
                 ab.VoIPVersion = tst
             End If
 
@@ -609,33 +609,33 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub DaldaviaTest1MenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaTest1MenuItem.Click
+    Private Sub DaldaviaTest1MenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaTest1MenuItem.Click, GeordiTest1MenuItem.Click
         If Not S.VoIPPhone Is Nothing Then
             S.VoIPPhone.Test1()
         End If
     End Sub
 
-    Private Sub DaldaviaTest2MenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaTest2MenuItem.Click
+    Private Sub DaldaviaTest2MenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaTest2MenuItem.Click, GeordiTest2MenuItem.Click
         If Not S.VoIPPhone Is Nothing Then
             S.VoIPPhone.Test2()
         End If
     End Sub
 
-    Private Sub DaldaviaDtmf1SecToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaDtmf1SecToolStripMenuItem.Click
+    Private Sub DaldaviaDtmf1SecToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaDtmf1SecToolStripMenuItem.Click, GeordiDtmf1SecToolStripMenuItem.Click
         If Not S.VoIPPhone Is Nothing Then
             S.VoIPPhone.SetDTMFInterval(8000)
         End If
     End Sub
 
-    Private Sub DaldaviaDtmf2SecToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaDtmf2SecToolStripMenuItem.Click
+    Private Sub DaldaviaDtmf2SecToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaDtmf2SecToolStripMenuItem.Click, GeordiDtmf2SecToolStripMenuItem.Click
         If Not S.VoIPPhone Is Nothing Then
             S.VoIPPhone.SetDTMFInterval(16000)
         End If
     End Sub
 
-    Private Sub DaldaviaDtmf3SecToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaDtmf3SecToolStripMenuItem.Click
+    Private Sub DaldaviaDtmf3SecToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaDtmf3SecToolStripMenuItem.Click, GeordiDtmf3SecToolStripMenuItem.Click
         If Not S.VoIPPhone Is Nothing Then
-            S.VoIPPhone.SetDTMFInterval(1200)
+            S.VoIPPhone.SetDTMFInterval(24000)
         End If
     End Sub
 

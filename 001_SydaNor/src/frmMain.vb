@@ -124,7 +124,6 @@ Partial Public Class frmMain
     Public Declare Auto Function GetLastInputInfo Lib "user32.dll" (ByRef plii As LASTINPUTINFO) As Boolean
     Private Declare Auto Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Long
     Private Declare Auto Function ShowWindow Lib "user32.dll" (ByVal hwnd As IntPtr, ByVal nCmdShow As ShowWindowCommands) As Boolean
-    Private Declare Auto Function RegisterDeviceNotification Lib "user32.dll" (ByVal hRecipient As IntPtr, ByVal NotificationFilter As IntPtr, ByVal Flags As Integer) As IntPtr
 
     ''' <summary>
     ''' SetLastError lets Marshal.GetLastWin32Error give the reason when this returns False.
@@ -141,6 +140,11 @@ Partial Public Class frmMain
     Public Declare Function RegisterHotKey Lib "user32" (ByVal hwnd As IntPtr, ByVal id As Integer, ByVal fsModifiers As Integer, ByVal vk As Integer) As Boolean
     Public Declare Function UnregisterHotKey Lib "user32" (ByVal hwnd As IntPtr, ByVal id As Integer) As Boolean
 
+
+''' <summary>
+    ''' Name this window logs under (clsCC4WebExternalObject's SendEvent errors).
+    ''' </summary>
+    Public Const msOcx As String = "SydaNor"
 
 #Region "    Menu Object Globals"
 

@@ -235,6 +235,40 @@ Partial Public Class widgetex_VoIPphone
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Creates the VoIP engine by its ProgId and joins its events to this widget's IIAXClientEvent
+    ''' methods. A previous engine (ResetIAXClient) is let go first. False when the engine cannot be
+    ''' created.
+    ''' </summary>
+    Public Function SetupIAXClient() As Boolean
+        Try
+            If ptrVoIP IsNot Nothing Then
+                RemoveHandler ptrVoIP.Levels, AddressOf Levels
+                RemoveHandler ptrVoIP.Messages, AddressOf Messages
+                RemoveHandler ptrVoIP.Registration, AddressOf Registration
+                RemoveHandler ptrVoIP.Text, AddressOf Text
+                RemoveHandler ptrVoIP.ErrorEv, AddressOf ErrorEv
+                RemoveHandler ptrVoIP.State, AddressOf State
+                RemoveHandler ptrVoIP.Netstat, AddressOf Netstat
+                RemoveHandler ptrVoIP.DTMF, AddressOf DTMF
+                RemoveHandler ptrVoIP.Loopstats, AddressOf Loopstats
+            End If
+            ptrVoIP = CType(CreateObject("IAXCLIENTCOM.IAXClient"), IAXCLIENTCOMLib.IAXClient)
+            AddHandler ptrVoIP.Levels, AddressOf Levels
+            AddHandler ptrVoIP.Messages, AddressOf Messages
+            AddHandler ptrVoIP.Registration, AddressOf Registration
+            AddHandler ptrVoIP.Text, AddressOf Text
+            AddHandler ptrVoIP.ErrorEv, AddressOf ErrorEv
+            AddHandler ptrVoIP.State, AddressOf State
+            AddHandler ptrVoIP.Netstat, AddressOf Netstat
+            AddHandler ptrVoIP.DTMF, AddressOf DTMF
+            AddHandler ptrVoIP.Loopstats, AddressOf Loopstats
+            Return True
+        Catch ex As Exception
+            S.frmMain.LogEvent("SydaNor", "SetupIAXClient: the VoIP engine could not be created - " & ex.Message & vbCrLf, EventLogEntryType.Error)
+            Return False
+        End Try
+    End Function
 
     Public Sub Loopstats(ByVal netMic As Integer, ByVal netSpeaker As Integer, _
                                  ByVal paMic As Integer, ByVal paSpeaker As Integer) Implements IAXCLIENTCOMLib.IIAXClientEvent.Loopstats
@@ -279,7 +313,7 @@ Partial Public Class widgetex_VoIPphone
     ''' parameters or fields convert implicitly, so text other than "True", "False" or a number
     ''' throws InvalidCastException.
     ''' </summary>
-    Public Sub EventHandler(ByVal stState As String, Optional ByVal value1 As String = "", Optional ByVal value2 As String = "", Optional ByVal value3 As String = "", Optional ByVal value4 As String = "", Optional ByVal value5 As String = "", Optional ByVal value6 As String = "", Optional ByVal value7 As String = "", Optional ByVal value8 As String = "", Optional ByVal value9 As String = "", Optional ByVal value10 As String = "", Optional ByVal value11 As String = "", Optional ByVal value12 As String = "", Optional ByVal value13 As String = "")
+    Public Sub EventHandler(ByVal stState As String, Optional ByVal value1 As String = "", Optional ByVal value2 As String = "", Optional ByVal value3 As String = "", Optional ByVal value4 As String = "", Optional ByVal value5 As String = "", Optional ByVal value6 As String = "", Optional ByVal value7 As String = "", Optional ByVal value8 As String = "", Optional ByVal value9 As String = "", Optional ByVal value10 As String = "", Optional ByVal value11 As String = "", Optional ByVal value12 As String = "", Optional ByVal value13 As String = "") Implements IWidgetExtension.EventHandler
         ' handle the event from the widget system
         ' has to be very friendly and format checking on the values passed
         Select Case LCase(stState)

@@ -16,12 +16,10 @@ Partial Public Class widgetex_connection
     ''' then sets the window icon to one of 32 animation frames in the matching colour.
     ''' </summary>
     Private Sub HeartBeat()
-        Dim intLag, intPing, intError As Int32
+        Dim intPing, intError As Int32
         Dim dtUTCTime As DateTime
         Dim stLastSuccessfulRequest As String
 
-        intLag = dtCurPingTime.Subtract(dtLastPingTime).TotalSeconds
-        intError = DateTime.UtcNow.Subtract(dtCurPingTime).TotalSeconds
         If S.frmMain.CC4WebV2 Then
             ' lPollReqTime is in milliseconds. Dividing by 1000 into an Int32 rounds to whole
             ' seconds, so 2600 gives 3.
@@ -297,14 +295,18 @@ Partial Public Class widgetex_connection
         End Select
 
     End Sub
+
+    Private Sub timHeatbeat_Tick(sender As Object, e As EventArgs) Handles timHeatbeat.Tick
+        HeartBeat()
+    End Sub
 #End Region
 
 #Region "Ping timers to avoid multiple Pings colliding which breaks current problem detection"
 
     ''' <summary>
-    ''' Set through IWidgetExtension; HeartBeat reads both times.
+    ''' Set by the page's "ping" event (clsCC4WebExternalObject.SendEvent).
     ''' </summary>
-    Property LastPingTime() As Date Implements IWidgetExtension.LastPingTime
+    Property LastPingTime() As Date
         Get
             Return dtLastPingTime
         End Get
@@ -313,7 +315,7 @@ Partial Public Class widgetex_connection
         End Set
     End Property
 
-    Property CurrentPingTime() As Date Implements IWidgetExtension.CurrentPingTime
+    Property CurrentPingTime() As Date
         Get
             Return dtCurPingTime
         End Get
@@ -326,7 +328,7 @@ Partial Public Class widgetex_connection
 
 #Region "local hotkeys"
 
-    Private Sub subProcessHotKeys(stLocalHotkeys As String, stBringToFront As String, stCallAnswerEnd As String, stDialHighlightedNumber As String, stEnquiryCall As String, stTransfer As String) Implements IWidgetExtension.subProcessHotKeys
+    Private Sub subProcessHotKeys(stLocalHotkeys As String, stBringToFront As String, stCallAnswerEnd As String, stDialHighlightedNumber As String, stEnquiryCall As String, stTransfer As String)
 
         S.frmMain.subSetHotKeys(stLocalHotkeys, stBringToFront, stCallAnswerEnd, stDialHighlightedNumber, stEnquiryCall, stTransfer)
 
@@ -336,7 +338,7 @@ Partial Public Class widgetex_connection
 
 #Region "set presence states"
 
-    Private Sub subSetPresence(nIdleTimeInMinutes As Integer, nIdleState As Integer, fEnabled As Boolean, fLocalControl As Boolean) Implements IWidgetExtension.subSetPresence
+    Private Sub subSetPresence(nIdleTimeInMinutes As Integer, nIdleState As Integer, fEnabled As Boolean, fLocalControl As Boolean)
         IdleStateToUse = nIdleState
         IdleEnabled = fEnabled
         IdleLocalControl = fLocalControl
@@ -356,7 +358,7 @@ Partial Public Class widgetex_connection
 
     End Sub
 
-    Sub subSetIdle(nIdleTimeInMinutes As Int32) Implements IWidgetExtension.subSetIdle
+    Sub subSetIdle(nIdleTimeInMinutes As Int32)
         Dim blEnable As Boolean
 
         ' The product is computed in Int32 before widening to Int64, so values above 35791 minutes
@@ -388,7 +390,7 @@ Partial Public Class widgetex_connection
     ''' Captures the window or screen as PNG, or the page HTML, asks for a note, and sends
     ''' everything to the server as hex-encoded cc4winScreenData parts.
     ''' </summary>
-    Private Sub subSnapshot(intArea As screenshotArea, stFilename As String, blHalfRes As Boolean, blBMP As Boolean) Implements IWidgetExtension.subSnapshot
+    Private Sub subSnapshot(intArea As screenshotArea, stFilename As String, blHalfRes As Boolean, blBMP As Boolean)
         Dim arrBytes() As Byte
         Dim objStream As IO.Stream
         Dim grabBitMap As System.Drawing.Bitmap
@@ -482,7 +484,7 @@ Partial Public Class widgetex_connection
                     stData = stData + Hex(arrBytes(nChar))
                 End If
             Next
-            subDispatch(S.frmMain.WidgetID, "cc4winScreenData", stFilename, (nCurSeg + 1).ToString, nTotalSeg.ToString, stData, "", False)
+            subDispatch(P.WidgetID, "cc4winScreenData", stFilename, (nCurSeg + 1).ToString, nTotalSeg.ToString, stData, "", False)
         Next
         stData = ""
         For nChar = nSegments * 2000 To nLen - 1
@@ -493,7 +495,7 @@ Partial Public Class widgetex_connection
             End If
         Next
         ' Only this final part carries the notes, and its part number equals the total.
-        subDispatch(S.frmMain.WidgetID, "cc4winScreenData", stFilename, nTotalSeg.ToString, nTotalSeg.ToString, stData, stNotes, False)
+        subDispatch(P.WidgetID, "cc4winScreenData", stFilename, nTotalSeg.ToString, nTotalSeg.ToString, stData, stNotes, False)
     End Sub
 
     ''' <summary>
@@ -668,7 +670,7 @@ Partial Public Class widgetex_connection
         Application.Exit()
     End Sub
 
-    Public Sub EndSession() Implements IWidgetExtension.EndSession
+    Public Sub EndSession()
         subDispatch(-3, "cmdFinishSession", "go", "", "", "", "", True)
     End Sub
 
@@ -690,13 +692,13 @@ Partial Public Class widgetex_connection
 
 #Region "debug javascript"
 
-    Sub subEnterJSDebug() Implements IWidgetExtension.subEnterJSDebug
+    Sub subEnterJSDebug()
         ' handle menu changes
         ToggleCC4WebDebugMode(False, False)  ' disable menus
 
     End Sub
 
-    Sub subExitJSDebug() Implements IWidgetExtension.subExitJSDebug
+    Sub subExitJSDebug()
         ToggleCC4WebDebugMode(False, False)  ' disable menus
     End Sub
 
@@ -704,7 +706,7 @@ Partial Public Class widgetex_connection
 
 #Region "design mode"
 
-    Sub subEnterDesignMode() Implements IWidgetExtension.subEnterDesignMode
+    Sub subEnterDesignMode()
         ' DesignModeClick is called only while the flag is off, so repeated enter requests do not
         ' call it again.
         If S.DesignMode = False Then
@@ -712,7 +714,7 @@ Partial Public Class widgetex_connection
         End If
     End Sub
 
-    Sub subExitDesignMode() Implements IWidgetExtension.subExitDesignMode
+    Sub subExitDesignMode()
         ' DesignModeClick is called only while the flag is on, so repeated exit requests do not
         ' call it again.
         If S.DesignMode = True Then

@@ -263,7 +263,7 @@ Partial Class widgetex_connection
         '
         Me.QuelchEnterToolStripMenuItem.Name = "QuelchEnterToolStripMenuItem"
         Me.QuelchEnterToolStripMenuItem.Size = New System.Drawing.Size(228, 22)
-        Me.QuelchEnterToolStripMenuItem.Text = "Mute Caller/Called party"
+        Me.QuelchEnterToolStripMenuItem.Text = "Mute Caller/Called Party"
         '
         'ToolStripSeparator6
         '
@@ -536,7 +536,7 @@ Partial Class widgetex_connection
         '
         Me.MuteCallerCalledPartyToolStripMenuItem.Name = "MuteCallerCalledPartyToolStripMenuItem"
         Me.MuteCallerCalledPartyToolStripMenuItem.Size = New System.Drawing.Size(228, 22)
-        Me.MuteCallerCalledPartyToolStripMenuItem.Text = "Mute Caller/Called party"
+        Me.MuteCallerCalledPartyToolStripMenuItem.Text = "Mute Caller/Called Party"
         '
         'LocalJitterBufferEnabledToolStripMenuItem
         '

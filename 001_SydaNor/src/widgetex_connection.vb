@@ -69,10 +69,6 @@ Partial Public Class widgetex_connection
 
     Private oProperties As clsWidgetExProperties
     Private intHeartbeatStep As Integer
-    ''' <summary>
-    ''' Date fields start at Date.MinValue until first assigned, so a time difference taken before
-    ''' then is very large.
-    ''' </summary>
     Private dtLastPingTime As Date
     Private dtCurPingTime As Date
     Private blInVoIPDebugMode As Boolean
@@ -99,6 +95,89 @@ Partial Public Class widgetex_connection
     ''' Nothing until assigned, so indexing it before then throws NullReferenceException.
     ''' </summary>
     Private arrGreenIcons() As Icon
+
+#End Region
+
+#Region "widget system"
+
+    ReadOnly Property P As clsWidgetExProperties Implements IWidgetExtension.P
+        Get
+            Return oProperties
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Routes the server's commands for the connection widget (states compared in lower case) to
+    ''' the methods that carry them out. Flags arrive as "true"/"false" or "1"/"0", numbers as text;
+    ''' an error is logged and the command dropped.
+    ''' </summary>
+    Public Sub EventHandler(ByVal stState As String, Optional ByVal value1 As String = "", Optional ByVal value2 As String = "", Optional ByVal value3 As String = "", Optional ByVal value4 As String = "", Optional ByVal value5 As String = "", Optional ByVal value6 As String = "", Optional ByVal value7 As String = "", Optional ByVal value8 As String = "", Optional ByVal value9 As String = "", Optional ByVal value10 As String = "", Optional ByVal value11 As String = "", Optional ByVal value12 As String = "", Optional ByVal value13 As String = "") Implements IWidgetExtension.EventHandler
+        Try
+            Select Case LCase(stState)
+                Case "designallowed"
+                    ' the answer to setDesignAllowed
+                    subDesignModeAllowed(funIsTrue(value1))
+                Case "enterdesignmode"
+                    subEnterDesignMode()
+                Case "exitdesignmode"
+                    subExitDesignMode()
+                Case "debugmode"
+                    ToggleCC4WebDebugMode(True, funIsTrue(value1))
+                Case "enterjsdebug"
+                    subEnterJSDebug()
+                Case "exitjsdebug"
+                    subExitJSDebug()
+                Case "traceroute"
+                    ' value1 host, value2 timeout
+                    DoTraceRoute(value1, CInt(Val(value2)))
+                Case "initialtraceroute"
+                    ' trace the route to each VoIP server as it registers
+                    blDoInitialTraceRt = funIsTrue(value1)
+                Case "stats"
+                    ' value1 on/off, value2 interval in seconds (kept when empty)
+                    blUseStatsTimer = funIsTrue(value1)
+                    If Val(value2) > 0 Then SetStatsTimerInterval(CInt(Val(value2)))
+                    StartStatsTimer()
+                Case "hotkeys"
+                    subProcessHotKeys(value1, value2, value3, value4, value5, value6)
+                Case "presence"
+                    subSetPresence(CInt(Val(value1)), CInt(Val(value2)), funIsTrue(value3), funIsTrue(value4))
+                Case "idle"
+                    subSetIdle(CInt(Val(value1)))
+                Case "snapshot"
+                    subSnapshot(CType(CInt(Val(value1)), screenshotArea), value2, funIsTrue(value3), funIsTrue(value4))
+                Case "forcedstop"
+                    subDoForcedStop(funIsTrue(value1), funIsTrue(value2), funIsTrue(value3), value4, funIsTrue(value5))
+                Case "reload"
+                    Reload(value1)
+                Case "status"
+                    txtStatus.Text = value1
+            End Select
+        Catch ex As Exception
+            S.frmMain.LogEvent(mod_Constants.MainLogName, "connection widget " & stState & " error: " & ex.Message & vbCrLf, EventLogEntryType.Error)
+        End Try
+    End Sub
+
+    Private Function funIsTrue(ByVal stValue As String) As Boolean
+        Return LCase(stValue) = "true" Or stValue = "1"
+    End Function
+
+    Sub Shutdown() Implements IWidgetExtension.Shutdown
+        timHeatbeat.Stop()
+        timSlowDispatcher.Stop()
+        StopStatsTimer()
+        TraceRouteThreadCleanup()
+    End Sub
+
+    ''' <summary>
+    ''' Loads the 32 green heartbeat frames (green1 .. green32) that HeartBeat shows.
+    ''' </summary>
+    Private Sub subCreateOverlayGreenIconArray()
+        ReDim arrGreenIcons(31)
+        For n As Integer = 0 To 31
+            arrGreenIcons(n) = CType(My.Resources.ResourceManager.GetObject("green" & (n + 1), My.Resources.Culture), Icon)
+        Next
+    End Sub
 
 #End Region
 

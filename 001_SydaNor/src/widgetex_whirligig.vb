@@ -24,4 +24,7 @@ Public Class widgetex_whirligig
         End Get
     End Property
 
+    Public Sub Shutdown() Implements IWidgetExtension.Shutdown
+    End Sub
+
 End Class
