@@ -15,12 +15,13 @@ Public Class frmCustomZoom
     Public fSave As Boolean = False
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         fSave = True
-        ' Hiding instead of closing keeps fSave and Percent readable afterwards.
-        Me.Visible = False
+        ' A DialogResult ends ShowDialog without disposing the form, so fSave and Percent stay
+        ' readable afterwards.
+        Me.DialogResult = DialogResult.OK
     End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         fSave = False
-        Me.Visible = False
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 
 

@@ -8,12 +8,13 @@ Public Class frmEmergencyURLOrRetry
     Public Retry As Boolean = True
 
     Private Sub btnRetry_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRetry.Click
-        Me.Hide()
+        ' Closed rather than hidden: under Mono a hidden dialog leaves its owner disabled.
+        Me.Close()
         Retry = True
     End Sub
 
     Private Sub btnEmergency_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEmergency.Click
-        Me.Hide()
+        Me.Close()
         Retry = False
     End Sub
 

@@ -64,7 +64,7 @@ Partial Public Class frmMain
     Public ErrorPathAndPage As String = ""
     Public ErrorPathAndPageJS As String = ""
     Public ErrorPathAndPageCheckJS As String = ""
-    Public dtCurrentNumberDialingViaHotKey As DateTime = DateTime.UtcNow
+    Public dtCurrentNumberDialingViaHotKey As DateTime = DateTime.Now
 
     Private nOriginalFontSmoothing As Integer = 0
     Private nOriginalFontSmoothingType As Integer = 0
@@ -87,10 +87,10 @@ Partial Public Class frmMain
             ' here instead of later in startup.
             Dim sCheckUserName = My.Settings.UserName
         Catch ex As Exception
-            ' The settings loader wraps the real ConfigurationException, which carries the path of
-            ' the unreadable user.config. Deleting it lets the next start rebuild default
-            ' settings.
-            Dim sSettingsFile As String = CType(ex.InnerException, ConfigurationException).Filename
+            ' The settings loader's ConfigurationException (wrapped in another one on .NET Framework,
+            ' not under Mono) carries the path of the unreadable user.config. Deleting it lets the
+            ' next start rebuild default settings.
+            Dim sSettingsFile As String = CType(If(TryCast(ex.InnerException, ConfigurationException), ex), ConfigurationException).Filename
             MessageBox.Show("SydaNor has detected that your user settings file has become corrupted. This may be due to a crash or improper exiting of the program. SydaNor must reset your user settings in order to continue." & vbCrLf & vbCrLf & "Click OK to reset your user settings and close the application.", "Corrupt user settings", MessageBoxButtons.OK, MessageBoxIcon.Error)
             File.Delete(sSettingsFile)
             ' The process is killed rather than closed, so no shutdown code can write the settings
@@ -476,6 +476,12 @@ Partial Public Class frmMain
 
 
     Public Sub CloseProgram()
+        ' The polling thread ends the program on the form's thread: under Mono, Application.Exit
+        ' from another thread may leave the form's message loop running.
+        If Me.InvokeRequired Then
+            Me.Invoke(New MethodInvoker(AddressOf CloseProgram))
+            Exit Sub
+        End If
         ' The flag is set before Application.Exit, so funDoUnloading lets this close through with
         ' no prompts.
         ReadyToClose = True

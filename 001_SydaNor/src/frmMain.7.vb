@@ -103,13 +103,13 @@ Partial Public Class frmMain
                 'SEARCHES FOR THE RELEVANT XML ENTRIES -OTHER ENTRIES WILL STILL BE FOUND
                 node = doc.SelectSingleNode("/update/cc4win/url_check_timeout")
                 If Not (node Is Nothing) Then
-                    If (My.Settings.URLCheckTimeout <> CInt(node.InnerText)) And Not node.InnerText = "error" Then
+                    If Not node.InnerText = "error" AndAlso My.Settings.URLCheckTimeout <> CInt(node.InnerText) Then
                         My.Settings.URLCheckTimeout = CInt(node.InnerText)
                     End If
                 End If
                 node = doc.SelectSingleNode("/update/cc4win/url_signin_timeout")
                 If Not (node Is Nothing) Then
-                    If (My.Settings.URLSigninTimeout <> CInt(node.InnerText)) And Not node.InnerText = "error" Then
+                    If Not node.InnerText = "error" AndAlso My.Settings.URLSigninTimeout <> CInt(node.InnerText) Then
                         My.Settings.URLSigninTimeout = CInt(node.InnerText)
                     End If
                 End If
@@ -183,7 +183,7 @@ Partial Public Class frmMain
 
             For i = ipArray.Count To 1 Step -1
 
-                urlTestAddress = checkUri.Scheme & Uri.SchemeDelimiter & ipArray.Item(i) & ":" & checkUri.Port
+                urlTestAddress = checkUri.Scheme & Uri.SchemeDelimiter & IIf(InStr(ipArray.Item(i), ":") > 0, "[" & ipArray.Item(i) & "]", ipArray.Item(i)) & ":" & checkUri.Port
 
                 'BUILD UP REQUEST
                 Dim myHttpWebRequest As System.Net.HttpWebRequest = System.Net.WebRequest.Create(urlTestAddress & strURLpart & "?&u=" & System.Web.HttpUtility.UrlEncode(LoginStuff1.stOpUserName) & "&p=" & System.Web.HttpUtility.UrlEncode(LoginStuff1.stOpPassword) & "&ver=" & Assembly.GetExecutingAssembly.GetName.Version.ToString & "&bit=" & IIf(fIs64Bit, "64", "32") & "&langID=" & LoginStuff1.stLangID)
@@ -468,8 +468,8 @@ skipFail:
 
         fLastMainURLCheckGood = fMainUrlGood
         fLastMainBackupURLCheckGood = fMainBackUpUrlGood
-        timEmergencyMainServerCheck.Enabled = True
-        timEmergencyMainServerCheck.Start()
+        ' Back on the main site there is nothing left to check.
+        If Not fSwitchReturned Then timEmergencyMainServerCheck.Start()
 
     End Sub
 

@@ -22,14 +22,14 @@ Friend Class frmVoIPSetup
             blTurnOffVoip = True 'THIS VARIABLE IS USED TO SIGNAL MAIN PROGRAM TO SHUT OFF VOIP
         End If
         blSave = False
-        ' Hides rather than closes, so the caller can still read blSave and blTurnOffVoip from the
-        ' form.
-        Me.Visible = False
+        ' Ends ShowDialog without disposing the form, so the caller can still read blSave and
+        ' blTurnOffVoip from it.
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
         blSave = True
-        Me.Visible = False
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Public Sub SetInAudioDevices(ByVal inDevice As String, ByVal HostAPI As Integer)

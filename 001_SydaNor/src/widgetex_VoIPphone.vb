@@ -2817,6 +2817,8 @@ ErrorHandler:
                 SetAudioDevices = False
             End If
             If SetAudioDevices Then
+                ' A usable device again: DoAutoLogin may log the operator in (InitIAX had barred it).
+                If S.InOutWidget IsNot Nothing Then S.InOutWidget.OpLoginEnabled = True
                 If S.frmMain.IsVistaOrHigher() Then
                     stDefaultMicDevice = Sound1.Get7DefaultDeviceName(True)
                     stDefaultSpeakerDevice = Sound1.Get7DefaultDeviceName(False)
@@ -2829,10 +2831,20 @@ ErrorHandler:
             End If
 
             ' After an unregister, a successful device change clears the pending mask, restarts
-            ' registration for all sites, clears the audio error flag and auto-logs in.
+            ' registration for all sites, clears the audio error flag and auto-logs in. The sites
+            ' go back to the update state with the SiteIDs of the ids the library gives next (a
+            ' reply's id is SiteID + 1, as for UpdateRegisterSite's new sites), and their replies
+            ' count as registrations again, no longer as unregister replies.
             If SetAudioDevices = True And blUnRegisteredIAX Then
                 blUnRegisteredIAX = False
                 intRegisteredSites = 0
+                nRegisteredSiteStatus = 0
+                bUnregistering = False
+                For n As Integer = 0 To If(Registrations Is Nothing, 0, Registrations.Length) - 1
+                    intTotalRegisteredSitesSinceStartup += 1
+                    Registrations(n).SiteID = intTotalRegisteredSitesSinceStartup
+                    Registrations(n).enumState = RegistrationState.update
+                Next
                 subDoServerRegisteration(True)
                 fAudioDeviceError = False
                 If Not S.InOutWidget Is Nothing Then

@@ -5,11 +5,17 @@
 ' have run.
 ' - IAXC_register returns ids counting from 1 and replies ACK (18) when user, password and host
 '   are given and the host resolves, REJ (30) otherwise; an ACK is renewed every 30 s until
-'   IAXC_unregister (which replies ACK for a registered id unless remove is set).
-' - IAXC_call: outgoing, then ringing, then answered (or freed when the host does not resolve);
+'   IAXC_unregister (which replies ACK for a registered id unless remove is set). The servers are
+'   played here for this machine's own addresses only: a host that resolves to another machine
+'   never answers (TIMEOUT, 6). Names resolve without a name server (localhost, this machine's
+'   own name).
+' - IAXC_call: outgoing, then ringing, then answered (or freed when the host is not this machine);
 '   dump_call/reject_call end the selected call (state 0); select_call answers a ringing incoming
 '   call. An incoming call only starts from IncomingCall (the far end, played by tests).
 ' - mute/unmute/quelch/unquelch raise their state flag; DTMF calls are recorded (DTMFCalls).
+' - While the selected call is answered, once a second: Netstat (the far end is this machine: no
+'   delay, jitter or loss, 50 packets a second each way) and, while loop statistics are on,
+'   Loopstats (the audio loop has no errors).
 ' - One sound card: device 0 "Microphone" (input) and device 1 "Speakers" (output and ring), the card
 '   of the Sound1 mixer stand-in.
 Imports System.Collections.Generic
@@ -23,7 +29,7 @@ Public Class IAXEngine
 
     Private Const IAXC_AD_INPUT As Integer = 1, IAXC_AD_OUTPUT As Integer = 2, IAXC_AD_RING As Integer = 4
     Private Const IAXC_AD_INPUT_DEFAULT As Integer = 8, IAXC_AD_OUTPUT_DEFAULT As Integer = 16, IAXC_AD_RING_DEFAULT As Integer = 32
-    Private Const REPLY_ACK As Integer = 18, REPLY_REJ As Integer = 30
+    Private Const REPLY_ACK As Integer = 18, REPLY_REJ As Integer = 30, REPLY_TIMEOUT As Integer = 6
     Private Const STATE_FREE As Integer = 0, STATE_ACTIVE As Integer = 2, STATE_OUTGOING As Integer = 4, STATE_RINGING As Integer = 8
     Private Const STATE_COMPLETE As Integer = 16, STATE_SELECTED As Integer = 32, STATE_TRANSFER As Integer = 128
     Private Const STATE_MUTE As Integer = 512, STATE_UNMUTE As Integer = 1024, STATE_QUELCH As Integer = 2048, STATE_UNQUELCH As Integer = 4096
@@ -50,6 +56,7 @@ Public Class IAXEngine
         Public nState As Integer
         Public stRemote As String = ""
         Public stRemoteName As String = ""
+        Public nPackets As Integer
     End Class
 
     Private ReadOnly oLock As New Object
@@ -72,6 +79,7 @@ Public Class IAXEngine
     Private nPreferredFormat, nAllowedFormats, nFilters, nEncryption, nSilenceDb, nAudioOutput, nTestMode, nAudioPrefs As Integer
     Private sSilenceThreshold As Single
     Private nDebug, nJitter, nLoopstats, nLoopbackLevel, nMicBoost, nLatencyMs As Integer
+    Private dtLastStats As Date
     Private nInputLevel As Integer = 100, nOutputLevel As Integer = 100, nUdpPort As Integer = 4569
     Private stDebugVersion As String = ""
     Private nDecodeEnhance As Integer = 1, sQuality As Single = 8, nBitrate As Integer = 0, nVBR As Integer = 0, nABR As Integer = 0, nComplexity As Integer = 3
@@ -115,6 +123,7 @@ Public Class IAXEngine
                 For Each nId As Integer In funRenewalsDue()
                     subReply(nId)
                 Next
+                subCallStats()
             Catch ex As Exception
             End Try
         Loop
@@ -129,6 +138,23 @@ Public Class IAXEngine
         End SyncLock
         Return lst
     End Function
+
+    ''' <summary>
+    ''' Raises the answered selected call's statistics, at most once a second (see the top).
+    ''' </summary>
+    Private Sub subCallStats()
+        Dim nCallNo, nPackets As Integer
+        Dim fLoop As Boolean
+        SyncLock oLock
+            Dim oCall As clsCall = Nothing
+            If (Date.UtcNow - dtLastStats).TotalSeconds < 1 OrElse Not dictCalls.TryGetValue(nSelectedCall, oCall) OrElse (oCall.nState And STATE_COMPLETE) = 0 Then Exit Sub
+            dtLastStats = Date.UtcNow
+            oCall.nPackets += 50
+            nCallNo = nSelectedCall : nPackets = oCall.nPackets : fLoop = nLoopstats <> 0
+        End SyncLock
+        RaiseEvent Netstat(nCallNo, 0, 0, 0, 0, nPackets, 0, 0, 0, 0, 0, 0, nPackets, 0, 0, 0)
+        If fLoop Then RaiseEvent Loopstats(0, 0, 0, 0)
+    End Sub
 
     ''' <summary>
     ''' Queues a State event carrying the call's state as it is now.
@@ -161,22 +187,29 @@ Public Class IAXEngine
 #End Region
 
 #Region "Registration"
-    Private Shared Function funResolves(ByVal stHost As String) As Boolean
-        If String.IsNullOrEmpty(stHost) Then Return False
+    ''' <summary>
+    ''' Nothing when the host ("name[:port]") does not resolve, else whether it is this machine. An
+    ''' address resolves to itself; of names only localhost and this machine's own name resolve, as
+    ''' the stand-in asks no name server.
+    ''' </summary>
+    Private Shared Function funIsThisMachine(ByVal stHost As String) As Boolean?
+        If String.IsNullOrEmpty(stHost) Then Return Nothing
         Dim stName As String = stHost.Split(":"c)(0)
         Dim ip As System.Net.IPAddress = Nothing
-        If System.Net.IPAddress.TryParse(stName, ip) Then Return True
-        Try
-            Return System.Net.Dns.GetHostAddresses(stName).Length > 0
-        Catch ex As Exception
-            Return False
-        End Try
+        If System.Net.IPAddress.TryParse(stName, ip) Then Return System.Net.IPAddress.IsLoopback(ip)
+        If String.Equals(stName, "localhost", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(stName, System.Net.Dns.GetHostName(), StringComparison.OrdinalIgnoreCase) Then Return True
+        Return Nothing
+    End Function
+
+    Private Shared Function funResolves(ByVal stHost As String) As Boolean
+        Return funIsThisMachine(stHost).HasValue
     End Function
 
     ''' <summary>
     ''' Answers (or renews) registration nId as its server would: ACK when user, password and host
     ''' are given and the host resolves, REJ otherwise. A refusal of a known user on a reachable host
     ''' carries an md5 challenge (wrong password); otherwise the md5 data is empty (unknown user).
+    ''' A host of another machine never answers: the request times out.
     ''' </summary>
     Private Sub subReply(ByVal nId As Integer)
         Dim oReg As clsRegistration = Nothing
@@ -185,6 +218,10 @@ Public Class IAXEngine
             If Not dictRegs.TryGetValue(nId, oReg) Then Exit Sub
         End SyncLock
         fHost = funResolves(oReg.stHost)
+        If fHost AndAlso Not funIsThisMachine(oReg.stHost).Value Then
+            RaiseEvent Registration(nId, REPLY_TIMEOUT, 0)
+            Exit Sub
+        End If
         SyncLock oLock
             If Not dictRegs.ContainsValue(oReg) Then Exit Sub
             fOk = Not String.IsNullOrEmpty(oReg.stUser) AndAlso Not String.IsNullOrEmpty(oReg.stPass) AndAlso fHost
@@ -293,7 +330,7 @@ Public Class IAXEngine
 
     ''' <summary>
     ''' num is "[user[:password]@]host[:port]/number". The call goes out at once; the far end rings
-    ''' and answers a step later each, or the call is freed when the host does not resolve.
+    ''' and answers a step later each, or the call is freed when the host is not this machine.
     ''' </summary>
     Public Function IAXC_call(ByVal num As String) As Integer Implements IIAXClient.IAXC_call
         Dim stAddress() As String = If(num, "").Split("/"c)
@@ -308,27 +345,27 @@ Public Class IAXEngine
             subSelect(nCallNo)
             subStateEvent(nCallNo, oCall.nState, oCall)
         End SyncLock
-        Dim fResolves As Boolean = funResolves(stHost)
-        subPost(Sub() subCallStep(nCallNo, oCall, fResolves))
+        Dim fReached As Boolean = funIsThisMachine(stHost).GetValueOrDefault()
+        subPost(Sub() subCallStep(nCallNo, oCall, fReached))
         Return nCallNo
     End Function
 
     ''' <summary>
     ''' One step of an outgoing call on the event thread: ringing, then answered (the next step is
-    ''' queued after the event), or freed when the host is unknown. Nothing when the call has ended.
+    ''' queued after the event), or freed when the host is not reached. Nothing when the call has ended.
     ''' </summary>
-    Private Sub subCallStep(ByVal nCallNo As Integer, ByVal oCall As clsCall, ByVal fResolves As Boolean)
+    Private Sub subCallStep(ByVal nCallNo As Integer, ByVal oCall As clsCall, ByVal fReached As Boolean)
         Thread.Sleep(nCallStepMs)
         SyncLock oLock
             Dim oNow As clsCall = Nothing
             If Not dictCalls.TryGetValue(nCallNo, oNow) OrElse oNow IsNot oCall Then Exit Sub
-            If Not fResolves Then
-                subPost(Sub() RaiseEvent Text(1, nCallNo, "call " & nCallNo & " failed: unknown host"))
+            If Not fReached Then
+                subPost(Sub() RaiseEvent Text(1, nCallNo, "call " & nCallNo & " failed: host not reached"))
                 subEndCall(nCallNo)
             ElseIf (oCall.nState And STATE_RINGING) = 0 AndAlso (oCall.nState And STATE_COMPLETE) = 0 Then
                 oCall.nState = oCall.nState Or STATE_RINGING
                 subStateEvent(nCallNo, oCall.nState, oCall)
-                subPost(Sub() subCallStep(nCallNo, oCall, fResolves))
+                subPost(Sub() subCallStep(nCallNo, oCall, fReached))
             ElseIf (oCall.nState And STATE_RINGING) <> 0 Then
                 oCall.nState = (oCall.nState And Not STATE_RINGING) Or STATE_COMPLETE
                 subStateEvent(nCallNo, oCall.nState, oCall)
