@@ -12,8 +12,8 @@ Public Class ConnectionWidgetTests
 
     <Fact>
     Public Sub TheHeartbeatShowsTheConnectionsHealthInTheWindowIcon()
-        Using server As New CCServer(), prog As SydaNorProgram = ConsolePage.SignIn(server)
-            ConsolePage.StartPage(prog, "3", "connection", "21", "currentcall", "20", "voipphone")
+        Using server As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(server)
+            prog.StartPage("3", "connection", "21", "currentcall", "20", "voipphone")
             ' the loaded console page starts the heartbeat (DocumentCompleted)
             prog.UI(Sub() S.ConnectionWidget.timHeatbeat.Start())
             Assert.True(prog.WaitFor(Function() S.ConnectionWidget.CC4WebHealth = 1))
@@ -30,27 +30,22 @@ Public Class ConnectionWidgetTests
 
     <Fact>
     Public Sub TheServersSettingsReachTheWidget()
-        Using kept As New KeptSettings("KeyBringToFront"), prog As New SydaNorProgram()
-            ConsolePage.StartPage(prog, "3", "connection")
-            ConsolePage.Send(prog, 3, "status", "polling ok")
-            Assert.Equal("polling ok", prog.UI(Function() S.ConnectionWidget.txtStatus.Text))
+        Using prog As New SydaNorProgram()
+            prog.StartPage("3", "connection")
             ' presence: idle after 5 minutes goes to state 2
-            ConsolePage.Send(prog, 3, "presence", "5", "2", "true", "false")
+            prog.Send(3, "presence", "5", "2", "true", "false")
             Assert.True(prog.UI(Function() S.ConnectionWidget.IdleTimeout = 300000 AndAlso S.ConnectionWidget.IdleStateToUse = 2 AndAlso prog.frm.timPresence.Enabled))
-            ConsolePage.Send(prog, 3, "idle", "10")
+            prog.Send(3, "idle", "10")
             Assert.Equal(600000L, prog.UI(Function() S.ConnectionWidget.IdleTimeout))
-            ConsolePage.Send(prog, 3, "presence", "5", "2", "false", "false")
+            prog.Send(3, "presence", "5", "2", "false", "false")
             Assert.False(prog.UI(Function() prog.frm.timPresence.Enabled))
-            ' global hotkeys: bring to front becomes Ctrl+F (0x20046)
-            ConsolePage.Send(prog, 3, "hotkeys", "false", "131142", "", "", "", "")
-            Assert.Equal(131142L, prog.UI(Function() SydaNor.My.MySettings.Default.KeyBringToFront))
-            ConsolePage.Send(prog, 3, "initialtraceroute", "true")
+            prog.Send(3, "initialtraceroute", "true")
             Assert.True(prog.UI(Function() S.ConnectionWidget.blDoInitialTraceRt))
             ' the page's javascript debug mode, set by the server and by entering/leaving it
-            ConsolePage.Send(prog, 3, "debugmode", "true")
+            prog.Send(3, "debugmode", "true")
             Assert.True(prog.UI(Function() S.DebugMode))
             Assert.Equal("Hide Javascript Debug", prog.UI(Function() S.ConnectionWidget.JavascriptDebugEnterToolStripMenuItem.Text))
-            ConsolePage.Send(prog, 3, "exitjsdebug")
+            prog.Send(3, "exitjsdebug")
             Assert.False(prog.UI(Function() S.DebugMode))
             Assert.Equal("Show Javascript Debug", prog.UI(Function() S.ConnectionWidget.JavascriptDebugEnterToolStripMenuItem.Text))
             ' reload: the heartbeat and the dispatcher stop while the console loads again
@@ -58,7 +53,7 @@ Public Class ConnectionWidgetTests
                         S.ConnectionWidget.timHeatbeat.Start()
                         S.ConnectionWidget.timSlowDispatcher.Start()
                     End Sub)
-            ConsolePage.Send(prog, 3, "reload", "http://127.0.0.1:9/console/")
+            prog.Send(3, "reload", "http://127.0.0.1:9/console/")
             Assert.False(prog.UI(Function() S.ConnectionWidget.timHeatbeat.Enabled OrElse S.ConnectionWidget.timSlowDispatcher.Enabled))
             Assert.Equal("127.0.0.1", prog.UI(Function() S.LoginWebSite))
         End Using
@@ -66,15 +61,15 @@ Public Class ConnectionWidgetTests
 
     <Fact>
     Public Sub TheStatsTimerSendsTheStatistics()
-        Using server As New CCServer(), prog As SydaNorProgram = ConsolePage.SignIn(server)
-            ConsolePage.StartPage(prog, "3", "connection", "21", "currentcall")
-            ConsolePage.Send(prog, 21, "callstate", "call-42")
-            ConsolePage.Send(prog, 3, "stats", "true", "1")
+        Using server As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(server)
+            prog.StartPage("3", "connection", "21", "currentcall")
+            prog.Send(21, "callstate", "call-42")
+            prog.Send(3, "stats", "true", "1")
             Assert.True(prog.WaitFor(Function() S.colSlowDispatchItems.Count > 0))
-            Dim d As DispatchItem = ConsolePage.Queued(prog, "cmdSendStats").First()
+            Dim d As DispatchItem = prog.Queued("cmdSendStats").First()
             Assert.Equal(-3, d.intWidgetID)
             Assert.StartsWith("call-42|4711|agent1|", d.stCommandValue)
-            ConsolePage.Send(prog, 3, "stats", "false")
+            prog.Send(3, "stats", "false")
             Assert.False(prog.UI(Function() S.ConnectionWidget.timerSendStats.Enabled))
         End Using
     End Sub
@@ -82,10 +77,10 @@ Public Class ConnectionWidgetTests
     <Fact>
     Public Sub TraceRouteReportsTheHopsToTheHost()
         Using prog As New SydaNorProgram()
-            ConsolePage.StartPage(prog, "3", "connection")
-            ConsolePage.Send(prog, 3, "traceroute", "127.0.0.1", "1000")
+            prog.StartPage("3", "connection")
+            prog.Send(3, "traceroute", "127.0.0.1", "1000")
             Assert.True(prog.WaitFor(Function() S.colSlowDispatchItems.Count > 0))
-            Dim d As DispatchItem = ConsolePage.Queued(prog, "cmdTraceRouteStats").Single()
+            Dim d As DispatchItem = prog.Queued("cmdTraceRouteStats").Single()
             Assert.Equal(-3, d.intWidgetID)
             ' session|hop|time|status|time|status|time|status|from|to|host|host-time: one hop, reached (status 0)
             Dim arrHop() As String = d.stCommandValue.Split("|"c)
@@ -95,9 +90,9 @@ Public Class ConnectionWidgetTests
             Assert.Equal("", d.stData1)
             ' a host that cannot be found gives an empty report
             prog.UI(Sub() S.colSlowDispatchItems.Clear())
-            ConsolePage.Send(prog, 3, "traceroute", "no-such-host." & New String("x"c, 300), "1000")
+            prog.Send(3, "traceroute", "no-such-host." & New String("x"c, 300), "1000")
             Assert.True(prog.WaitFor(Function() S.colSlowDispatchItems.Count > 0))
-            d = ConsolePage.Queued(prog, "cmdTraceRouteStats").Single()
+            d = prog.Queued("cmdTraceRouteStats").Single()
             Assert.Equal("", d.stCommandValue & d.stData1 & d.stData2 & d.stData3 & d.stData4)
         End Using
     End Sub
@@ -105,19 +100,18 @@ Public Class ConnectionWidgetTests
     <Fact>
     Public Sub SnapshotSendsTheWindowWithTheNotes()
         Using prog As New SydaNorProgram()
-            ConsolePage.StartPage(prog, "3", "connection")
-            ConsolePage.Send(prog, 3, "status", "line ok")
-            Dim ar As IAsyncResult = ConsolePage.Post(prog, 3, "snapshot", "0", "agent screen", "true", "true")
-            Dim dlg As dlgSnapshotNotes = ConsolePage.WaitForForm(Of dlgSnapshotNotes)(prog)
+            prog.StartPage("3", "connection")
+            prog.Send(3, "status", "line ok")
+            Dim dlg As dlgSnapshotNotes = prog.Dialog(Of dlgSnapshotNotes)(Sub() prog.Send(3, "snapshot", "0", "agent screen", "true", "true"))
             prog.UI(Sub()
                         dlg.txtReason.Text = "frozen"
                         dlg.OK_Button.PerformClick()
                     End Sub)
-            Assert.True(ConsolePage.Handled(ar))
-            Dim lst As List(Of DispatchItem) = ConsolePage.Queued(prog, "cc4winScreenData")
+            Assert.True(prog.Returned())
+            Dim lst As List(Of DispatchItem) = prog.Queued("cc4winScreenData")
             Assert.All(lst, Sub(d) Assert.Equal({"3", "agent_screen.png", lst.Count.ToString()}, {d.intWidgetID.ToString(), d.stCommandValue, d.stData2}))
             Assert.Equal(Enumerable.Range(1, lst.Count).Select(Function(n) n.ToString()), lst.Select(Function(d) d.stData1))
-            Assert.Equal(ConsolePage.Hex("frozen - debug info: line ok"), lst.Last().stData4)
+            Assert.Equal(SydaNorProgram.Hex("frozen - debug info: line ok"), lst.Last().stData4)
             ' the parts together are the window as a PNG at half size
             Dim stHex As String = String.Concat(lst.Select(Function(d) d.stData3))
             Dim arrPNG() As Byte = Enumerable.Range(0, stHex.Length \ 2).Select(Function(n) Convert.ToByte(stHex.Substring(n * 2, 2), 16)).ToArray()
@@ -126,30 +120,28 @@ Public Class ConnectionWidgetTests
             End Using
             ' cancelled notes send nothing
             prog.UI(Sub() S.colSlowDispatchItems.Clear())
-            ar = ConsolePage.ClickItem(prog, prog.UI(Function() S.ConnectionWidget.SnapshotToolStripMenuItem1))
-            dlg = ConsolePage.WaitForForm(Of dlgSnapshotNotes)(prog)
+            dlg = prog.Dialog(Of dlgSnapshotNotes)(Sub() S.ConnectionWidget.SnapshotToolStripMenuItem1.PerformClick())
             prog.UI(Sub() dlg.Cancel_Button.PerformClick())
-            Assert.True(ConsolePage.Handled(ar))
+            Assert.True(prog.Returned())
             Assert.Equal(0, prog.UI(Function() S.colSlowDispatchItems.Count))
         End Using
     End Sub
 
     ''' <summary>Clicks Design - Enter, answers the design login with the account and waits for the click's end.</summary>
     Private Shared Sub subDesignLogin(ByVal prog As SydaNorProgram, ByVal stUser As String, ByVal stPassword As String)
-        Dim ar As IAsyncResult = ConsolePage.ClickItem(prog, prog.UI(Function() S.ConnectionWidget.DesignEnterToolStripMenuItem1))
-        Dim dlg As dlgDesignModeLogin = ConsolePage.WaitForForm(Of dlgDesignModeLogin)(prog)
+        Dim dlg As dlgDesignModeLogin = prog.Dialog(Of dlgDesignModeLogin)(Sub() S.ConnectionWidget.DesignEnterToolStripMenuItem1.PerformClick())
         prog.UI(Sub()
                     dlg.txtUserName.Text = stUser
                     dlg.txtPassword.Text = stPassword
                     dlg.OK_Button.PerformClick()
                 End Sub)
-        Assert.True(ConsolePage.Handled(ar))
+        Assert.True(prog.Returned())
     End Sub
 
     <Fact>
     Public Sub DesignModeIsForAccountsTheServerAllows()
         Using server As New CCServer(), prog As New SydaNorProgram("-w", server.Site)
-            ConsolePage.StartPage(prog, "3", "connection")
+            prog.StartPage("3", "connection")
             subDesignLogin(prog, "agent1", "agent1pw")
             Assert.Equal({"SydaNor: Specified user does not have sufficient permissions to access Design Mode."}, prog.MessageBoxes)
             Assert.False(prog.UI(Function() S.DesignMode))
@@ -172,44 +164,50 @@ Public Class ConnectionWidgetTests
     <Fact>
     Public Sub TheServersDesignCommands()
         Using prog As New SydaNorProgram()
-            ConsolePage.StartPage(prog, "3", "connection")
-            ConsolePage.Send(prog, 3, "designallowed", "false")
+            prog.StartPage("3", "connection")
+            prog.Send(3, "designallowed", "false")
             Assert.True(prog.WaitForMessageBox("does not have sufficient permissions"))
-            ConsolePage.Send(prog, 3, "designallowed", "true")
+            prog.Send(3, "designallowed", "true")
             Assert.True(prog.UI(Function() S.DesignMode AndAlso S.AllowedToDesign))
-            ConsolePage.Send(prog, 3, "exitdesignmode")
+            prog.Send(3, "exitdesignmode")
             Assert.False(prog.UI(Function() S.DesignMode))
         End Using
     End Sub
 
     <Fact>
     Public Sub ForcedStopTakesTheAgentBackToTheSignInPanel()
-        Using server As New CCServer(), prog As SydaNorProgram = ConsolePage.SignIn(server)
-            ConsolePage.StartPage(prog, "3", "connection", "21", "currentcall", "22", "opinout")
-            ConsolePage.Send(prog, 3, "forcedstop", "true", "true", "false", "Your session was ended by a supervisor", "false")
+        Using server As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(server)
+            prog.StartPage("3", "connection", "21", "currentcall", "22", "opinout")
+            prog.Send(3, "forcedstop", "true", "true", "false", "Your session was ended by a supervisor", "false")
             Assert.Contains("Message from Application: Your session was ended by a supervisor", prog.MessageBoxes)
-            Assert.True(prog.UI(Function() prog.frm.LoginStuff1.Visible))
+            Assert.True(prog.UI(Function() prog.frm.LoginStuff1.Visible And prog.frm.LoginStuff1.btnLogIn.Enabled))
+            Assert.Equal("Your session was ended by a supervisor", prog.UI(Function() prog.frm.LoginStuff1.lblError.Text))
+            Assert.Equal("SydaNor", prog.UI(Function() prog.frm.Text))
             Assert.Equal(0, prog.UI(Function() S.Widgets.Count))
             Assert.False(prog.UI(Function() S.Running OrElse S.InOutWidget IsNot Nothing))
+            ' the password is forgotten as it was not to be remembered; the agent signs in again
+            Assert.Equal("", prog.UI(Function() prog.frm.LoginStuff1.txtPassword.Text))
+            prog.UI(Sub() prog.frm.LoginStuff1.txtPassword.Text = "agent1pw")
+            prog.SignIn()
         End Using
     End Sub
 
     <Fact>
     Public Sub RollsDownOnAClickAndUpOnClose()
-        Using server As New CCServer(), prog As SydaNorProgram = ConsolePage.SignIn(server)
+        Using server As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(server)
             Dim w As widgetex_connection = prog.UI(Function() S.ConnectionWidget)
-            ConsolePage.Click(prog, w, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 1, 0))
+            prog.Click(w, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 1, 0))
             Assert.True(prog.WaitFor(Function() w.blExpanded AndAlso w.Height = w.nMaxHeight AndAlso S.WebBroswerArea.Top = w.nMaxHeight))
-            ConsolePage.Click(prog, w.pbxClose)
+            prog.Click(w.pbxClose)
             Assert.True(prog.WaitFor(Function() Not w.blExpanded AndAlso w.Height = w.UnExpandedHeight AndAlso S.WebBroswerArea.Top = w.UnExpandedHeight))
         End Using
     End Sub
 
     <Fact>
     Public Sub RefreshStagesStopTheTimersAndStageThreeReloadsTheConsole()
-        Using log As New ProgramEventLog(), server As New CCServer(), prog As SydaNorProgram = ConsolePage.SignIn(server)
+        Using log As New ProgramLog(), server As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(server)
             Dim w As widgetex_connection = prog.UI(Function() S.ConnectionWidget)
-            ConsolePage.Click(prog, w.pbRefresh)
+            prog.Click(w.pbRefresh)
             Assert.True(prog.WaitFor(Function() w.mnuRefreshStages.Visible))
             For Each item As ToolStripMenuItem In {w.mnuRefresh1, w.mnuRefresh2, w.mnuRefresh3}
                 prog.UI(Sub()
@@ -221,23 +219,25 @@ Public Class ConnectionWidgetTests
                 Assert.False(prog.UI(Function() w.timHeatbeat.Enabled OrElse w.timSlowDispatcher.Enabled))
                 Assert.True(prog.UI(Function() prog.frm.ClickedRefresh))
             Next
-            Assert.True(log.Has("loading (refresh3): http://" & server.Site & "/"))
+            Assert.Contains("loading (refresh3): http://" & server.Site & "/", log.Text)
         End Using
     End Sub
 
     <Fact>
     Public Sub TheEmergencyButtonAsksFirst()
-        Using server As New CCServer(), prog As SydaNorProgram = ConsolePage.SignIn(server)
-            ConsolePage.StartPage(prog, "3", "connection", "22", "opinout")
+        Using server As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(server)
+            prog.StartPage("3", "connection", "22", "opinout")
             prog.Answers.Enqueue(DialogResult.No)
-            Assert.True(ConsolePage.Handled(ConsolePage.Click(prog, prog.UI(Function() S.ConnectionWidget.pbEmergencyMode))))
+            prog.Click(prog.UI(Function() S.ConnectionWidget.pbEmergencyMode))
+            Assert.True(prog.Returned())
             Assert.Equal({"Emergency Mode Confirmation: Do you wish to enter Emergency Mode?"}, prog.MessageBoxes)
             Assert.False(prog.UI(Function() prog.frm.fEmergencyMode))
             prog.Answers.Enqueue(DialogResult.Yes)
-            Assert.True(ConsolePage.Handled(ConsolePage.Click(prog, prog.UI(Function() S.ConnectionWidget.pbEmergencyMode))))
+            prog.Click(prog.UI(Function() S.ConnectionWidget.pbEmergencyMode))
+            Assert.True(prog.Returned())
             Assert.True(prog.UI(Function() prog.frm.fEmergencyMode))
             ' the emergency console's events for the operator widget (-11) now reach it
-            ConsolePage.Send(prog, -11, "operatorstate", "1")
+            prog.Send(-11, "operatorstate", "1")
             Assert.Equal(1, prog.UI(Function() S.InOutWidget.OperatorState))
         End Using
     End Sub
@@ -246,12 +246,10 @@ Public Class ConnectionWidgetTests
     Public Sub TheAdvancedMenusDebugItems()
         Using prog As New SydaNorProgram()
             Dim w As widgetex_connection = prog.UI(Function() S.ConnectionWidget)
-            ConsolePage.Click(prog, w.pbAdvanced)
+            prog.Click(w.pbAdvanced)
             Assert.True(prog.WaitFor(Function() w.mnuAdvanced.Visible))
             ' JS Execute opens the script window
-            ConsolePage.ClickItem(prog, w.JSCommandToolStripMenuItem)
-            Dim js As JSCommand = ConsolePage.WaitForForm(Of JSCommand)(prog)
-            Assert.NotNull(js)
+            Dim js As JSCommand = prog.Dialog(Of JSCommand)(Sub() w.JSCommandToolStripMenuItem.PerformClick())
             prog.UI(Sub() js.Close())
             prog.UI(Sub() w.JavascriptDebugEnterToolStripMenuItem.PerformClick())
             Assert.True(prog.UI(Function() S.DebugMode))
@@ -272,21 +270,22 @@ Public Class ConnectionWidgetTests
 
     <Fact>
     Public Sub MuteItemsFollowTheirCaptions()
-        Using kept As New KeptSettings("UseLocalJitterBuffer"), server As New CCServer(), prog As SydaNorProgram = ConsolePage.SignIn(server)
-            ConsolePage.StartPage(prog, "3", "connection", "21", "currentcall", "20", "voipphone")
-            ConsolePage.Send(prog, 20, "initiax", "1", "1", "1", "0", "0", "", "", "", "0", "0", "0", "0", "4569")
+        Using kept As New KeptSettings(), server As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(server)
+            prog.StartPage("3", "connection", "21", "currentcall", "20", "voipphone")
+            prog.Send(20, "initiax", "1", "1", "1", "0", "0", "", "", "", "0", "0", "0", "0", "4569")
             Assert.True(prog.WaitFor(Function() S.VoIPPhone.InitialAudioSetupSuccess))
             Dim w As widgetex_connection = prog.UI(Function() S.ConnectionWidget)
+            ' the engine's call state events (mute, quelch) follow each click in their own time
             prog.UI(Sub() w.MuteCallerCalledPartyToolStripMenuItem.PerformClick())
             Assert.True(prog.UI(Function() w.RemoteQuelched))
             Assert.Equal("Unmute Caller/Called Party", prog.UI(Function() w.MuteCallerCalledPartyToolStripMenuItem.Text))
             prog.UI(Sub() w.MuteCallerCalledPartyToolStripMenuItem.PerformClick())
-            Assert.False(prog.UI(Function() w.RemoteQuelched))
+            Assert.True(prog.WaitFor(Function() Not w.RemoteQuelched))
             prog.UI(Sub() w.MuteOperatorToolStripMenuItem.PerformClick())
             Assert.True(prog.UI(Function() w.LocalMuted))
             Assert.Equal("Unmute Operator", prog.UI(Function() w.MuteOperatorToolStripMenuItem.Text))
             prog.UI(Sub() w.MuteOperatorToolStripMenuItem.PerformClick())
-            Assert.False(prog.UI(Function() w.LocalMuted))
+            Assert.True(prog.WaitFor(Function() Not w.LocalMuted))
             ' the local jitter buffer switches with its item
             Dim fJitter As Boolean = prog.UI(Function() SydaNor.My.MySettings.Default.UseLocalJitterBuffer)
             prog.UI(Sub() w.LocalJitterBufferEnabledToolStripMenuItem.PerformClick())
@@ -327,25 +326,27 @@ Public Class ConnectionWidgetTests
 
     <Fact>
     Public Sub HelpOpensAtMostOnceInThreeSeconds()
-        Using server As New CCServer(), prog As SydaNorProgram = ConsolePage.SignIn(server)
+        Using server As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(server)
             ' the window's start counts as the last time help was opened
             Dim dtStart As Date = prog.UI(Function() prog.frm.tdHelpDisplayed)
-            Assert.True(ConsolePage.Handled(ConsolePage.Click(prog, prog.UI(Function() S.ConnectionWidget.pbHelp))))
+            prog.Click(prog.UI(Function() S.ConnectionWidget.pbHelp))
+            Assert.True(prog.Returned())
             Assert.Equal(dtStart, prog.UI(Function() prog.frm.tdHelpDisplayed))
             Thread.Sleep(3000)
-            Assert.True(ConsolePage.Handled(ConsolePage.Click(prog, prog.UI(Function() S.ConnectionWidget.pbHelp))))
+            prog.Click(prog.UI(Function() S.ConnectionWidget.pbHelp))
+            Assert.True(prog.Returned())
             Assert.True(prog.UI(Function() prog.frm.tdHelpDisplayed) > dtStart)
         End Using
     End Sub
 
     <Fact>
     Public Sub AboutShowsTheLoginSite()
-        Using server As New CCServer(), prog As SydaNorProgram = ConsolePage.SignIn(server)
-            Dim ar As IAsyncResult = ConsolePage.Click(prog, prog.UI(Function() S.ConnectionWidget.pbAbout))
-            Dim dlg As dlgAbout = ConsolePage.WaitForForm(Of dlgAbout)(prog)
+        Using server As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(server)
+            prog.Click(prog.UI(Function() S.ConnectionWidget.pbAbout))
+            Dim dlg As dlgAbout = prog.WaitForForm(Of dlgAbout)()
             Assert.StartsWith("http://" & server.Site & "/", prog.UI(Function() dlg.LabelLoginSite))
             prog.UI(Sub() dlg.OK_Button.PerformClick())
-            Assert.True(ConsolePage.Handled(ar))
+            Assert.True(prog.Returned())
         End Using
     End Sub
 

@@ -1,17 +1,17 @@
 ''' <summary>
 ''' S8: emergency mode against the contact-centre server stand-in, whose updates name it as the
-''' emergency server. The emergency console's buttons are played through SendEvent, the browser's
-''' failed load through WebBrowser2's NavigateError and the main-server check's interval through its
-''' timer's Tick.
+''' emergency server. The emergency console's buttons are played through SendEvent (cmdlogin and
+''' cmdlogout, S3's console events, are tested here), the browser's failed load through WebBrowser2's
+''' NavigateError and the main-server check's interval through its timer's Tick.
 ''' </summary>
 Public Class EmergencyTests
 
     <Fact>
     Public Sub EmergencyModeLogsTheOperatorInAndOutAndReturnsToTheMainSite()
-        Using log As New ProgramLog(), srv As New CCServer(), prog As New SydaNorProgram("-u", "agent1", "-p", "agent1pw", "-w", srv.Site)
-            subSignIn(prog)
+        Using kept As New KeptSettings(True), log As New ProgramLog(), srv As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(srv)
             prog.Answers.Enqueue(DialogResult.Yes)
-            prog.UI(Sub() GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(prog.frm.Widgetex_connection1.pbEmergencyMode, {EventArgs.Empty}))
+            prog.Click(prog.frm.Widgetex_connection1.pbEmergencyMode)
+            Assert.True(prog.Returned())
 
             Assert.Contains(prog.MessageBoxes, Function(m) m.StartsWith("Emergency Mode Confirmation"))
             Assert.True(prog.frm.fEmergencyMode)
@@ -21,9 +21,9 @@ Public Class EmergencyTests
             Assert.Contains("loading (emergency mode): " & New Uri(stConsole).AbsoluteUri, log.Text)
 
             subEmergencyButton(prog, "cmdlogin")
-            Assert.Contains("<li>agent1 since", funWebStatus(srv.nPort))
+            Assert.Contains("<li>agent1 since", srv.WebStatus())
             subEmergencyButton(prog, "cmdlogout")
-            Assert.Contains("(emergency): 0<", funWebStatus(srv.nPort))
+            Assert.Contains("(emergency): 0<", srv.WebStatus())
 
             ' The first round finds the main site answering; the next one offers the return.
             subTick(prog, prog.frm.timEmergencyMainServerCheck)
@@ -38,7 +38,7 @@ Public Class EmergencyTests
 
     <Fact>
     Public Sub ConsoleThatFailsToLoadOffersRetryOrEmergencyOnThePanel()
-        Using log As New ProgramLog(), srv As New CCServer(), prog As New SydaNorProgram("-u", "agent1", "-p", "agent1pw", "-w", srv.Site)
+        Using kept As New KeptSettings(True), srv As New CCServer(), prog As New SydaNorProgram("-u", "agent1", "-p", "agent1pw", "-w", srv.Site)
             Dim panel As SydaNor.LoginStuff = prog.frm.LoginStuff1
             prog.UI(Sub() panel.btnLogIn.PerformClick())
             Dim dlgQuestion As SydaNor.frmEmergencyURLOrRetry = subFailToLoad(prog)
@@ -59,20 +59,19 @@ Public Class EmergencyTests
 
     <Fact>
     Public Sub EmergencyServerThatRefusesTheOperatorIsNotCountedAndRefusesItsLogin()
-        Using log As New ProgramLog(),
-              srvOther As New StandIn("super1;super1pw;true", "<cc4win></cc4win>"),
-              srv As New StandIn("agent1;agent1pw;false", "<cc4win><login_urls>http://127.0.0.1:{port}/</login_urls>" &
+        Using kept As New KeptSettings(True),
+              srvOther As New CCServer("super1;super1pw;true", "<cc4win></cc4win>"),
+              srv As New CCServer("agent1;agent1pw;false", "<cc4win><login_urls>http://127.0.0.1:{port}/</login_urls>" &
                                  "<emergency_urls>Loc;http://127.0.0.1:{port};Other;http://127.0.0.1:" & srvOther.nPort & "</emergency_urls></cc4win>"),
-              prog As New SydaNorProgram("-u", "agent1", "-p", "agent1pw", "-w", "127.0.0.1:" & srv.nPort)
-            subSignIn(prog)
+              prog As SydaNorProgram = SydaNorProgram.SignedIn(srv)
             prog.UI(Sub() prog.frm.LoginStuff1.subSwitchToEmergencyMode())
             Assert.True(prog.frm.fEmergencyMode)
             ' Only the first server (bit 1) answered for the operator.
             Assert.Equal(1, prog.frm.AvailableEmergencySites)
 
             subEmergencyButton(prog, "cmdlogin")
-            Assert.Contains("<li>agent1 since", funWebStatus(srv.nPort))
-            Assert.Contains("(emergency): 0<", funWebStatus(srvOther.nPort))
+            Assert.Contains("<li>agent1 since", srv.WebStatus())
+            Assert.Contains("(emergency): 0<", srvOther.WebStatus())
         End Using
     End Sub
 
@@ -81,7 +80,7 @@ Public Class EmergencyTests
     ''' the emergency servers has ended.
     ''' </summary>
     Private Sub subEmergencyButton(prog As SydaNorProgram, stAction As String)
-        prog.UI(Sub() SydaNor.S.CC4WebExternalObject.SendEvent(0, stAction))
+        prog.Send(0, stAction)
         Dim th As Thread = CType(GetType(SydaNor.frmMain).GetField("thEmergencyInOutThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(prog.frm), Thread)
         Assert.True(th.Join(15000))
     End Sub
@@ -92,38 +91,11 @@ Public Class EmergencyTests
     ''' </summary>
     Private Function subFailToLoad(prog As SydaNorProgram) As SydaNor.frmEmergencyURLOrRetry
         Dim e As New SydaNor.WebBrowserNavigateErrorEventArgs(prog.frm.LoginStuff1.funGetFullLoginURL(False), Nothing, SydaNor.INet.INET_E_CANNOT_CONNECT, False)
-        prog.frm.BeginInvoke(New Action(Sub() GetType(SydaNor.WebBrowser2).GetMethod("OnNavigateError", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(prog.frm.WebBrowser1, {e})))
-        Dim funQuestion = Function() Application.OpenForms.OfType(Of SydaNor.frmEmergencyURLOrRetry).FirstOrDefault(Function(f) f.Visible)
-        Assert.True(prog.WaitFor(Function() funQuestion() IsNot Nothing))
-        Return prog.UI(funQuestion)
+        Return prog.Dialog(Of SydaNor.frmEmergencyURLOrRetry)(Sub() GetType(SydaNor.WebBrowser2).GetMethod("OnNavigateError", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(prog.frm.WebBrowser1, {e}))
     End Function
 
-    ''' <summary>The server stand-in started from a folder of its own, with the given accounts and cc4win updates.</summary>
-    Private Class StandIn
-        Implements IDisposable
-
-        Public ReadOnly nPort As Integer
-        Private ReadOnly stFolder As String = Path.Combine(Path.GetTempPath(), "ccserver-" & Guid.NewGuid().ToString("N"))
-        Private ReadOnly p As Process
-
-        Public Sub New(stAccounts As String, stCC4winXML As String)
-            Directory.CreateDirectory(stFolder)
-            File.Copy(Path.Combine(SydaNorProgram.stFolder, "ccserver.exe"), Path.Combine(stFolder, "ccserver.exe"))
-            File.WriteAllText(Path.Combine(stFolder, "accounts.txt"), stAccounts)
-            File.WriteAllText(Path.Combine(stFolder, "cc4win.xml"), stCC4winXML)
-            Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-            l.Start()
-            nPort = CType(l.LocalEndpoint, Net.IPEndPoint).Port
-            l.Stop()
-            p = Process.Start(New ProcessStartInfo("mono", Path.Combine(stFolder, "ccserver.exe") & " " & nPort & " " & Path.Combine(stFolder, "uploads")) With {
-                .UseShellExecute = False, .RedirectStandardOutput = True})
-            Assert.StartsWith("listening", p.StandardOutput.ReadLine())
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            p.Kill()
-            p.WaitForExit()
-            Directory.Delete(stFolder, True)
-        End Sub
-    End Class
+    ''' <summary>Raises a timer's Tick on the program's UI thread, as its interval's end would.</summary>
+    Private Sub subTick(prog As SydaNorProgram, tim As Windows.Forms.Timer)
+        prog.UI(Sub() GetType(Windows.Forms.Timer).GetMethod("OnTick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tim, {EventArgs.Empty}))
+    End Sub
 End Class

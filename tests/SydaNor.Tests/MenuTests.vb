@@ -1,10 +1,10 @@
 ''' <summary>S6: the main context menu and the dialogs it opens.</summary>
 Public Class MenuTests
-    Implements IClassFixture(Of Openbox)
+    Implements IClassFixture(Of WindowManager)
 
     <Fact>
     Public Sub ZoomPresetSetsTheLevelThatTheMenuMarks()
-        Using kept As New SettingsKept, prog As New SydaNorProgram()
+        Using kept As New KeptSettings, prog As New SydaNorProgram()
             Dim f = prog.frm
             prog.UI(Sub() f.mnuZoom125.PerformClick())
             Assert.Equal(125, Desk.Settings.Zoom)
@@ -18,8 +18,9 @@ Public Class MenuTests
 
     <Fact>
     Public Sub ZoomStepsRoundToWholePercentAndOtherLevelsAreMarkedOnCustom()
-        Using kept As New SettingsKept
+        Using kept As New KeptSettings
             Desk.Settings.Zoom = 100
+            Desk.Settings.Save()
             Using prog As New SydaNorProgram()
                 Dim f = prog.frm
                 prog.UI(Sub() f.mnuZoomIn.PerformClick())
@@ -42,47 +43,49 @@ Public Class MenuTests
 
     <Fact>
     Public Sub CustomZoomSavesThePercentTypedAndCancelKeepsTheLevel()
-        Using kept As New SettingsKept, prog As New SydaNorProgram()
+        Using kept As New KeptSettings, prog As New SydaNorProgram()
             Dim f = prog.frm
             prog.UI(Sub() f.mnuZoom150.PerformClick())
-            Dim dlg = Desk.funDialog(Of frmCustomZoom)(prog, Sub() f.mnuZoomCustom.PerformClick())
+            Dim dlg = prog.Dialog(Of frmCustomZoom)(Sub() f.mnuZoomCustom.PerformClick())
             Assert.Equal("150", prog.UI(Function() dlg.txtPercent.Text))
             prog.UI(Sub() dlg.txtPercent.Text = "90")
             ' The bar is upside down: 90% is 400 - 90 from its top.
             Assert.Equal(310, prog.UI(Function() dlg.vsbPercent.Value))
             prog.UI(Sub() dlg.btnOk.PerformClick())
-            Assert.True(Desk.funReturned(prog), "OK did not end the dialog")
+            Assert.True(prog.Returned(), "OK did not end the dialog")
             Assert.Equal(90, Desk.Settings.Zoom)
             ' The window the dialog disabled is enabled again.
             Assert.True(prog.UI(Function() f.Enabled))
 
-            dlg = Desk.funDialog(Of frmCustomZoom)(prog, Sub() f.mnuZoomCustom.PerformClick())
+            dlg = prog.Dialog(Of frmCustomZoom)(Sub() f.mnuZoomCustom.PerformClick())
             prog.UI(Sub()
                         dlg.txtPercent.Text = "300"
                         dlg.btnCancel.PerformClick()
                     End Sub)
-            Assert.True(Desk.funReturned(prog))
+            Assert.True(prog.Returned())
             Assert.Equal(90, Desk.Settings.Zoom)
         End Using
     End Sub
 
     <Fact>
     Public Sub PreferencesShowTheSettingsAndSaveThemToTheSettingsThePhoneAndTheIdleTimer()
-        Using kept As New SettingsKept
+        Using kept As New KeptSettings
             Desk.Settings.AudioLatency = 50
             Desk.Settings.AutoConnect = False
             Desk.Settings.LocalIdleTimeout = 3
+            Desk.Settings.OutdialerAutoAnswerDelay = "2"
+            Desk.Settings.IncomingAutoAnswerDelay = "0"
+            Desk.Settings.Save()
             Using prog As New SydaNorProgram()
                 Dim f = prog.frm
-                Desk.subPageEvent(prog, 3, "create", "connection")
-                Desk.subPageEvent(prog, 5, "create", "currentcall")
-                Desk.subPageEvent(prog, 12, "create", "voipphone")
+                prog.Send(3, "create", "connection")
+                prog.Send(5, "create", "currentcall")
+                prog.Send(12, "create", "voipphone")
                 ' Auto answer on for both kinds of call, changeable here; the hang-up clunk on and allowed.
-                Desk.subPageEvent(prog, 12, "setoptions", "ring1", "4", "-1", "-1", "3", "True", "False", "True", "False")
+                prog.Send(12, "setoptions", "ring1", "4", "-1", "-1", "3", "True", "False", "True", "False")
                 ' Idle detection on, under the agent's control.
-                Desk.subPageEvent(prog, -3, "presence", "5", "1", "true", "true")
-
-                Dim dlg = Desk.funDialog(Of frmPrefences)(prog, Sub() f.mnuPreferencesToolStripMenuItem.PerformClick())
+                prog.Send(-3, "presence", "5", "1", "true", "true")
+                Dim dlg = prog.Dialog(Of frmPrefences)(Sub() f.mnuPreferencesToolStripMenuItem.PerformClick())
                 Assert.Equal("50", prog.UI(Function() dlg.txtAudioLatency.Text))
                 Assert.False(prog.UI(Function() dlg.chkAutoLogin.Checked))
                 Assert.Equal("2", prog.UI(Function() dlg.txtAutoAnswerDelay.Text))
@@ -100,7 +103,7 @@ Public Class MenuTests
                             dlg.txtIdleTimeout.Text = "12"
                             dlg.btnSave.PerformClick()
                         End Sub)
-                Assert.True(Desk.funReturned(prog))
+                Assert.True(prog.Returned())
                 Assert.Equal(120, Desk.Settings.AudioLatency)
                 Assert.Equal("120", Environment.GetEnvironmentVariable("PA_MIN_LATENCY_MSEC"))
                 Assert.True(Desk.Settings.AutoConnect)
@@ -119,88 +122,87 @@ Public Class MenuTests
 
     <Fact>
     Public Sub HotKeySetButtonRegistersTheCapturedKeyAndRefusesATakenOne()
-        Using kept As New SettingsKept
+        Using kept As New KeptSettings
             Desk.Settings.KeyBringToFront = 0
             ' The answer/end hot key already holds Ctrl+J.
             Desk.Settings.KeyAnswerEnd = Keys.Control Or Keys.J
             Desk.Settings.Save()
             Using prog As New SydaNorProgram()
-                Try
-                    Dim f = prog.frm
-                    Dim dlg = Desk.funDialog(Of frmPrefences)(prog, Sub() f.mnuPreferencesToolStripMenuItem.PerformClick())
-                    Assert.Equal("CTRL-J", prog.UI(Function() dlg.txtKeysCallAnswerEnd.Text))
-                    Dim cap = Desk.funDialog(Of dlgKeyCapture)(prog, Sub() dlg.btnKeysBringToFront.PerformClick())
-                    Desk.subActivate(prog, cap)
-                    prog.UI(Sub() SendKeys.SendWait("^+k"))
-                    Assert.Equal(CLng(Keys.Control Or Keys.Shift Or Keys.K), prog.UI(Function() cap.nKey))
-                    prog.UI(Sub() cap.OK_Button.PerformClick())
-                    Assert.True(Desk.funReturned(prog, 1))
-                    Assert.Equal(CLng(Keys.Control Or Keys.Shift Or Keys.K), Desk.Settings.KeyBringToFront)
-                    Assert.Equal("CTRL-SHFT-K", prog.UI(Function() dlg.txtKeysBringToFrong.Text))
-                    Assert.True(Desk.funHotKeyTaken(Desk.MOD_CONTROL Or Desk.MOD_SHIFT, Keys.K))
+                Dim f = prog.frm
+                Dim dlg = prog.Dialog(Of frmPrefences)(Sub() f.mnuPreferencesToolStripMenuItem.PerformClick())
+                Assert.Equal("CTRL-J", prog.UI(Function() dlg.txtKeysCallAnswerEnd.Text))
+                Dim cap = prog.Dialog(Of dlgKeyCapture)(Sub() dlg.btnKeysBringToFront.PerformClick())
+                Desk.subActivate(prog, cap)
+                prog.UI(Sub() SendKeys.SendWait("^+k"))
+                Assert.Equal(CLng(Keys.Control Or Keys.Shift Or Keys.K), prog.UI(Function() cap.nKey))
+                prog.UI(Sub() cap.OK_Button.PerformClick())
+                Assert.True(prog.Returned(1))
+                Assert.Equal(CLng(Keys.Control Or Keys.Shift Or Keys.K), Desk.Settings.KeyBringToFront)
+                Assert.Equal("CTRL-SHFT-K", prog.UI(Function() dlg.txtKeysBringToFrong.Text))
+                Assert.True(Desk.funHotKeyTaken(Desk.MOD_CONTROL Or Desk.MOD_SHIFT, Keys.K))
 
-                    ' A combination that is taken is refused: the capture opens again with the error
-                    ' and, on Cancel, the key kept before is registered again.
-                    cap = Desk.funDialog(Of dlgKeyCapture)(prog, Sub() dlg.btnKeysBringToFront.PerformClick())
-                    Desk.subActivate(prog, cap)
-                    prog.UI(Sub() SendKeys.SendWait("^j"))
-                    prog.UI(Sub() cap.OK_Button.PerformClick())
-                    Assert.True(prog.WaitFor(Function() cap.Visible AndAlso cap.lblError.Text = "Reqested HotKey is already used in the system"))
-                    Assert.Equal(0L, prog.UI(Function() cap.nKey))
-                    prog.UI(Sub() cap.Cancel_Button.PerformClick())
-                    Assert.True(Desk.funReturned(prog, 1))
-                    Assert.Equal("CTRL-SHFT-K", prog.UI(Function() dlg.txtKeysBringToFrong.Text))
-                    Assert.Equal(CLng(Keys.Control Or Keys.Shift Or Keys.K), Desk.Settings.KeyBringToFront)
-                    Assert.True(Desk.funHotKeyTaken(Desk.MOD_CONTROL Or Desk.MOD_SHIFT, Keys.K))
+                ' A combination that is taken is refused: the capture opens again with the error
+                ' and, on Cancel, the key kept before is registered again.
+                cap = prog.Dialog(Of dlgKeyCapture)(Sub() dlg.btnKeysBringToFront.PerformClick())
+                Desk.subActivate(prog, cap)
+                prog.UI(Sub() SendKeys.SendWait("^j"))
+                prog.UI(Sub() cap.OK_Button.PerformClick())
+                Assert.True(prog.WaitFor(Function() cap.Visible AndAlso cap.lblError.Text = "Reqested HotKey is already used in the system"))
+                Assert.Equal(0L, prog.UI(Function() cap.nKey))
+                prog.UI(Sub() cap.Cancel_Button.PerformClick())
+                Assert.True(prog.Returned(1))
+                Assert.Equal("CTRL-SHFT-K", prog.UI(Function() dlg.txtKeysBringToFrong.Text))
+                Assert.Equal(CLng(Keys.Control Or Keys.Shift Or Keys.K), Desk.Settings.KeyBringToFront)
+                Assert.True(Desk.funHotKeyTaken(Desk.MOD_CONTROL Or Desk.MOD_SHIFT, Keys.K))
 
-                    prog.UI(Sub() dlg.btnKeysBringToFrontClear.PerformClick())
-                    Assert.Equal(0L, Desk.Settings.KeyBringToFront)
-                    Assert.Equal("not set", prog.UI(Function() dlg.txtKeysBringToFrong.Text))
-                    Assert.False(Desk.funHotKeyTaken(Desk.MOD_CONTROL Or Desk.MOD_SHIFT, Keys.K))
-                    prog.UI(Sub() dlg.btnCancel.PerformClick())
-                    Assert.True(Desk.funReturned(prog))
-                Finally
-                    Desk.subUnregisterHotKeys(prog)
-                End Try
+                prog.UI(Sub() dlg.btnKeysBringToFrontClear.PerformClick())
+                Assert.Equal(0L, Desk.Settings.KeyBringToFront)
+                Assert.Equal("not set", prog.UI(Function() dlg.txtKeysBringToFrong.Text))
+                Assert.False(Desk.funHotKeyTaken(Desk.MOD_CONTROL Or Desk.MOD_SHIFT, Keys.K))
+                prog.UI(Sub() dlg.btnCancel.PerformClick())
+                Assert.True(prog.Returned())
             End Using
         End Using
     End Sub
 
     <Fact>
     Public Sub AboutShowsTheVoIPVersionTheLoginSiteAndTheHelpLink()
-        Using kept As New SettingsKept, server As New CCServer(), prog As New SydaNorProgram()
-            Desk.subSignIn(prog, server)
-            Desk.subPageEvent(prog, 12, "create", "voipphone")
-            Dim dlg = Desk.funDialog(Of dlgAbout)(prog, Sub() prog.frm.mnuAboutToolStripMenuItem.PerformClick())
+        Using kept As New KeptSettings, server As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(server)
+            prog.Send(12, "create", "voipphone")
+            Dim dlg = prog.Dialog(Of dlgAbout)(Sub() prog.frm.mnuAboutToolStripMenuItem.PerformClick())
             Dim v = Reflection.Assembly.Load("IAXEngine").GetName().Version
             Assert.Equal(v.ToString() & If(Environment.Is64BitProcess, " - 64 bit", " - 32 bit") & " - 4569", prog.UI(Function() dlg.VoIPVersion))
             Assert.Equal("http://" & server.Site & "/ 1", prog.UI(Function() dlg.LabelLoginSite))
             Assert.Equal("http://" & server.Site & "/help.asp", prog.UI(Function() dlg.lnkURL.Text))
+            ' not network deployed (S12): no deployment version
+            Assert.Equal(GetType(frmMain).Assembly.GetName().Version.ToString() & " - x86 bit", prog.UI(Function() dlg.Version))
             prog.UI(Sub() dlg.OK_Button.PerformClick())
-            Assert.True(Desk.funReturned(prog))
+            Assert.True(prog.Returned())
         End Using
     End Sub
 
     <Fact>
     Public Sub RefreshAddWidgetAndSaveSizeAndPositionGoToThePage()
-        Using kept As New SettingsKept, log As New EventLogFolder, server As New CCServer(), prog As New SydaNorProgram()
+        Using kept As New KeptSettings, log As New ProgramLog, server As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(server)
             Dim f = prog.frm
-            Desk.subSignIn(prog, server)
-            Desk.subPageEvent(prog, 0, "event_debug_enable", "1")
+            prog.Send(0, "event_debug_enable", "1")
             prog.UI(Sub() f.Widgetex_connection1.timHeatbeat.Start())
             prog.UI(Sub() f.mnuSoftRefreshToolStripMenuItem.PerformClick())
             Assert.True(prog.UI(Function() f.ClickedRefresh AndAlso Not f.Widgetex_connection1.timHeatbeat.Enabled))
 
             prog.UI(Sub() f.mnuAddWidgetToolStripMenuItem.PerformClick())
-            Assert.Contains("subDispatch w:-1 cmd:cmdDesignAddWidget val:agent1 ", log.Text())
+            Assert.Contains("subDispatch w:-1 cmd:cmdDesignAddWidget val:agent1 ", log.Text)
 
             prog.UI(Sub() f.Bounds = New Drawing.Rectangle(140, 90, 700, 500))
+            ' What the click saved is read at once: the window manager may still move the window.
+            Dim arrSaved As Integer() = Nothing
             Dim r = prog.UI(Function()
                                 f.mnuSaveSizePositionToolStripMenuItem.PerformClick()
+                                arrSaved = {Desk.Settings.Left, Desk.Settings.Top, Desk.Settings.Width, Desk.Settings.Height}
                                 Return f.Bounds
                             End Function)
-            Assert.Contains("subDispatch w:-1 cmd:cmdDesignSaveSizePosition val:go d1:" & r.Left & " d2:" & r.Top & " d3:" & r.Width & " d4:" & r.Height & " ", log.Text())
-            Assert.Equal({r.Left, r.Top, r.Width, r.Height}, {Desk.Settings.Left, Desk.Settings.Top, Desk.Settings.Width, Desk.Settings.Height})
+            Assert.Contains("subDispatch w:-1 cmd:cmdDesignSaveSizePosition val:go d1:" & r.Left & " d2:" & r.Top & " d3:" & r.Width & " d4:" & r.Height & " ", log.Text)
+            Assert.Equal({r.Left, r.Top, r.Width, r.Height}, arrSaved)
         End Using
     End Sub
 
@@ -227,38 +229,23 @@ Public Class MenuTests
 
     <Fact>
     Public Sub ExternalBrowserItemsStartTheBrowserTheyName()
-        ' Browsers that only write down how they were started (the machine has none, and the items'
-        ' test page is outside).
-        Dim stBin = Path.Combine(Path.GetTempPath(), "browsers-" & Guid.NewGuid().ToString("N"))
-        Dim stLog = Path.Combine(stBin, "started.txt")
-        Directory.CreateDirectory(stBin)
-        For Each stName In {"opera.exe", "firefox.exe", "iexplore.exe", "safari.exe", "chrome.exe"}
-            File.WriteAllText(Path.Combine(stBin, stName), "#!/bin/sh" & vbLf & "echo ""$(basename ""$0"") $*"" >> " & stLog & vbLf)
-            Process.Start("chmod", "+x " & Path.Combine(stBin, stName)).WaitForExit()
-        Next
-        Dim stPath = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", stBin & ":" & stPath)
-        Try
-            Using log As New EventLogFolder, prog As New SydaNorProgram()
-                Dim f = prog.frm
-                prog.UI(Sub()
-                            f.OperaToolStripMenuItem.PerformClick()
-                            f.FirefoxToolStripMenuItem1.PerformClick()
-                            f.ExploreToolStripMenuItem.PerformClick()
-                            f.SafariToolStripMenuItem.PerformClick()
-                            f.ChromeToolStripMenuItem.PerformClick()
-                            f.DefaultToolStripMenuItem.PerformClick()
-                        End Sub)
-                Assert.True(prog.WaitFor(Function() File.Exists(stLog) AndAlso File.ReadAllLines(stLog).Length = 5))
-                Assert.Equal({"chrome.exe http://bbc.com", "firefox.exe http://bbc.com", "iexplore.exe http://bbc.com", "opera.exe http://bbc.com", "safari.exe http://bbc.com"},
-                             File.ReadAllLines(stLog).OrderBy(Function(st) st).ToArray())
-                ' Mono's shell has no default browser: the failure is logged (and sent to the page).
-                Assert.Contains("error in launching default web browiser with 'http://bbc.com'", log.Text())
-            End Using
-        Finally
-            Environment.SetEnvironmentVariable("PATH", stPath)
-            Directory.Delete(stBin, True)
-        End Try
+        ' The items' test page is outside: the browsers only note how they were started.
+        Using web As New Browsers("opera.exe", "firefox.exe", "iexplore.exe", "safari.exe", "chrome.exe"), log As New ProgramLog, prog As New SydaNorProgram()
+            Dim f = prog.frm
+            prog.UI(Sub()
+                        f.OperaToolStripMenuItem.PerformClick()
+                        f.FirefoxToolStripMenuItem1.PerformClick()
+                        f.ExploreToolStripMenuItem.PerformClick()
+                        f.SafariToolStripMenuItem.PerformClick()
+                        f.ChromeToolStripMenuItem.PerformClick()
+                        f.DefaultToolStripMenuItem.PerformClick()
+                    End Sub)
+            Assert.True(prog.WaitFor(Function() web.Started().Length = 5))
+            Assert.Equal({"chrome.exe http://bbc.com", "firefox.exe http://bbc.com", "iexplore.exe http://bbc.com", "opera.exe http://bbc.com", "safari.exe http://bbc.com"},
+                         web.Started().OrderBy(Function(st) st).ToArray())
+            ' Mono's shell has no default browser: the failure is logged (and sent to the page).
+            Assert.Contains("error in launching default web browiser with 'http://bbc.com'", log.Text)
+        End Using
     End Sub
 
     <Fact>
@@ -279,8 +266,8 @@ Public Class MenuTests
             Assert.True(funShown(f.mnuSnapshotToolStripMenuItem))
             Assert.False(funShown(f.DaldaviaDebugToolStripMenuItem))
 
-            Desk.subPageEvent(prog, 5, "create", "currentcall")
-            Desk.subPageEvent(prog, 12, "create", "voipphone")
+            prog.Send(5, "create", "currentcall")
+            prog.Send(12, "create", "voipphone")
             Assert.False(funShown(f.VoipSetupToolStripMenuItem))
             ' The phone talks to the engine (its initiax), and the super user signed it in.
             prog.UI(Sub()
@@ -314,14 +301,14 @@ Public Class MenuTests
     Public Sub DesignModeSnapshotAndSignOutReachTheirOwnPaths()
         Using prog As New SydaNorProgram()
             Dim f = prog.frm
-            Dim login = Desk.funDialog(Of dlgDesignModeLogin)(prog, Sub() f.mnuDesignModeToolStripMenuItem.PerformClick())
+            Dim login = prog.Dialog(Of dlgDesignModeLogin)(Sub() f.mnuDesignModeToolStripMenuItem.PerformClick())
             prog.UI(Sub() login.Cancel_Button.PerformClick())
-            Assert.True(Desk.funReturned(prog))
+            Assert.True(prog.Returned())
             Assert.False(S.DesignMode)
 
-            Dim notes = Desk.funDialog(Of dlgSnapshotNotes)(prog, Sub() f.mnuSnapshotToolStripMenuItem.PerformClick())
+            Dim notes = prog.Dialog(Of dlgSnapshotNotes)(Sub() f.mnuSnapshotToolStripMenuItem.PerformClick())
             prog.UI(Sub() notes.Cancel_Button.PerformClick())
-            Assert.True(Desk.funReturned(prog))
+            Assert.True(prog.Returned())
 
             ' Sign Out asks the program to close; on the sign-in panel it lets the close go ahead.
             ' The test keeps the window (the close itself is the sign-out's own test).
@@ -336,84 +323,6 @@ Public Class MenuTests
     End Sub
 End Class
 
-''' <summary>
-''' A window manager on the test display (Debian package openbox), as a desktop has one: only with it
-''' does a window minimise and come back, and become the active window that SendKeys types into.
-''' </summary>
-Public Class Openbox
-    Implements IDisposable
-
-    Private ReadOnly p As Process
-
-    Public Sub New()
-        Dim stReady = Path.Combine(Path.GetTempPath(), "openbox-" & Guid.NewGuid().ToString("N"))
-        p = Process.Start(New ProcessStartInfo("openbox", "--sm-disable --startup ""touch " & stReady & """") With {
-            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
-        p.BeginOutputReadLine()
-        p.BeginErrorReadLine()
-        Dim dtEnd = Date.Now.AddSeconds(20)
-        Do Until File.Exists(stReady) OrElse Date.Now > dtEnd
-            Thread.Sleep(50)
-        Loop
-        Assert.True(File.Exists(stReady), "openbox did not start")
-        File.Delete(stReady)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If Not p.HasExited Then p.Kill()
-        p.WaitForExit()
-    End Sub
-End Class
-
-''' <summary>
-''' Keeps the program's settings and puts them back, saved: My.Settings lives as long as the test
-''' process, and a start with no saved Host reloads the saved ones (subUpdateApplicationSettings).
-''' </summary>
-Public Class SettingsKept
-    Implements IDisposable
-
-    Private ReadOnly values As New Dictionary(Of String, Object)
-
-    Public Sub New()
-        For Each p As Configuration.SettingsProperty In Desk.Settings.Properties
-            values(p.Name) = Desk.Settings(p.Name)
-        Next
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each kv In values
-            Desk.Settings(kv.Key) = kv.Value
-        Next
-        Desk.Settings.Save()
-    End Sub
-End Class
-
-''' <summary>
-''' The program's event log, kept by Mono in a folder of files while this lives: the program's
-''' LogEvent lines and, with its detailed event log on, each command it sends to the console page
-''' ("subDispatch w:.. cmd:.. val:..").
-''' </summary>
-Public Class EventLogFolder
-    Implements IDisposable
-
-    Private ReadOnly stFolder As String = Path.Combine(Path.GetTempPath(), "eventlog-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly stOld As String = Environment.GetEnvironmentVariable("MONO_EVENTLOG_TYPE")
-
-    Public Sub New()
-        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & stFolder)
-    End Sub
-
-    Public Function Text() As String
-        If Not Directory.Exists(stFolder) Then Return ""
-        Return String.Join(vbLf, Directory.GetFiles(stFolder, "*", SearchOption.AllDirectories).Select(Function(f) File.ReadAllText(f)))
-    End Function
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", stOld)
-        If Directory.Exists(stFolder) Then Directory.Delete(stFolder, True)
-    End Sub
-End Class
-
 ''' <summary>Helpers of MenuTests and WindowTests.</summary>
 Friend NotInheritable Class Desk
     Public Const MOD_ALT As Integer = 1, MOD_CONTROL As Integer = 2, MOD_SHIFT As Integer = 4
@@ -423,59 +332,6 @@ Friend NotInheritable Class Desk
             Return SydaNor.My.MySettings.Default
         End Get
     End Property
-
-    ''' <summary>Plays one SendEvent call of the console page (values hex-coded as the page sends them).</summary>
-    Public Shared Sub subPageEvent(prog As SydaNorProgram, nWidgetID As Integer, stAction As String, ParamArray values() As String)
-        Dim v = values.Select(Function(st) String.Concat(st.Select(Function(c) AscW(c).ToString("X2")))).Concat(Enumerable.Repeat("", 13)).ToArray()
-        prog.UI(Sub() S.CC4WebExternalObject.SendEvent(nWidgetID, stAction, v(0), v(1), v(2), v(3), v(4), v(5), v(6), v(7), v(8), v(9), v(10), v(11), v(12)))
-    End Sub
-
-    ''' <summary>Signs in at the server stand-in as agent1; the console page's title completes it.</summary>
-    Public Shared Sub subSignIn(prog As SydaNorProgram, server As CCServer)
-        prog.UI(Sub()
-                    With prog.frm.LoginStuff1
-                        .txtUsername.Text = "agent1"
-                        .txtPassword.Text = "agent1pw"
-                        .txtWebSite.Text = server.Site
-                        .btnLogIn.PerformClick()
-                        .TitleChange("SydaNor console")
-                    End With
-                End Sub)
-        Assert.False(prog.UI(Function() prog.frm.LoginStuff1.Visible), "the sign-in did not complete")
-    End Sub
-
-    Private Shared ReadOnly nClicksRunning As New Dictionary(Of SydaNorProgram, Integer)
-
-    ''' <summary>Runs a click whose handler shows a modal dialog, and returns the dialog once it shows.</summary>
-    Public Shared Function funDialog(Of T As Form)(prog As SydaNorProgram, click As Action) As T
-        SyncLock nClicksRunning
-            nClicksRunning(prog) = If(nClicksRunning.ContainsKey(prog), nClicksRunning(prog), 0) + 1
-        End SyncLock
-        prog.frm.BeginInvoke(New Action(Sub()
-                                            Try
-                                                click()
-                                            Finally
-                                                SyncLock nClicksRunning
-                                                    nClicksRunning(prog) -= 1
-                                                End SyncLock
-                                            End Try
-                                        End Sub))
-        Dim dlg As T = Nothing
-        Assert.True(prog.WaitFor(Function()
-                                     dlg = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(d) d.Visible)
-                                     Return dlg IsNot Nothing
-                                 End Function), GetType(T).Name & " did not show")
-        Return dlg
-    End Function
-
-    ''' <summary>True once the clicks run through funDialog, but nOpen of them, have returned (their dialogs closed).</summary>
-    Public Shared Function funReturned(prog As SydaNorProgram, Optional nOpen As Integer = 0) As Boolean
-        Return prog.WaitFor(Function()
-                                SyncLock nClicksRunning
-                                    Return nClicksRunning(prog) = nOpen
-                                End SyncLock
-                            End Function)
-    End Function
 
     ''' <summary>
     ''' Makes frm the active window, where SendKeys types (the window manager answers in its own time).
@@ -493,15 +349,6 @@ Friend NotInheritable Class Desk
         End If
         Return True
     End Function
-
-    ''' <summary>Lets go of the program's hot keys, as its close does, so later programs may take them.</summary>
-    Public Shared Sub subUnregisterHotKeys(prog As SydaNorProgram)
-        prog.UI(Sub()
-                    For nID = 1 To 5
-                        prog.frm.subUnregisterHotKey(nID)
-                    Next
-                End Sub)
-    End Sub
 
     ''' <summary>Delivers a global hot key's WM_HOTKEY to the window, as Windows does (Linux never does).</summary>
     Public Shared Sub subHotKey(prog As SydaNorProgram, nID As Integer)

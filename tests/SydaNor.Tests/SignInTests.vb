@@ -6,7 +6,7 @@ Public Class SignInTests
 
     <Fact>
     Public Sub LogInReachesTheConsoleWithTheServersUpdatesAndItsTitleHidesThePanel()
-        Using log As New ProgramLog(), srv As New CCServer(), prog As New SydaNorProgram("-u", "agent1", "-p", "agent1pw", "-w", srv.Site)
+        Using kept As New KeptSettings(True), log As New ProgramLog(), srv As New CCServer(), prog As New SydaNorProgram("-u", "agent1", "-p", "agent1pw", "-w", srv.Site)
             Dim stLoginURL As String = "http://127.0.0.1:" & srv.nPort & "/"
             prog.UI(Sub() prog.frm.LoginStuff1.btnLogIn.PerformClick())
 
@@ -28,7 +28,7 @@ Public Class SignInTests
 
     <Fact>
     Public Sub EmptyFieldWrongPasswordAndUnreachableSiteShowTheirErrorAndLeaveLogInEnabled()
-        Using log As New ProgramLog(), srv As New CCServer(), prog As New SydaNorProgram("-u", "agent1", "-w", srv.Site)
+        Using kept As New KeptSettings(True), srv As New CCServer(), prog As New SydaNorProgram("-u", "agent1", "-w", srv.Site)
             Dim panel As SydaNor.LoginStuff = prog.frm.LoginStuff1
             Dim funTry = Function(stPassword As String, stSite As String) As String
                              Return prog.UI(Function()
@@ -53,7 +53,7 @@ Public Class SignInTests
 
     <Fact>
     Public Sub ErrorValuesInTheServerUpdateAreSkippedAndTheRestApplied()
-        Using log As New ProgramLog(), prog As New SydaNorProgram()
+        Using kept As New KeptSettings(True), prog As New SydaNorProgram()
             Dim fResult As Boolean = prog.UI(Function() prog.frm.funParseURLUpdates(
                 "<update><result>true</result><cc4win><url_check_timeout>error</url_check_timeout>" &
                 "<url_signin_timeout>error</url_signin_timeout><help_url>http://127.0.0.1/help.asp</help_url>" &
@@ -69,7 +69,7 @@ Public Class SignInTests
 
     <Fact>
     Public Sub SavedAutoSignInCountsDownAndItsStopButtonStopsIt()
-        Using log As New ProgramLog(), srv As New CCServer()
+        Using kept As New KeptSettings(True), srv As New CCServer()
             SydaNor.My.Settings.AutoConnect = True
             SydaNor.My.Settings.Save()
             Using prog As New SydaNorProgram("-u", "agent1", "-p", "agent1pw", "-w", srv.Site)
@@ -88,69 +88,12 @@ Public Class SignInTests
 
     <Fact>
     Public Sub CommandLineAutoStartSignsInWithoutCountdownAndKeepsTheSavedChoice()
-        Using log As New ProgramLog(), srv As New CCServer(),
+        Using kept As New KeptSettings(True), log As New ProgramLog(), srv As New CCServer(),
               prog As New SydaNorProgram("-u", "agent1", "-p", "agent1pw", "-w", srv.Site, "-a", "true")
             Assert.True(prog.WaitFor(Function() SydaNor.S.Running, 5000))
             Assert.Empty(prog.UI(Function() Application.OpenForms.OfType(Of SydaNor.frmAutoLogin).ToList()))
             Assert.False(SydaNor.My.Settings.AutoConnect)
             Assert.Equal(1, Text.RegularExpressions.Regex.Matches(log.Text, "loading \(sign in\)").Count)
         End Using
-    End Sub
-End Class
-
-''' <summary>Helpers of SignInTests, EmergencyTests and SignOutTests.</summary>
-Friend Module SignInHelpers
-    ''' <summary>SendEvent's values come hex-coded from the page (CommunicationWithServer.UnescapeHex).</summary>
-    Function funHex(st As String) As String
-        Return String.Concat(st.Select(Function(c) Asc(c).ToString("X2")))
-    End Function
-
-    ''' <summary>Clicks Log In and plays the console page's title change that completes the sign-in.</summary>
-    Sub subSignIn(prog As SydaNorProgram)
-        prog.UI(Sub() prog.frm.LoginStuff1.btnLogIn.PerformClick())
-        Assert.True(SydaNor.S.Running, prog.UI(Function() prog.frm.LoginStuff1.lblError.Text))
-        prog.UI(Sub() prog.frm.LoginStuff1.TitleChange("Console"))
-    End Sub
-
-    ''' <summary>Raises a timer's Tick on the program's UI thread, as its interval's end would.</summary>
-    Sub subTick(prog As SydaNorProgram, tim As Windows.Forms.Timer)
-        prog.UI(Sub() GetType(Windows.Forms.Timer).GetMethod("OnTick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tim, {EventArgs.Empty}))
-    End Sub
-
-    ''' <summary>The stand-in's web status page: the operators signed in through emergency login.</summary>
-    Function funWebStatus(nPort As Integer) As String
-        Using wc As New Net.WebClient
-            Return wc.DownloadString("http://127.0.0.1:" & nPort & "/auto_webstatus.asp")
-        End Using
-    End Function
-End Module
-
-''' <summary>
-''' The program's event log for one test (Mono's local event log, in a folder of its own). The
-''' program's settings are reset to their defaults before and after, as each test's server has its
-''' own port.
-''' </summary>
-Friend Class ProgramLog
-    Implements IDisposable
-
-    Private ReadOnly stFolder As String = Path.Combine(Path.GetTempPath(), "sydanor-log-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly stOldType As String = Environment.GetEnvironmentVariable("MONO_EVENTLOG_TYPE")
-
-    Public Sub New()
-        SydaNor.My.Settings.Reset()
-        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & stFolder)
-    End Sub
-
-    Public ReadOnly Property Text As String
-        Get
-            If Not Directory.Exists(stFolder) Then Return ""
-            Return String.Join(vbLf, Directory.GetFiles(stFolder, "*.log", SearchOption.AllDirectories).Select(Function(f) File.ReadAllText(f)))
-        End Get
-    End Property
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", stOldType)
-        SydaNor.My.Settings.Reset()
-        If Directory.Exists(stFolder) Then Directory.Delete(stFolder, True)
     End Sub
 End Class

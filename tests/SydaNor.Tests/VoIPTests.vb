@@ -7,43 +7,23 @@ Public Class VoIPTests
     Private Const nPhone As Integer = 5
 
 #Region "helpers"
-    ''' <summary>The page's coding of a SendEvent value (CommunicationWithServer.UnescapeHex undoes it).</summary>
-    Private Shared Function funHex(ByVal st As String) As String
-        Return String.Concat(st.Select(Function(c) AscW(c).ToString("X2")))
-    End Function
-
-    ''' <summary>window.external.SendEvent(id, action, values...) as the console page calls it.</summary>
-    Private Shared Sub subSend(ByVal prog As SydaNorProgram, ByVal nId As Integer, ByVal stAction As String, ParamArray arrValues() As String)
-        Dim v(12) As String
-        For i As Integer = 0 To 12
-            v(i) = If(i < arrValues.Length, funHex(arrValues(i)), "")
-        Next
-        prog.UI(Sub() SydaNor.S.CC4WebExternalObject.SendEvent(nId, stAction, v(0), v(1), v(2), v(3), v(4), v(5), v(6), v(7), v(8), v(9), v(10), v(11), v(12)))
-    End Sub
-
     ''' <summary>
     ''' Signs agent1 in to the server stand-in and plays the console page's start: session data, the
     ''' connection, phone, current call and operator widgets, the phone's options and initiax; returns
     ''' once the phone has its audio devices.
     ''' </summary>
     Private Shared Function funStartPhone(ByVal srv As CCServer) As SydaNorProgram
-        Dim prog As New SydaNorProgram("-u", "agent1", "-p", "agent1pw", "-w", srv.Site)
-        prog.UI(Sub() prog.frm.LoginStuff1.btnLogIn.PerformClick())
-        prog.UI(Sub() prog.frm.LoginStuff1.TitleChange("Console"))
-        subSend(prog, 1, "sessiondata", "", "7", "0", "0", "1234", "0", "", "Agent One", "Config")
-        subSend(prog, 2, "create", "connection", "connection")
-        subSend(prog, nPhone, "create", "voipphone", "phone")
-        subSend(prog, 6, "create", "currentcall", "call")
-        subSend(prog, 7, "create", "opinout", "operator")
-        subSend(prog, nPhone, "setoptions", "ring1", "2", "0", "-1", "0", "False", "False", "False", "False")
-        subSend(prog, nPhone, "initiax", "1", "1", "1", "0", "0", "", "", "", "0", "0", "0", "0", "4569")
+        Dim prog As SydaNorProgram = SydaNorProgram.SignedIn(srv)
+        prog.StartPage("2", "connection", CStr(nPhone), "voipphone", "6", "currentcall", "7", "opinout")
+        prog.Send(nPhone, "setoptions", "ring1", "2", "0", "-1", "0", "False", "False", "False", "False")
+        prog.Send(nPhone, "initiax", "1", "1", "1", "0", "0", "", "", "", "0", "0", "0", "0", "4569")
         Assert.True(prog.WaitFor(Function() SydaNor.S.VoIPPhone.InitialAudioSetupSuccess), "initiax did not set up the audio devices")
         Return prog
     End Function
 
     ''' <summary>registersite for "|name|name" at "|ip|ip"; returns once the progress dialog has closed.</summary>
     Private Shared Sub subRegister(ByVal prog As SydaNorProgram, ByVal stNames As String, ByVal stIPs As String)
-        subSend(prog, nPhone, "registersite", stNames, stIPs, CStr(stNames.Split("|"c).Length - 1), "", "")
+        prog.Send(nPhone, "registersite", stNames, stIPs, CStr(stNames.Split("|"c).Length - 1), "", "")
         Assert.True(prog.WaitFor(Function() SydaNor.S.VoIPPhone.dlgProgress.IsDisposed), "the registration did not end")
     End Sub
 
@@ -72,41 +52,6 @@ Public Class VoIPTests
         End SyncLock
     End Function
 
-    ''' <summary>The open VoIP Setup dialog, or Nothing.</summary>
-    Private Shared Function funSetup(ByVal prog As SydaNorProgram) As SydaNor.frmVoIPSetup
-        Return prog.UI(Function() Application.OpenForms.OfType(Of SydaNor.frmVoIPSetup).FirstOrDefault(Function(f) f.Visible))
-    End Function
-
-    ''' <summary>Opens VoIP Setup from the main menu; the dialog is modal, so the click is posted.</summary>
-    Private Shared Function funOpenSetup(ByVal prog As SydaNorProgram) As SydaNor.frmVoIPSetup
-        prog.frm.BeginInvoke(New Action(Sub() prog.frm.VoipSetupToolStripMenuItem.PerformClick()))
-        Assert.True(prog.WaitFor(Function() funSetup(prog) IsNot Nothing), "VoIP Setup did not open")
-        Return funSetup(prog)
-    End Function
-
-    Private Shared Function funDispatched(ByVal prog As SydaNorProgram, ByVal stCommand As String, ByVal stData1 As String) As Boolean
-        Return prog.UI(Function() SydaNor.S.colSlowDispatchItems.Cast(Of SydaNor.DispatchItem).Any(Function(d) d.stCommandName = stCommand AndAlso d.stData1 = stData1))
-    End Function
-
-    ''' <summary>
-    ''' Closes the program as its user does and waits until it has ended. The single-instance mutex
-    ''' its ended window thread held is let go, as the end of the process lets it go.
-    ''' </summary>
-    Private Shared Sub subClose(ByVal prog As SydaNorProgram)
-        prog.frm.BeginInvoke(New Action(Sub() prog.frm.Close()))
-        Dim dtEnd As Date = Date.Now.AddSeconds(20)
-        Do Until prog.frm.IsDisposed OrElse Date.Now > dtEnd
-            Thread.Sleep(100)
-        Loop
-        Assert.True(prog.frm.IsDisposed, "the program did not close")
-        Using m As New Mutex(False, "cc4win_mutex")
-            Try
-                m.WaitOne(0)
-            Catch ex As AbandonedMutexException
-            End Try
-            m.ReleaseMutex()
-        End Using
-    End Sub
 #End Region
 
 #Region "S4"
@@ -114,7 +59,7 @@ Public Class VoIPTests
     Public Sub ThePageRegistersThePhoneAndItsCallGoesOutIsAnsweredAndEnds()
         Using srv As New CCServer(), prog As SydaNorProgram = funStartPhone(srv)
             Dim arrDuring() As Boolean = prog.UI(Function()
-                                                      SydaNor.S.CC4WebExternalObject.SendEvent(nPhone, "registersite", funHex("|voip1|voip2"), funHex("|127.0.0.1|localhost"), funHex("2"))
+                                                      SydaNor.S.CC4WebExternalObject.SendEvent(nPhone, "registersite", SydaNorProgram.Hex("|voip1|voip2"), SydaNorProgram.Hex("|127.0.0.1|localhost"), SydaNorProgram.Hex("2"))
                                                       Return {SydaNor.S.VoIPPhone.dlgProgress.Visible, prog.frm.Enabled}
                                                   End Function)
             Assert.Equal({True, False}, arrDuring)
@@ -122,15 +67,15 @@ Public Class VoIPTests
             Assert.True(prog.UI(Function() prog.frm.Enabled AndAlso SydaNor.S.VoIPPhone.GetSiteRegisterationStatus() AndAlso Not prog.frm.LoginStuff1.Visible))
 
             Dim lstStates As List(Of String) = funRecordStates(prog)
-            subSend(prog, nPhone, "dial", "agent1@127.0.0.1/100")
+            prog.Send(nPhone, "dial", "agent1@127.0.0.1/100")
             Assert.True(prog.WaitFor(Function() SydaNor.S.VoIPPhone.stCurrentState.Contains("Completed")))
             Assert.True(prog.UI(Function() SydaNor.S.VoipHelper.InCall AndAlso SydaNor.S.VoipHelper.CallID = "100"))
-            subSend(prog, nPhone, "endcall")
+            prog.Send(nPhone, "endcall")
             Assert.True(prog.WaitFor(Function() SydaNor.S.VoIPPhone.stCurrentState.StartsWith("Free") AndAlso Not SydaNor.S.VoipHelper.InCall))
             Dim nOutgoing As Integer = funFirst(lstStates, "Outgoing"), nRinging As Integer = funFirst(lstStates, "Ringing")
             Dim nAnswered As Integer = funFirst(lstStates, "Completed")
             Assert.True(0 <= nOutgoing AndAlso nOutgoing < nRinging AndAlso nRinging < nAnswered, String.Join(" > ", lstStates))
-            subClose(prog)
+            prog.Close()
         End Using
     End Sub
 
@@ -146,23 +91,23 @@ Public Class VoIPTests
             ' up for (IAXC_initialize(1)) and turns them away; the phone keeps its call (200 below).
             eng.IncomingCall("300", "Second")
 
-            subSend(prog, nPhone, "acceptcall")
+            prog.Send(nPhone, "acceptcall")
             Assert.True(prog.WaitFor(Function() SydaNor.S.VoIPPhone.stCurrentState.Contains("Completed")))
             Assert.Empty(eng.SoundsPlaying)
             Assert.Equal("200", prog.UI(Function() SydaNor.S.VoipHelper.CallID))
-            subSend(prog, nPhone, "mute", "false")
+            prog.Send(nPhone, "mute", "false")
             Assert.True(prog.WaitFor(Function() Not SydaNor.S.ConnectionWidget.LocalMuted))
-            subSend(prog, nPhone, "dtmf", "5")
+            prog.Send(nPhone, "dtmf", "5")
             Assert.Equal({"PlayDTMF_Interval 5 1200", "send_dtmf_begin 5", "send_dtmf_end 5"}, eng.DTMFCalls)
-            subSend(prog, nPhone, "endcall")
+            prog.Send(nPhone, "endcall")
             Assert.True(prog.WaitFor(Function() SydaNor.S.VoIPPhone.stCurrentState.StartsWith("Free") AndAlso Not SydaNor.S.VoipHelper.InCall))
 
             eng.IncomingCall("300", "Second")
             Assert.True(prog.WaitFor(Function() SydaNor.S.VoipHelper.CallID = "300"))
-            subSend(prog, nPhone, "rejectcall")
+            prog.Send(nPhone, "rejectcall")
             Assert.True(prog.WaitFor(Function() SydaNor.S.VoIPPhone.stCurrentState.StartsWith("Free") AndAlso Not SydaNor.S.VoipHelper.InCall))
             Assert.Empty(eng.SoundsPlaying)
-            subClose(prog)
+            prog.Close()
         End Using
     End Sub
 
@@ -171,16 +116,16 @@ Public Class VoIPTests
         Using srv As New CCServer(), prog As SydaNorProgram = funStartPhone(srv)
             Dim eng As IAXEngine.IAXEngine = IAXEngine.IAXEngine.LastCreated
             ' speex preferred (9), allowed: gsm and speex
-            subSend(prog, nPhone, "setcodec", "9", "False", "True", "False", "False", "False", "False", "False", "False", "False", "True", "False", "False")
-            subSend(prog, nPhone, "encrypt", "1")
+            prog.Send(nPhone, "setcodec", "9", "False", "True", "False", "False", "False", "False", "False", "False", "False", "True", "False", "False")
+            prog.Send(nPhone, "encrypt", "1")
             Assert.EndsWith(" *", prog.UI(Function() prog.frm.Text))
-            subSend(prog, nPhone, "playsounds", "ring2")
+            prog.Send(nPhone, "playsounds", "ring2")
             Assert.Equal({"ring2"}, eng.SoundsPlaying)
-            subSend(prog, nPhone, "stopsound")
+            prog.Send(nPhone, "stopsound")
             Assert.Empty(eng.SoundsPlaying)
-            subSend(prog, nPhone, "dial", "agent1@127.0.0.1/100")
+            prog.Send(nPhone, "dial", "agent1@127.0.0.1/100")
             Assert.True(prog.WaitFor(Function() SydaNor.S.VoipHelper.stCurCodec = "speex"))
-            subClose(prog)
+            prog.Close()
         End Using
     End Sub
 
@@ -191,10 +136,10 @@ Public Class VoIPTests
             ' The page's load starts the heartbeat (DocumentCompleted); Mono's browser never loads it.
             prog.UI(Sub() prog.frm.Widgetex_connection1.timHeatbeat.Start())
             Assert.True(prog.WaitFor(Function() SydaNor.S.ConnectionWidget.CC4WebHealth = 1))
-            subSend(prog, nPhone, "serverlistupdate", "|voip2", "|nohost", "1", "")
+            prog.Send(nPhone, "serverlistupdate", "|voip2", "|nohost", "1", "")
             Assert.True(prog.WaitFor(Function() SydaNor.S.ConnectionWidget.CC4WebHealth = 3))
             Assert.Contains("UnRegister with voip1", prog.UI(Function() SydaNor.S.VoipHelper.frmDebug.txtInfo.Text))
-            subClose(prog)
+            prog.Close()
         End Using
     End Sub
 
@@ -203,16 +148,16 @@ Public Class VoIPTests
         Using srv As New CCServer(), prog As SydaNorProgram = funStartPhone(srv)
             Dim mnu As ToolStripMenuItem = prog.frm.UseContingencyNumberToolStripMenuItem
             ' no VoIP calls, VoIP known, contingency allowed
-            subSend(prog, nPhone, "voip_active", "False", "True", "True")
+            prog.Send(nPhone, "voip_active", "False", "True", "True")
             Assert.Equal({"True", "True", "Using Contingency Number"}, prog.UI(Function() New String() {CStr(mnu.Available), CStr(SydaNor.S.VoIPPhone.UseContingencyVoIPNumber), mnu.Text}))
-            subSend(prog, nPhone, "cont_result", "0")
+            prog.Send(nPhone, "cont_result", "0")
             Assert.True(prog.WaitForMessageBox("Failed to switch to your Contingency Number"))
             Assert.Equal({"False", "Use Contingency Number"}, prog.UI(Function() New String() {CStr(SydaNor.S.VoIPPhone.UseContingencyVoIPNumber), mnu.Text}))
             prog.UI(Sub() mnu.PerformClick())
             Assert.Equal({"True", "Using Contingency Number"}, prog.UI(Function() New String() {CStr(SydaNor.S.VoIPPhone.UseContingencyVoIPNumber), mnu.Text}))
-            subSend(prog, nPhone, "use_contingency", "0")
+            prog.Send(nPhone, "use_contingency", "0")
             Assert.Equal({"False", "Use Contingency Number"}, prog.UI(Function() New String() {CStr(SydaNor.S.VoIPPhone.UseContingencyVoIPNumber), mnu.Text}))
-            subClose(prog)
+            prog.Close()
         End Using
     End Sub
 
@@ -224,13 +169,13 @@ Public Class VoIPTests
     Public Sub ARefusedOrTimedOutRegistrationEndsTheSessionWithItsMessage(ByVal stHost As String, ByVal stMessage As String)
         Using srv As New CCServer(), prog As SydaNorProgram = funStartPhone(srv)
             Dim dlg As SydaNor.frmVoIPRegistrationProgress = prog.UI(Function()
-                                                                          SydaNor.S.CC4WebExternalObject.SendEvent(nPhone, "registersite", funHex("|voip1"), funHex("|" & stHost), funHex("1"))
+                                                                          SydaNor.S.CC4WebExternalObject.SendEvent(nPhone, "registersite", SydaNorProgram.Hex("|voip1"), SydaNorProgram.Hex("|" & stHost), SydaNorProgram.Hex("1"))
                                                                           Return SydaNor.S.VoIPPhone.dlgProgress
                                                                       End Function)
             Assert.True(prog.WaitFor(Function() prog.frm.LoginStuff1.Visible))
             Assert.Contains(stMessage, prog.UI(Function() prog.frm.LoginStuff1.lblError.Text))
             Assert.True(prog.UI(Function() dlg.IsDisposed AndAlso prog.frm.Enabled AndAlso SydaNor.S.VoIPPhone Is Nothing AndAlso Not SydaNor.S.Running))
-            subClose(prog)
+            prog.Close()
         End Using
     End Sub
 
@@ -240,13 +185,13 @@ Public Class VoIPTests
             Dim eng As IAXEngine.IAXEngine = IAXEngine.IAXEngine.LastCreated
             eng.IncomingCall("200", "Caller")
             Assert.True(prog.WaitFor(Function() SydaNor.S.VoIPPhone.stCurrentState.Contains("Ringing")))
-            subSend(prog, nPhone, "acceptcall")
+            prog.Send(nPhone, "acceptcall")
             Assert.True(prog.WaitFor(Function() SydaNor.S.VoIPPhone.stCurrentState.Contains("Completed")))
             eng.RaiseError(1, "10.1.2.3")
             Assert.True(prog.WaitForMessageBox("The incoming call has failed"))
             Assert.True(prog.WaitFor(Function() SydaNor.S.VoIPPhone.stCurrentState.StartsWith("Free") AndAlso Not SydaNor.S.VoipHelper.InCall))
-            Assert.True(funDispatched(prog, "iax_error", "decryption"))
-            subClose(prog)
+            Assert.Contains(prog.Queued("iax_error"), Function(d) d.stData1 = "decryption")
+            prog.Close()
         End Using
     End Sub
 
@@ -255,21 +200,20 @@ Public Class VoIPTests
         Using srv As New CCServer(), prog As SydaNorProgram = funStartPhone(srv)
             subRegister(prog, "|voip1", "|127.0.0.1")
             IAXEngine.IAXEngine.LastCreated.RaiseError(2, "Speakers")
-            Assert.True(prog.WaitFor(Function() funSetup(prog) IsNot Nothing))
-            Dim frmSetup As SydaNor.frmVoIPSetup = funSetup(prog)
+            Dim frmSetup As SydaNor.frmVoIPSetup = prog.WaitForForm(Of SydaNor.frmVoIPSetup)()
             Assert.Contains("failed to register with your chosen audio device", prog.UI(Function() frmSetup.txtOutput.Text))
-            Assert.True(funDispatched(prog, "iax_error", "audio"))
+            Assert.Contains(prog.Queued("iax_error"), Function(d) d.stData1 = "audio")
             prog.Answers.Enqueue(DialogResult.Yes)
             prog.UI(Sub() frmSetup.cmdCancel.PerformClick())
             Assert.True(prog.WaitForMessageBox("your VoIP phone will be unregistered"))
             Assert.True(prog.WaitFor(Function() Not SydaNor.S.VoIPPhone.GetSiteRegisterationStatus()))
             Assert.True(prog.UI(Function() prog.frm.Enabled))
 
-            frmSetup = funOpenSetup(prog)
+            frmSetup = prog.Dialog(Of SydaNor.frmVoIPSetup)(Sub() prog.frm.VoipSetupToolStripMenuItem.PerformClick())
             prog.UI(Sub() frmSetup.cmdOK.PerformClick())
             Assert.True(prog.WaitFor(Function() SydaNor.S.VoIPPhone.GetSiteRegisterationStatus() AndAlso Not SydaNor.S.VoIPPhone.fAudioDeviceError))
             Assert.True(prog.UI(Function() prog.frm.Enabled))
-            subClose(prog)
+            prog.Close()
         End Using
     End Sub
 
@@ -277,13 +221,13 @@ Public Class VoIPTests
     Public Sub ADialInAWrongFormatPlacesNoCall()
         Using srv As New CCServer(), prog As SydaNorProgram = funStartPhone(srv)
             Dim lstStates As List(Of String) = funRecordStates(prog)
-            subSend(prog, nPhone, "dial", "127.0.0.1:100")
-            subSend(prog, nPhone, "dial", "127.0.0.1/100")
-            subSend(prog, nPhone, "dial", "agent1@0.0.0.0/100")
+            prog.Send(nPhone, "dial", "127.0.0.1:100")
+            prog.Send(nPhone, "dial", "127.0.0.1/100")
+            prog.Send(nPhone, "dial", "agent1@0.0.0.0/100")
             Thread.Sleep(1000)
             Assert.Equal({"Free"}, lstStates)
             Assert.False(prog.UI(Function() SydaNor.S.VoipHelper.InCall))
-            subClose(prog)
+            prog.Close()
         End Using
     End Sub
 
@@ -292,7 +236,7 @@ Public Class VoIPTests
         Using srv As New CCServer(), prog As SydaNorProgram = funStartPhone(srv)
             subRegister(prog, "|voip1", "|127.0.0.1")
             Dim helper As SydaNor.VoIPHelper = prog.UI(Function() SydaNor.S.VoipHelper)
-            subClose(prog)
+            prog.Close()
             Assert.True(helper.IsThreadStopped())
             Assert.Equal(-1, IAXEngine.IAXEngine.LastCreated.IAXC_register("agent1", "agent1pw", "127.0.0.1"))
         End Using
@@ -304,14 +248,12 @@ Public Class VoIPTests
     Public Sub VoIPSetupListsTheDevicesEditsSpeexAndSavesTheChoice()
         Using srv As New CCServer(), prog As SydaNorProgram = funStartPhone(srv)
             Dim eng As IAXEngine.IAXEngine = IAXEngine.IAXEngine.LastCreated
-            subSend(prog, 2, "voip_speex_enable", "true")
-            Dim frmSetup As SydaNor.frmVoIPSetup = funOpenSetup(prog)
+            prog.Send(2, "voip_speex_enable", "true")
+            Dim frmSetup As SydaNor.frmVoIPSetup = prog.Dialog(Of SydaNor.frmVoIPSetup)(Sub() prog.frm.VoipSetupToolStripMenuItem.PerformClick())
             Assert.Equal({"0:Microphone", "0:Speakers", "50"}, prog.UI(Function() New String() {frmSetup.cmbMic.Text, frmSetup.cmbSpeaker.Text, CStr(frmSetup.tbMicVolume.Value)}))
 
-            prog.frm.BeginInvoke(New Action(Sub() frmSetup.btnSpeex.PerformClick()))
-            Assert.True(prog.WaitFor(Function() Application.OpenForms.OfType(Of SydaNor.dlgSpeex).Any(Function(f) f.Visible)))
+            Dim dlg As SydaNor.dlgSpeex = prog.Dialog(Of SydaNor.dlgSpeex)(Sub() frmSetup.btnSpeex.PerformClick())
             prog.UI(Sub()
-                        Dim dlg As SydaNor.dlgSpeex = Application.OpenForms.OfType(Of SydaNor.dlgSpeex).First()
                         Assert.Equal(8D, dlg.nudQuality.Value)
                         dlg.nudQuality.Value = 5
                         dlg.OK_Button.PerformClick()
@@ -329,9 +271,9 @@ Public Class VoIPTests
                         frmSetup.cmdOK.PerformClick()
                     End Sub)
             Assert.True(prog.WaitFor(Function() eng.IAXC_get_filters() = 3 AndAlso SydaNor.My.Settings.MicDevice = "Microphone"))
-            Assert.Null(funSetup(prog))
+            Assert.Null(prog.OpenForm(Of SydaNor.frmVoIPSetup)())
             Assert.True(prog.UI(Function() prog.frm.Enabled))
-            subClose(prog)
+            prog.Close()
         End Using
     End Sub
 
@@ -347,14 +289,14 @@ Public Class VoIPTests
             prog.UI(Sub() prog.frm.Widgetex_connection1.ShowVoIPStatsToolStripMenuItem.PerformClick())
             Dim frmStats As SydaNor.frmVoiPStats = prog.UI(Function() SydaNor.S.VoipHelper.frmStats)
             Assert.True(prog.UI(Function() frmStats.Visible))
-            subSend(prog, nPhone, "dial", "agent1@127.0.0.1/100")
+            prog.Send(nPhone, "dial", "agent1@127.0.0.1/100")
             Assert.True(prog.WaitFor(Function() frmStats.txtPackets.Text <> "" AndAlso frmStats.lblNetMic.Text = "0" AndAlso frmStats.txtMicDelay.Text = "50 (ms)", 5000))
             Assert.Contains("answered using codec", prog.UI(Function() SydaNor.S.VoipHelper.frmDebug.txtInfo.Text))
 
             prog.UI(Sub() frmStats.Close())
             Assert.False(prog.UI(Function() frmStats.Visible))
             Assert.Equal("Show Voip Stats", prog.UI(Function() prog.frm.Widgetex_connection1.ShowVoIPStatsToolStripMenuItem.Text))
-            subClose(prog)
+            prog.Close()
         End Using
     End Sub
 
@@ -364,9 +306,9 @@ Public Class VoIPTests
             prog.UI(Sub() prog.frm.AudioLoopbackNetToolStripMenuItem.PerformClick())
             Assert.Equal("Audio Loopback net *", prog.UI(Function() prog.frm.AudioLoopbackNetToolStripMenuItem.Text))
             prog.UI(Sub() prog.frm.DaldaviaDtmf3SecToolStripMenuItem.PerformClick())
-            subSend(prog, nPhone, "dtmf", "7")
+            prog.Send(nPhone, "dtmf", "7")
             Assert.Equal("PlayDTMF_Interval 7 24000", IAXEngine.IAXEngine.LastCreated.DTMFCalls.First())
-            subClose(prog)
+            prog.Close()
         End Using
     End Sub
 #End Region
