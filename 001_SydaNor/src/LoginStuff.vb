@@ -393,11 +393,12 @@ Public Class LoginStuff
     End Function
 
     ''' <summary>
-    ''' The console page at the main (or backup) login URL, with the operator's details in its
-    ''' query string, so callers can add "&amp;name=value".
+    ''' The console page at the login URL in use (the backup one while S.UsingBackupURL), with the
+    ''' operator's details in its query string, so callers can add "&amp;name=value". With
+    ''' fSwitchSession the running session's parameters are added too.
     ''' </summary>
-    Public Function funGetFullLoginURL(ByVal fBackup As Boolean) As String
-        Return funFullURL(IIf(fBackup, S.LoginBackupURL, S.LoginURL))
+    Public Function funGetFullLoginURL(ByVal fSwitchSession As Boolean) As String
+        Return funFullURL(IIf(S.UsingBackupURL, S.LoginBackupURL, S.LoginURL)) & IIf(fSwitchSession, funSessionParams(), "")
     End Function
 
     Private Function funFullURL(ByVal stBase As String) As String
@@ -510,7 +511,7 @@ Public Class LoginStuff
             If nNavigateAttempt = 0 AndAlso Not S.UsingBackupURL AndAlso S.LoginBackupURL.Length > 0 AndAlso S.LoginBackupURL <> S.LoginURL Then
                 S.UsingBackupURL = True
                 S.CurrentLoginURL = S.LoginBackupURL
-                subSetWebBrowserAreaURL(funGetFullLoginURL(True) & funSessionParams(), "backup after " & stReason, True, nNavigateAttempt + 1)
+                subSetWebBrowserAreaURL(funGetFullLoginURL(True), "backup after " & stReason, True, nNavigateAttempt + 1)
                 Exit Sub
             End If
 
@@ -523,7 +524,7 @@ Public Class LoginStuff
             Else
                 S.UsingBackupURL = False
                 S.CurrentLoginURL = S.LoginURL
-                subSetWebBrowserAreaURL(funGetFullLoginURL(False) & funSessionParams(), "retry after " & stReason, True, 0)
+                subSetWebBrowserAreaURL(funGetFullLoginURL(True), "retry after " & stReason, True, 0)
             End If
         Catch ex As Exception
             S.frmMain.LogEvent("SydaNor", "subBadURL error: " & ex.Message, EventLogEntryType.Error)

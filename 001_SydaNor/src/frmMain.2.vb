@@ -11,7 +11,7 @@ Partial Public Class frmMain
     Public Shared strLastDeviceArrival As String = ""
     Public Shared strLastDeviceRemoval As String = ""
     Public Shared dtLastDeviceArrival As Date = Date.UtcNow
-    Public Shared dtLastDeviceRemoval As Date = Date.UtcNow
+    Public Shared dtLastDeviceRemoval As Date = Date.MinValue
 
     ''constant values for key combinations
     Public Shared HOTKEY_BRING_TO_FRONT As Integer = 1
@@ -247,8 +247,6 @@ Partial Public Class frmMain
                     strDummy = GetDeviceName(strc)
                     ' A removal is recorded only when DateDiff counts more than one second since
                     ' the last recorded one, and only when the name has no "@".
-                    ' dtLastDeviceRemoval starts at type load, so a removal in the first second is
-                    ' also ignored.
                     If (DateDiff(DateInterval.Second, dtLastDeviceRemoval, Date.UtcNow) > 1 And
                         strDummy.IndexOf("@") = -1) Then
                         strLastDeviceRemoval = GetDeviceName(hdrv)

@@ -193,6 +193,7 @@ Partial Public Class frmMain
                 ' Only the first character is checked, case-insensitively: "True", "t" and "TRUE"
                 ' all give True, and anything else gives False.
                 CmdLineUseSSL = CBool(IIf(sSSL.ToLower.Substring(0, 1) = "t", True, False))
+                LoginStuff1.chkSecureServer.Checked = CmdLineUseSSL
             End If
             If sAutoLogin.Length > 0 Then
                 LoginStuff1.fAutoLoginSetByCmdline = True

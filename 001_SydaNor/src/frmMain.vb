@@ -40,10 +40,13 @@ Partial Public Class frmMain
     ''' </summary>
     Dim phDevNotify As IntPtr
 
+    ''font smoothing related
     ''' <summary>
     ''' SystemParametersInfo is declared twice under different names. The getter passes its third
     ''' argument ByRef, so the OS writes the result back into the Integer. The setter passes the
     ''' value itself ByVal.
+    ''' The Get form passes the integer ByRef so the API writes into it. The Set form passes the
+    ''' value ByVal in pvParam, as SPI_SETFONTSMOOTHINGTYPE expects.
     ''' </summary>
     Public Declare Auto Function SystemParametersInfoGet Lib "user32" Alias "SystemParametersInfo" (ByVal intAction As Integer, ByVal intParam As Integer, ByRef strParam As Integer, ByVal intWinIniFlag As Integer) As Boolean
     Public Declare Auto Function SystemParametersInfoSet Lib "user32" Alias "SystemParametersInfo" (ByVal intAction As Integer, ByVal intParam As Integer, ByVal strParam As Integer, ByVal intWinIniFlag As Integer) As Boolean
@@ -133,6 +136,7 @@ Partial Public Class frmMain
     End Function
 
     Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vkey As Long) As Integer
+    'WM_HOTKEY for hotkey
     ''' <summary>
     ''' This returns False when the key combination is already registered elsewhere. The id must be
     ''' unique for this window, and the same hwnd and id must be passed to UnregisterHotKey.
@@ -141,7 +145,7 @@ Partial Public Class frmMain
     Public Declare Function UnregisterHotKey Lib "user32" (ByVal hwnd As IntPtr, ByVal id As Integer) As Boolean
 
 
-''' <summary>
+    ''' <summary>
     ''' Name this window logs under (clsCC4WebExternalObject's SendEvent errors).
     ''' </summary>
     Public Const msOcx As String = "SydaNor"

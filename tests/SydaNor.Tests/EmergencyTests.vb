@@ -26,10 +26,10 @@ Public Class EmergencyTests
             Assert.Contains("(emergency): 0<", srv.WebStatus())
 
             ' The first round finds the main site answering; the next one offers the return.
-            subTick(prog, prog.frm.timEmergencyMainServerCheck)
+            prog.Tick(prog.frm.timEmergencyMainServerCheck)
             Assert.True(prog.frm.fEmergencyMode And prog.frm.timEmergencyMainServerCheck.Enabled)
             prog.Answers.Enqueue(DialogResult.Yes)
-            subTick(prog, prog.frm.timEmergencyMainServerCheck)
+            prog.Tick(prog.frm.timEmergencyMainServerCheck)
             Assert.Contains(prog.MessageBoxes, Function(m) m.StartsWith("Exit Emergency Mode"))
             Assert.False(prog.frm.fEmergencyMode Or prog.frm.timEmergencyMainServerCheck.Enabled)
             Assert.Contains("loading (main site): http://127.0.0.1:" & srv.nPort & "/td/cc4win/login.asp?u=agent1&", log.Text)
@@ -37,14 +37,18 @@ Public Class EmergencyTests
     End Sub
 
     <Fact>
-    Public Sub ConsoleThatFailsToLoadOffersRetryOrEmergencyOnThePanel()
-        Using kept As New KeptSettings(True), srv As New CCServer(), prog As New SydaNorProgram("-u", "agent1", "-p", "agent1pw", "-w", srv.Site)
+    Public Sub ConsoleThatFailsToLoadTriesTheBackupAddressThenOffersRetryOrEmergencyOnThePanel()
+        Using kept As New KeptSettings(True), log As New ProgramLog(),
+              srv As New CCServer("agent1;agent1pw;false", "<cc4win><login_urls>http://127.0.0.1:{port}/</login_urls>" &
+                                  "<login_2nd_urls>http://localhost:{port}/</login_2nd_urls><emergency_urls>Loc;http://127.0.0.1:{port}</emergency_urls></cc4win>"),
+              prog As New SydaNorProgram("-u", "agent1", "-p", "agent1pw", "-w", srv.Site)
             Dim panel As SydaNor.LoginStuff = prog.frm.LoginStuff1
             prog.UI(Sub() panel.btnLogIn.PerformClick())
             Dim dlgQuestion As SydaNor.frmEmergencyURLOrRetry = subFailToLoad(prog)
+            Assert.Contains("loading (backup after navigate error): http://localhost:" & srv.nPort & "/td/cc4win/login.asp?u=agent1&", log.Text)
             prog.UI(Sub() dlgQuestion.btnRetry.PerformClick())
             Assert.True(prog.WaitFor(Function() panel.btnLogIn.Enabled))
-            Assert.StartsWith("We were unable to connect to 127.0.0.1 (error 0x800C0004)", prog.UI(Function() panel.lblError.Text))
+            Assert.StartsWith("We were unable to connect to localhost (error 0x800C0004)", prog.UI(Function() panel.lblError.Text))
             Assert.False(SydaNor.S.Running Or prog.frm.fEmergencyMode)
 
             prog.UI(Sub() panel.btnLogIn.PerformClick())
@@ -86,16 +90,15 @@ Public Class EmergencyTests
     End Sub
 
     ''' <summary>
-    ''' The browser's load of the console page fails (cannot connect); returns the Retry/Emergency
-    ''' question it leads to.
+    ''' The browser's loads of the console page fail (cannot connect), at the main address and then
+    ''' at the backup one; returns the Retry/Emergency question they lead to.
     ''' </summary>
     Private Function subFailToLoad(prog As SydaNorProgram) As SydaNor.frmEmergencyURLOrRetry
-        Dim e As New SydaNor.WebBrowserNavigateErrorEventArgs(prog.frm.LoginStuff1.funGetFullLoginURL(False), Nothing, SydaNor.INet.INET_E_CANNOT_CONNECT, False)
-        Return prog.Dialog(Of SydaNor.frmEmergencyURLOrRetry)(Sub() GetType(SydaNor.WebBrowser2).GetMethod("OnNavigateError", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(prog.frm.WebBrowser1, {e}))
+        Dim subFail As Action = Sub()
+                                    Dim e As New SydaNor.WebBrowserNavigateErrorEventArgs(prog.frm.LoginStuff1.funGetFullLoginURL(False), Nothing, SydaNor.INet.INET_E_CANNOT_CONNECT, False)
+                                    GetType(SydaNor.WebBrowser2).GetMethod("OnNavigateError", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(prog.frm.WebBrowser1, {e})
+                                End Sub
+        prog.UI(subFail)
+        Return prog.Dialog(Of SydaNor.frmEmergencyURLOrRetry)(subFail)
     End Function
-
-    ''' <summary>Raises a timer's Tick on the program's UI thread, as its interval's end would.</summary>
-    Private Sub subTick(prog As SydaNorProgram, tim As Windows.Forms.Timer)
-        prog.UI(Sub() GetType(Windows.Forms.Timer).GetMethod("OnTick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tim, {EventArgs.Empty}))
-    End Sub
 End Class

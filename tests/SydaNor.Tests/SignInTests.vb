@@ -28,7 +28,7 @@ Public Class SignInTests
 
     <Fact>
     Public Sub EmptyFieldWrongPasswordAndUnreachableSiteShowTheirErrorAndLeaveLogInEnabled()
-        Using kept As New KeptSettings(True), srv As New CCServer(), prog As New SydaNorProgram("-u", "agent1", "-w", srv.Site)
+        Using kept As New KeptSettings(True), srv As New CCServer(), prog As New SydaNorProgram("-u", "agent1", "-w", srv.Site, "-s", "true")
             Dim panel As SydaNor.LoginStuff = prog.frm.LoginStuff1
             Dim funTry = Function(stPassword As String, stSite As String) As String
                              Return prog.UI(Function()
@@ -40,6 +40,9 @@ Public Class SignInTests
                                             End Function)
                          End Function
 
+            ' -s true ticks Secure server: the check goes to https://, which the stand-in does not speak.
+            Assert.StartsWith("We were unable to sign you in to https://" & srv.Site, funTry("agent1pw", srv.Site))
+            prog.UI(Sub() panel.chkSecureServer.Checked = False)
             Assert.Equal("Please enter your user name and password.", funTry("", srv.Site))
             Assert.StartsWith("We were unable to sign you in to http://" & srv.Site, funTry("wrong", srv.Site))
             Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)

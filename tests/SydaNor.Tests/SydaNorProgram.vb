@@ -112,6 +112,11 @@ Public Class SydaNorProgram
         frm.Invoke(a)
     End Sub
 
+    ''' <summary>Raises a timer's Tick on the program's UI thread, as its interval's end would.</summary>
+    Public Sub Tick(tim As Windows.Forms.Timer)
+        UI(Sub() GetType(Windows.Forms.Timer).GetMethod("OnTick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tim, {EventArgs.Empty}))
+    End Sub
+
     ''' <summary>True once fDone (run on the UI thread) answers True within nMs milliseconds.</summary>
     Public Function WaitFor(fDone As Func(Of Boolean), Optional nMs As Integer = 10000) As Boolean
         Dim dtEnd As Date = Date.Now.AddMilliseconds(nMs)
