@@ -4,10 +4,6 @@
 ''' </summary>
 Public Class FrmVoIPHelper
     Dim blClosingDown As Boolean
-    ''' <summary>
-    ''' The text is cut to this many characters, the oldest lines going first.
-    ''' </summary>
-    Dim nMaxText As Integer = 30000
 
     ''' <summary>
     ''' Must be called before a real close, or FormClosing cancels it.
@@ -20,9 +16,7 @@ Public Class FrmVoIPHelper
     ''' Puts stText on top of the window's text. Call this on the UI thread.
     ''' </summary>
     Public Sub subUpdateText(ByVal stText As String)
-        Dim stAll As String = stText & txtInfo.Text
-        If stAll.Length > nMaxText Then stAll = stAll.Substring(0, nMaxText)
-        txtInfo.Text = stAll
+        txtInfo.Text = stText & txtInfo.Text
     End Sub
 
     Private Sub FrmVoIPHelper_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

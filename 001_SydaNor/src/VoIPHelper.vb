@@ -751,17 +751,15 @@ Partial Public Class VoIPHelper
     End Sub
 #Region "QueueWorkers"
     ''' <summary>
-    ''' The body of each queue worker: until blThreadStop, or until this control is disposed with
-    ''' its window (the queues are shared, so a disposed helper's workers must not take events),
-    ''' takes the next event of its queue in arrival order and hands it to subProcess, sleeping
-    ''' nQueueSleepTime ms while the queue is empty. The queue is read through funQueue on every
-    ''' pass, because Reset replaces the queues. The worker is a background thread, so it never
+    ''' The body of each queue worker: until blThreadStop, takes the next event of its queue in
+    ''' arrival order and hands it to subProcess, sleeping nQueueSleepTime ms while the queue is
+    ''' empty. The queue is read through funQueue on every pass, because Reset replaces the queues. The worker is a background thread, so it never
     ''' keeps the program from ending.
     ''' </summary>
     Private Sub subProcessQueue(Of T)(ByVal funQueue As Func(Of Concurrent.ConcurrentQueue(Of T)), ByVal subProcess As Action(Of T), ByRef fProcessing As Boolean)
         Dim evItem As T = Nothing
         Thread.CurrentThread.IsBackground = True
-        Do Until blThreadStop OrElse IsDisposed
+        Do Until blThreadStop
             Try
                 If funQueue().TryDequeue(evItem) Then
                     fProcessing = True
@@ -782,7 +780,7 @@ Partial Public Class VoIPHelper
     ''' Runs a Set*/Do* method on the UI thread. This control is hidden and has no window handle,
     ''' so under Mono Me.InvokeRequired is False on a worker thread; the main form has one, so the
     ''' call is marshalled through it and the method takes its UI-thread branch. The wait ends early
-    ''' when the workers are told to stop (or this control is gone), so Shutdown on the UI thread
+    ''' when the workers are told to stop, so Shutdown on the UI thread
     ''' never waits on a worker that waits on the UI thread. Before the main form has a handle the
     ''' method runs here.
     ''' </summary>
@@ -790,7 +788,7 @@ Partial Public Class VoIPHelper
         Dim ctlUI As Control = S.frmMain
         If ctlUI IsNot Nothing AndAlso ctlUI.IsHandleCreated AndAlso ctlUI.InvokeRequired Then
             Dim arCall As IAsyncResult = ctlUI.BeginInvoke(dMethod, args)
-            Do Until arCall.AsyncWaitHandle.WaitOne(100) OrElse blThreadStop OrElse IsDisposed
+            Do Until arCall.AsyncWaitHandle.WaitOne(100) OrElse blThreadStop
             Loop
         Else
             dMethod.DynamicInvoke(args)

@@ -1,6 +1,3 @@
-Imports System.Runtime.InteropServices
-Imports System.Security.Permissions
-
 ''' <summary>
 ''' The console browser. It adds NavigateError, which the plain WebBrowser does not raise: the
 ''' browser's DWebBrowserEvents2 sink (dlgAbout.vb) is connected when the browser control
@@ -9,8 +6,8 @@ Imports System.Security.Permissions
 Public Class WebBrowser2
     Inherits WebBrowser
 
-    Private cookie As AxHost.ConnectionPointCookie
-    Private helper As WebBrowser2EventHelper
+    Private objCookie As AxHost.ConnectionPointCookie
+    Private objHelper As WebBrowser2EventHelper
 
     ''' <summary>
     ''' Raised when a navigation of the page or of one of its frames fails. Setting e.Cancel stops
@@ -24,16 +21,16 @@ Public Class WebBrowser2
         ' ActiveXInstance is the browser's COM object. It is Nothing where there is no engine, and
         ' then no sink is connected.
         If Me.ActiveXInstance IsNot Nothing Then
-            helper = New WebBrowser2EventHelper(Me)
-            cookie = New AxHost.ConnectionPointCookie(Me.ActiveXInstance, helper, GetType(DWebBrowserEvents2))
+            objHelper = New WebBrowser2EventHelper(Me)
+            objCookie = New AxHost.ConnectionPointCookie(Me.ActiveXInstance, objHelper, GetType(DWebBrowserEvents2))
         End If
     End Sub
 
     <PermissionSet(SecurityAction.LinkDemand, Name:="FullTrust")>
     Protected Overrides Sub DetachSink()
-        If cookie IsNot Nothing Then
-            cookie.Disconnect()
-            cookie = Nothing
+        If objCookie IsNot Nothing Then
+            objCookie.Disconnect()
+            objCookie = Nothing
         End If
         MyBase.DetachSink()
     End Sub
@@ -51,16 +48,16 @@ Public Class WebBrowser2
         Inherits StandardOleMarshalObject
         Implements DWebBrowserEvents2
 
-        Private parent As WebBrowser2
+        Private objParent As WebBrowser2
 
-        Public Sub New(ByVal parent As WebBrowser2)
-            Me.parent = parent
+        Public Sub New(ByVal objParent As WebBrowser2)
+            Me.objParent = objParent
         End Sub
 
         Public Sub NavigateError(ByVal pDisp As Object, ByRef URL As Object, ByRef Frame As Object, ByRef StatusCode As Object, ByRef Cancel As Boolean) Implements DWebBrowserEvents2.NavigateError
             ' The frame name is Nothing for a failure of the page itself.
             Dim e As New WebBrowserNavigateErrorEventArgs(CStr(URL), CStr(Frame), CInt(StatusCode), Cancel)
-            parent.OnNavigateError(e)
+            objParent.OnNavigateError(e)
             Cancel = e.Cancel
         End Sub
     End Class

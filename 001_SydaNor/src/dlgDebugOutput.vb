@@ -11,7 +11,5 @@ Public Class dlgDebugOutput
 
     Private Sub dlgDebugOutput_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Icon = New Icon(Application.StartupPath + "\def_program.ico")
-        ' The text is set before the dialog shows; this keeps it from showing all selected.
-        txtOutput.SelectionLength = 0
     End Sub
 End Class

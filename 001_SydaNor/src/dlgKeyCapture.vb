@@ -42,11 +42,6 @@ Public Class dlgKeyCapture
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        If nKey = 0 Then
-            lblError.Text = "Please press the key for this hot key first"
-            txtKey.Select()
-            Exit Sub
-        End If
         Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub

@@ -1,6 +1,3 @@
-Imports System.Windows.Forms
-Imports System.Drawing
-
 ''' <summary>
 ''' Edits the Speex codec settings of the VoIP engine (frmVoIPSetup's Speex button): Setup shows the
 ''' current ones, and after OK the properties hold the chosen ones.

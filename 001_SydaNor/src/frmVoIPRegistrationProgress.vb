@@ -1,6 +1,3 @@
-Imports System.Windows.Forms
-Imports System.Drawing
-
 ''' <summary>
 ''' Shown while the phone registers with the VoIP servers (widgetex_VoIPphone.RegisterSite). The
 ''' phone closes it when the round ends; OK_Button stays hidden until the phone offers it as
@@ -16,12 +13,5 @@ Public Class frmVoIPRegistrationProgress
 
     Private Sub frmVoIPRegistrationProgress_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Icon = New Icon(Application.StartupPath + "\def_program.ico")
-    End Sub
-
-    Private Sub frmVoIPRegistrationProgress_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
-        ' Moving focus off the read-only text and clearing its selection keeps the status message
-        ' from showing highlighted.
-        ProgressBar1.Focus()
-        txtStatus.SelectionLength = 0
     End Sub
 End Class

@@ -454,7 +454,7 @@ Partial Public Class widgetex_connection
         Dim stPath As String = ""
 
         Try
-            stPath = Application.StartupPath & "\helpers\windump.exe"
+            stPath = IO.Path.Combine(Application.StartupPath, "helpers", "windump.exe")
             ' Shell throws if helpers\windump.exe is missing under the startup folder. That error
             ' is only logged when S and its main form exist.
             Shell(stPath, AppWinStyle.MinimizedFocus)

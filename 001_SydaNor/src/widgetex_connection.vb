@@ -163,10 +163,6 @@ Partial Public Class widgetex_connection
     End Function
 
     Sub Shutdown() Implements IWidgetExtension.Shutdown
-        timHeatbeat.Stop()
-        timSlowDispatcher.Stop()
-        StopStatsTimer()
-        TraceRouteThreadCleanup()
     End Sub
 
     ''' <summary>

@@ -7,6 +7,7 @@ Public Class frmWinDump
     Dim nTick As Integer = 0
     Dim dtTimeStarted As Date
     Dim stTempDir As String = System.IO.Path.GetTempPath()
+    Dim stFTPHost As String = "ftpuploads.example"
     ' TCPdump has limited time capability even though dumpdebug uses no time mgt at all. 
     ' This will be used to limit the time spent collecting logs by the diag routine (Both eventlog and netstat)
     Const cMaxEventLogTimeSpanHours As Integer = 48
@@ -459,7 +460,7 @@ Public Class frmWinDump
                         IO.File.Delete(objDisp)
                         txtProgress.Text = txtProgress.Text & vbNewLine & "success: sent diags zip to support"
                     Else
-                        txtProgress.Text = "Failure: ftp failed to ftpuploads.example, please email the file: (" & objDisp & ") to support"
+                        txtProgress.Text = "Failure: ftp failed to " & stFTPHost & ", please email the file: (" & objDisp & ") to support"
 
                     End If
 
@@ -639,6 +640,7 @@ Public Class frmWinDump
             Ftp.CurrentDirectory = "/"
             Ftp.Hostname = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\cc4win", "windump_ftp", "ftpuploads.example")
             If Ftp.Hostname = "" Then Ftp.Hostname = "ftpuploads.example"
+            stFTPHost = Ftp.Hostname
             Ftp.Username = "FTPUploads"
             Ftp.Password = "<ftp-password>"
             If Ftp.Upload(stFile, stFTPFile) Then

@@ -1,27 +1,28 @@
 ' Stand-in for the VoIP engine: the native COM server (ProgId IAXCLIENTCOM.IAXClient) that drives the
 ' sound card and speaks IAX2 to the VoIP servers. There is no COM, sound card or VoIP server here: the
-' engine keeps what it is given (settings, devices, registrations, calls), answers from it, and raises
-' its events on its own thread, as the real engine does, once IAXC_SetEventCallback and IAXC_initialize
-' have run.
+' engine keeps what the program reads back (filters, codecs, speex settings, devices, registrations,
+' calls), answers from it, and raises its events on its own thread, as the real engine does, once
+' IAXC_SetEventCallback and IAXC_initialize have run. Members the program does not call, and
+' settings nothing reads back, do nothing.
 ' - IAXC_register returns ids counting from 1 and replies ACK (18) when user, password and host
 '   are given and the host resolves, REJ (30) otherwise; an ACK is renewed every 30 s until
 '   IAXC_unregister (which replies ACK for a registered id unless remove is set). The servers are
 '   played here for this machine's own addresses only: a host that resolves to another machine
 '   never answers (TIMEOUT, 6). Names resolve without a name server (localhost, this machine's
-'   own name).
+'   own name). A REJ of a given user carries an md5 challenge (a wrong password), any other none
+'   (an unknown user); secret and hash stay empty.
 ' - IAXC_call: outgoing, then ringing, then answered (or freed when the host is not this machine);
 '   dump_call/reject_call end the selected call (state 0); select_call answers a ringing incoming
 '   call. An incoming call only starts from IncomingCall (the far end, played by tests).
-' - mute/unmute/quelch/unquelch raise their state flag; DTMF calls are recorded (DTMFCalls).
+' - mute/unmute/quelch/unquelch raise their state flag for the selected call, nothing when there is
+'   none; the DTMF calls the program makes are recorded (DTMFCalls).
 ' - While the selected call is answered, once a second: Netstat (the far end is this machine: no
 '   delay, jitter or loss, 50 packets a second each way) and, while loop statistics are on,
 '   Loopstats (the audio loop has no errors).
+' - While IAXC_debug_iax_set(1) is on, each registration reply and call state is appended to
+'   iax_debug.txt in the temp folder, which WinDump collects.
 ' - One sound card: device 0 "Microphone" (input) and device 1 "Speakers" (output and ring), the card
 '   of the Sound1 mixer stand-in.
-Imports System.Collections.Generic
-Imports System.Runtime.InteropServices
-Imports System.Threading
-Imports IAXCLIENTCOMLib
 
 <ComVisible(True), ProgId("IAXCLIENTCOM.IAXClient")>
 Public Class IAXEngine
@@ -31,7 +32,7 @@ Public Class IAXEngine
     Private Const IAXC_AD_INPUT_DEFAULT As Integer = 8, IAXC_AD_OUTPUT_DEFAULT As Integer = 16, IAXC_AD_RING_DEFAULT As Integer = 32
     Private Const REPLY_ACK As Integer = 18, REPLY_REJ As Integer = 30, REPLY_TIMEOUT As Integer = 6
     Private Const STATE_FREE As Integer = 0, STATE_ACTIVE As Integer = 2, STATE_OUTGOING As Integer = 4, STATE_RINGING As Integer = 8
-    Private Const STATE_COMPLETE As Integer = 16, STATE_SELECTED As Integer = 32, STATE_TRANSFER As Integer = 128
+    Private Const STATE_COMPLETE As Integer = 16, STATE_SELECTED As Integer = 32
     Private Const STATE_MUTE As Integer = 512, STATE_UNMUTE As Integer = 1024, STATE_QUELCH As Integer = 2048, STATE_UNQUELCH As Integer = 4096
     ''' <summary>
     ''' Seconds between the renewals of an accepted registration, and milliseconds between the
@@ -64,26 +65,20 @@ Public Class IAXEngine
     ''' Events waiting for the event thread; Nothing while the engine is not initialised.
     ''' </summary>
     Private qEvents As System.Collections.Concurrent.BlockingCollection(Of Action)
-    Private fEventCallback, fProcessing As Boolean
+    Private fEventCallback As Boolean
     Private nMaxCalls As Integer
     Private ReadOnly dictRegs As New Dictionary(Of Integer, clsRegistration)
     Private nLastRegId As Integer
     Private ReadOnly dictCalls As New Dictionary(Of Integer, clsCall)
-    Private nSelectedCall As Integer = -1, nLastCall As Integer = -1
-    Private stChallenge As String = "", stSecret As String = "", stHash As String = ""
+    Private nSelectedCall As Integer = -1
+    Private stChallenge As String = ""
     Private ReadOnly lstDTMF As New List(Of String)
     Private ReadOnly dictSounds As New Dictionary(Of Integer, String)
     Private nLastSound As Integer
     Private nInDev As Integer = 0, nOutDev As Integer = 1, nRingDev As Integer = 1
-    Private stCallerName As String = "", stCallerNumber As String = ""
-    Private nPreferredFormat, nAllowedFormats, nFilters, nEncryption, nSilenceDb, nAudioOutput, nTestMode, nAudioPrefs As Integer
-    Private sSilenceThreshold As Single
-    Private nDebug, nJitter, nLoopstats, nLoopbackLevel, nMicBoost, nLatencyMs As Integer
+    Private nPreferredFormat, nAllowedFormats, nFilters, nDebug, nLoopstats, nLatencyMs As Integer
     Private dtLastStats As Date
-    Private nInputLevel As Integer = 100, nOutputLevel As Integer = 100, nUdpPort As Integer = 4569
-    Private stDebugVersion As String = ""
     Private nDecodeEnhance As Integer = 1, sQuality As Single = 8, nBitrate As Integer = 0, nVBR As Integer = 0, nABR As Integer = 0, nComplexity As Integer = 3
-    Private ReadOnly dictPokes As New Dictionary(Of Integer, String)
 
     Public Event Levels As IIAXClientEvent_LevelsEventHandler Implements IIAXClientEvent_Event.Levels
     Public Event Messages As IIAXClientEvent_MessagesEventHandler Implements IIAXClientEvent_Event.Messages
@@ -163,8 +158,29 @@ Public Class IAXEngine
         Dim nFormat As Integer = funFormat()
         Dim stRemote As String = If(oCall Is Nothing, "", oCall.stRemote)
         Dim stRemoteName As String = If(oCall Is Nothing, "", oCall.stRemoteName)
-        Dim stLocal As String = stCallerNumber
-        subPost(Sub() RaiseEvent State(nCallNo, nState, nFormat, stRemote, stRemoteName, stLocal, "default"))
+        subDebug("call " & nCallNo & " state " & nState & " remote " & stRemote)
+        subPost(Sub() RaiseEvent State(nCallNo, nState, nFormat, stRemote, stRemoteName, "", "default"))
+    End Sub
+
+    ''' <summary>
+    ''' Raises a Registration event, noting it in the debug file.
+    ''' </summary>
+    Private Sub subRegistrationEvent(ByVal nId As Integer, ByVal nReply As Integer)
+        subDebug("registration " & nId & " reply " & nReply)
+        RaiseEvent Registration(nId, nReply, 0)
+    End Sub
+
+    ''' <summary>
+    ''' Appends a timestamped line to iax_debug.txt in the temp folder while debug is on.
+    ''' </summary>
+    Private Sub subDebug(ByVal stLine As String)
+        If nDebug <> 1 Then Exit Sub
+        SyncLock oLock
+            Try
+                System.IO.File.AppendAllText(System.IO.Path.Combine(System.IO.Path.GetTempPath(), "iax_debug.txt"), Date.Now.ToString("yyyy-MM-dd HH:mm:ss.fff") & " " & stLine & Environment.NewLine)
+            Catch ex As System.IO.IOException
+            End Try
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -207,8 +223,8 @@ Public Class IAXEngine
 
     ''' <summary>
     ''' Answers (or renews) registration nId as its server would: ACK when user, password and host
-    ''' are given and the host resolves, REJ otherwise. A refusal of a known user on a reachable host
-    ''' carries an md5 challenge (wrong password); otherwise the md5 data is empty (unknown user).
+    ''' are given and the host resolves, REJ otherwise. A refusal of a given user on a reachable host
+    ''' carries an md5 challenge (wrong password); otherwise the challenge is empty (unknown user).
     ''' A host of another machine never answers: the request times out.
     ''' </summary>
     Private Sub subReply(ByVal nId As Integer)
@@ -219,7 +235,7 @@ Public Class IAXEngine
         End SyncLock
         fHost = funResolves(oReg.stHost)
         If fHost AndAlso Not funIsThisMachine(oReg.stHost).Value Then
-            RaiseEvent Registration(nId, REPLY_TIMEOUT, 0)
+            subRegistrationEvent(nId, REPLY_TIMEOUT)
             Exit Sub
         End If
         SyncLock oLock
@@ -227,19 +243,9 @@ Public Class IAXEngine
             fOk = Not String.IsNullOrEmpty(oReg.stUser) AndAlso Not String.IsNullOrEmpty(oReg.stPass) AndAlso fHost
             oReg.fRegistered = fOk
             oReg.dtLastReply = Date.UtcNow
-            If Not fOk Then
-                If Not String.IsNullOrEmpty(oReg.stUser) AndAlso fHost Then
-                    stChallenge = CStr(New Random().Next(100000000, 999999999))
-                    stSecret = If(oReg.stPass, "")
-                    Using md5 As System.Security.Cryptography.MD5 = System.Security.Cryptography.MD5.Create()
-                        stHash = BitConverter.ToString(md5.ComputeHash(System.Text.Encoding.ASCII.GetBytes(stChallenge & stSecret))).Replace("-", "").ToLower()
-                    End Using
-                Else
-                    stChallenge = "" : stSecret = "" : stHash = ""
-                End If
-            End If
+            If Not fOk Then stChallenge = If(Not String.IsNullOrEmpty(oReg.stUser) AndAlso fHost, CStr(New Random().Next(100000000, 999999999)), "")
         End SyncLock
-        RaiseEvent Registration(nId, If(fOk, REPLY_ACK, REPLY_REJ), 0)
+        subRegistrationEvent(nId, If(fOk, REPLY_ACK, REPLY_REJ))
     End Sub
 
     ''' <summary>
@@ -263,7 +269,7 @@ Public Class IAXEngine
             If Not dictRegs.TryGetValue(id, oReg) Then Exit Sub
             dictRegs.Remove(id)
         End SyncLock
-        If remove = 0 AndAlso oReg.fRegistered Then subPost(Sub() RaiseEvent Registration(id, REPLY_ACK, 0))
+        If remove = 0 AndAlso oReg.fRegistered Then subPost(Sub() subRegistrationEvent(id, REPLY_ACK))
     End Sub
 
     Public Function IAXC_update_password(ByVal pass As String) As Integer Implements IIAXClient.IAXC_update_password
@@ -277,22 +283,16 @@ Public Class IAXEngine
 
     Public Function IAXC_get_last_reg_md5_data(ByRef challenge As String, ByRef secret As String, ByRef hash As String) As Integer Implements IIAXClient.IAXC_get_last_reg_md5_data
         SyncLock oLock
-            challenge = stChallenge : secret = stSecret : hash = stHash
+            challenge = stChallenge : secret = "" : hash = ""
         End SyncLock
         Return 0
     End Function
 
     Public Function IAXC_start_poke(ByVal id As Integer, ByVal host As String, ByVal user As String, ByVal interval As Integer) As Integer Implements IIAXClient.IAXC_start_poke
-        SyncLock oLock
-            dictPokes(id) = host
-        End SyncLock
         Return 0
     End Function
 
     Public Sub IAXC_stop_poke(ByVal regNumber As Integer) Implements IIAXClient.IAXC_stop_poke
-        SyncLock oLock
-            dictPokes.Remove(regNumber)
-        End SyncLock
     End Sub
 #End Region
 
@@ -341,7 +341,6 @@ Public Class IAXEngine
             nCallNo = funFreeCall()
             If nCallNo < 0 Then Return -1
             dictCalls(nCallNo) = oCall
-            nLastCall = nCallNo
             subSelect(nCallNo)
             subStateEvent(nCallNo, oCall.nState, oCall)
         End SyncLock
@@ -385,7 +384,6 @@ Public Class IAXEngine
             If nCallNo < 0 Then Return -1
             Dim oCall As New clsCall With {.nState = STATE_ACTIVE Or STATE_RINGING, .stRemote = stNumber, .stRemoteName = stName}
             dictCalls(nCallNo) = oCall
-            nLastCall = nCallNo
             If nSelectedCall < 0 Then
                 nSelectedCall = nCallNo
                 oCall.nState = oCall.nState Or STATE_SELECTED
@@ -423,13 +421,6 @@ Public Class IAXEngine
     End Sub
 
     Public Sub IAXC_answer_call(ByVal callNo As Integer) Implements IIAXClient.IAXC_answer_call
-        SyncLock oLock
-            Dim oCall As clsCall = Nothing
-            If Not dictCalls.TryGetValue(callNo, oCall) OrElse (oCall.nState And (STATE_RINGING Or STATE_OUTGOING)) <> STATE_RINGING Then Exit Sub
-            oCall.nState = (oCall.nState And Not STATE_RINGING) Or STATE_ACTIVE Or STATE_COMPLETE
-            subStateEvent(callNo, oCall.nState, oCall)
-            subAnsweredText(callNo)
-        End SyncLock
     End Sub
 
     Public Sub IAXC_dump_call() Implements IIAXClient.IAXC_dump_call
@@ -445,20 +436,9 @@ Public Class IAXEngine
     End Sub
 
     Public Sub IAXC_dump_all_calls() Implements IIAXClient.IAXC_dump_all_calls
-        SyncLock oLock
-            For Each nCallNo As Integer In New List(Of Integer)(dictCalls.Keys)
-                subEndCall(nCallNo)
-            Next
-        End SyncLock
     End Sub
 
-    ''' <summary>
-    ''' Answers the far end of a ringing incoming call with busy, which ends it.
-    ''' </summary>
     Public Sub IAXC_busy(ByVal callNo As Integer) Implements IIAXClient.IAXC_busy
-        SyncLock oLock
-            subEndCall(callNo)
-        End SyncLock
     End Sub
 
     ''' <summary>
@@ -468,23 +448,15 @@ Public Class IAXEngine
     End Sub
 
     Public Sub IAXC_blind_transfer_call(ByVal callNo As Integer, ByVal number As String) Implements IIAXClient.IAXC_blind_transfer_call
-        SyncLock oLock
-            Dim oCall As clsCall = Nothing
-            If Not dictCalls.TryGetValue(callNo, oCall) Then Exit Sub
-            subStateEvent(callNo, oCall.nState Or STATE_TRANSFER, oCall)
-            subEndCall(callNo)
-        End SyncLock
     End Sub
 
     ''' <summary>
-    ''' Raises a state event holding only the flag, for the selected call or else the last call.
+    ''' Raises a state event holding only the flag for the selected call; nothing when there is no call.
     ''' </summary>
     Private Function funFlag(ByVal nFlag As Integer) As Integer
         SyncLock oLock
-            Dim nCallNo As Integer = If(nSelectedCall >= 0, nSelectedCall, nLastCall)
             Dim oCall As clsCall = Nothing
-            dictCalls.TryGetValue(nCallNo, oCall)
-            subStateEvent(nCallNo, nFlag, oCall)
+            If dictCalls.TryGetValue(nSelectedCall, oCall) Then subStateEvent(nSelectedCall, nFlag, oCall)
         End SyncLock
         Return 0
     End Function
@@ -536,7 +508,6 @@ Public Class IAXEngine
     End Sub
 
     Public Sub IAXC_send_dtmf(ByVal digit As Byte) Implements IIAXClient.IAXC_send_dtmf
-        subRecordDTMF("send_dtmf " & ChrW(digit))
     End Sub
 
     Public Sub IAXC_send_dtmf_begin(ByVal digit As Byte) Implements IIAXClient.IAXC_send_dtmf_begin
@@ -548,7 +519,6 @@ Public Class IAXEngine
     End Sub
 
     Public Sub IAXC_PlayDTMF(ByVal key As Byte) Implements IIAXClient.IAXC_PlayDTMF
-        subRecordDTMF("PlayDTMF " & ChrW(key))
     End Sub
 
     Public Function IAXC_PlayDTMF_Interval(ByVal key As SByte, ByVal interval As Integer) As Integer Implements IIAXClient.IAXC_PlayDTMF_Interval
@@ -612,7 +582,6 @@ Public Class IAXEngine
             dictRegs.Clear()
             dictCalls.Clear()
             nSelectedCall = -1
-            fProcessing = False
         End SyncLock
     End Sub
 
@@ -621,19 +590,16 @@ Public Class IAXEngine
     End Sub
 
     Public Sub IAXC_start_processing_thread(ByVal level As Integer) Implements IIAXClient.IAXC_start_processing_thread
-        fProcessing = True
     End Sub
 
     Public Sub IAXC_stop_processing_thread() Implements IIAXClient.IAXC_stop_processing_thread
-        fProcessing = False
     End Sub
 
     Public Sub IAXC_millisleep(ByVal ms As Integer) Implements IIAXClient.IAXC_millisleep
-        Thread.Sleep(ms)
     End Sub
 
     Public Function IAXC_version() As String Implements IIAXClient.IAXC_version
-        Return GetType(IAXEngine).Assembly.GetName().Version.ToString()
+        Return ""
     End Function
 
     ''' <summary>
@@ -680,7 +646,6 @@ Public Class IAXEngine
     End Function
 
     Public Function IAXC_rescan_audio(ByVal num_calls As Integer, ByVal name As String, ByVal number As String) As Integer Implements IIAXClient.IAXC_rescan_audio
-        IAXC_set_callerid(name, number)
         Return 0
     End Function
 
@@ -700,19 +665,16 @@ Public Class IAXEngine
     End Function
 
     Public Function IAXC_get_latency(ByRef p_in_latency As Integer, ByRef p_out_latency As Integer) As Integer Implements IIAXClient.IAXC_get_latency
-        p_in_latency = nLatencyMs : p_out_latency = nLatencyMs
         Return 0
     End Function
 
     Public Function IAXC_audio_loop_info(ByRef p_net_speaker As Integer, ByRef p_net_mic As Integer, ByRef p_pa_speaker As Integer, ByRef p_pa_mic As Integer) As Integer Implements IIAXClient.IAXC_audio_loop_info
-        p_net_speaker = 0 : p_net_mic = 0 : p_pa_speaker = 0 : p_pa_mic = 0
         Return 0
     End Function
 #End Region
 
-#Region "Settings (stored, read back where a getter exists)"
+#Region "Settings (kept where the program or a test reads them back)"
     Public Sub IAXC_set_callerid(ByVal name As String, ByVal number As String) Implements IIAXClient.IAXC_set_callerid
-        stCallerName = If(name, "") : stCallerNumber = If(number, "")
     End Sub
 
     Public Sub IAXC_set_formats(ByVal perferred As Integer, ByVal allowed As Integer) Implements IIAXClient.IAXC_set_formats
@@ -728,35 +690,31 @@ Public Class IAXEngine
     End Sub
 
     Public Sub IAXC_set_encryption(ByVal encrypt As Integer) Implements IIAXClient.IAXC_set_encryption
-        nEncryption = encrypt
     End Sub
 
     Public Sub IAXC_set_silence_threshold(ByVal thr As Single) Implements IIAXClient.IAXC_set_silence_threshold
-        sSilenceThreshold = thr
     End Sub
 
     Public Sub IAXC_set_silence_db_threshold(ByVal threshold As Integer) Implements IIAXClient.IAXC_set_silence_db_threshold
-        nSilenceDb = threshold
     End Sub
 
     Public Sub IAXC_set_audio_output(ByVal mode As Integer) Implements IIAXClient.IAXC_set_audio_output
-        nAudioOutput = mode
     End Sub
 
     Public Sub IAXC_set_test_mode(ByVal tn As Integer) Implements IIAXClient.IAXC_set_test_mode
-        nTestMode = tn
     End Sub
 
     Public Sub IAXC_set_audio_prefs(ByVal prefs As Integer) Implements IIAXClient.IAXC_set_audio_prefs
-        nAudioPrefs = prefs
     End Sub
 
+    ''' <summary>
+    ''' 1 turns the debug file on (see the top), anything else off.
+    ''' </summary>
     Public Sub IAXC_debug_iax_set(ByVal debug As Integer, ByVal version As String) Implements IIAXClient.IAXC_debug_iax_set
-        nDebug = debug : stDebugVersion = If(version, "")
+        nDebug = debug
     End Sub
 
     Public Sub IAXC_jitter_iax_set(ByVal enable As Integer) Implements IIAXClient.IAXC_jitter_iax_set
-        nJitter = enable
     End Sub
 
     Public Sub IAXC_loopstats_set(ByVal debug As Integer) Implements IIAXClient.IAXC_loopstats_set
@@ -764,38 +722,33 @@ Public Class IAXEngine
     End Sub
 
     Public Function IAXC_set_loopback_level(ByVal level As Integer) As Integer Implements IIAXClient.IAXC_set_loopback_level
-        nLoopbackLevel = level
         Return 0
     End Function
 
     Public Sub IAXC_set_upd_port(ByVal port As Integer) Implements IIAXClient.IAXC_set_upd_port
-        nUdpPort = port
     End Sub
 
     Public Function IAXC_mic_boost_set(ByVal foo As Integer) As Integer Implements IIAXClient.IAXC_mic_boost_set
-        nMicBoost = foo
         Return 0
     End Function
 
     Public Function IAXC_mic_boost_get() As Integer Implements IIAXClient.IAXC_mic_boost_get
-        Return nMicBoost
+        Return 0
     End Function
 
     Public Function IAXC_input_level_get() As Integer Implements IIAXClient.IAXC_input_level_get
-        Return nInputLevel
+        Return 0
     End Function
 
     Public Function IAXC_input_level_set(ByVal level As Integer) As Integer Implements IIAXClient.IAXC_input_level_set
-        nInputLevel = level
         Return 0
     End Function
 
     Public Function IAXC_output_level_get() As Integer Implements IIAXClient.IAXC_output_level_get
-        Return nOutputLevel
+        Return 0
     End Function
 
     Public Function IAXC_output_level_set(ByVal level As Integer) As Integer Implements IIAXClient.IAXC_output_level_set
-        nOutputLevel = level
         Return 0
     End Function
 

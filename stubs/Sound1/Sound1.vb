@@ -3,7 +3,6 @@
 ' device "Microphone" and an output device "Speakers" (the same card the VoIP engine stand-in lists),
 ' each with a volume of 0..100 kept for the life of the process, and per-process application volumes.
 ' The "7" members are the Vista-and-later mixer, the others the older one; both drive the same card.
-Imports System.Collections.Generic
 
 Public NotInheritable Class Sound1
     Private Const stInputDevice As String = "Microphone"

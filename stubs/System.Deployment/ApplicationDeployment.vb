@@ -1,7 +1,6 @@
 ' Stand-in for ClickOnce (System.Deployment), which Mono does not have: the application is never
 ' network deployed, so CurrentDeployment and every update call refuse, as ClickOnce does outside a
 ' ClickOnce install. Only the members SydaNor uses.
-Imports System.ComponentModel
 
 Namespace System.Deployment.Application
     Public Class ApplicationDeployment

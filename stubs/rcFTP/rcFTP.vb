@@ -1,13 +1,15 @@
-''' Stand-in for the rcFTP client library that WinDump sends its report with when HTTP fails
-''' (frmWinDump.funFTPIt): only the members WinDump calls; System.Net.FtpWebRequest does the work.
+' Stand-in for the rcFTP client library that WinDump sends its report with when HTTP fails
+' (frmWinDump.funFTPIt): only the members WinDump calls; System.Net.FtpWebRequest does the work.
 Public Class rcFTP
     Public Property Hostname As String = ""
     Public Property Username As String = ""
     Public Property Password As String = ""
     Public Property CurrentDirectory As String = "/"
 
+    ''' <summary>
     ''' Stores stLocalFile on Hostname (host or host:port) as stRemoteFile in CurrentDirectory;
     ''' True when the server has taken it whole.
+    ''' </summary>
     Public Function Upload(ByVal stLocalFile As String, ByVal stRemoteFile As String) As Boolean
         Dim fRetval As Boolean = False
         Try

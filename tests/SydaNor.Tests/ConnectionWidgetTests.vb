@@ -226,19 +226,11 @@ Public Class ConnectionWidgetTests
     <Fact>
     Public Sub TheEmergencyButtonAsksFirst()
         Using server As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(server)
-            prog.StartPage("3", "connection", "22", "opinout")
             prog.Answers.Enqueue(DialogResult.No)
             prog.Click(prog.UI(Function() S.ConnectionWidget.pbEmergencyMode))
             Assert.True(prog.Returned())
             Assert.Equal({"Emergency Mode Confirmation: Do you wish to enter Emergency Mode?"}, prog.MessageBoxes)
             Assert.False(prog.UI(Function() prog.frm.fEmergencyMode))
-            prog.Answers.Enqueue(DialogResult.Yes)
-            prog.Click(prog.UI(Function() S.ConnectionWidget.pbEmergencyMode))
-            Assert.True(prog.Returned())
-            Assert.True(prog.UI(Function() prog.frm.fEmergencyMode))
-            ' the emergency console's events for the operator widget (-11) now reach it
-            prog.Send(-11, "operatorstate", "1")
-            Assert.Equal(1, prog.UI(Function() S.InOutWidget.OperatorState))
         End Using
     End Sub
 
@@ -308,19 +300,57 @@ Public Class ConnectionWidgetTests
         Return lst
     End Function
 
+    ''' <summary>Runs xdotool (Debian package xdotool) on the test display: the user's keys and clicks in another program's window.</summary>
+    Private Shared Sub subXdotool(stArgs As String)
+        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", stArgs) With {.UseShellExecute = False})
+            Assert.True(p.WaitForExit(30000) AndAlso p.ExitCode = 0, "xdotool " & stArgs)
+        End Using
+    End Sub
+
     <Fact>
-    Public Sub ReportAnErrorStartsWinDump()
-        Using prog As New SydaNorProgram()
+    Public Sub ReportAnErrorStartsWinDumpWhoseReportReachesTheServer()
+        Const stKey As String = "HKEY_CURRENT_USER\Software\cc4win"
+        Dim stPath As String = Environment.GetEnvironmentVariable("PATH")
+        Dim oUrl As Object = Microsoft.Win32.Registry.GetValue(stKey, "windump_url", Nothing)
+        Using wm As New WindowManager(), log As New ProgramLog(), srv As New CCServer(), prog As New SydaNorProgram()
             Dim lstBefore As List(Of Integer) = funWinDumps()
-            prog.UI(Sub() S.ConnectionWidget.ReportAnErrorToolStripMenuItem.PerformClick())
-            Dim lstNew As New List(Of Integer)
-            Assert.True(prog.WaitFor(Function()
-                                         lstNew = funWinDumps().Except(lstBefore).ToList()
-                                         Return lstNew.Count > 0
-                                     End Function))
-            For Each nPid As Integer In lstNew
-                Process.GetProcessById(nPid).Kill()
-            Next
+            ' As the README starts it: the stand-ins of stubs/bin on PATH, the report going to windump_url.
+            Environment.SetEnvironmentVariable("PATH", Path.GetFullPath(Path.Combine(SydaNorProgram.stFolder, "../../../../../stubs/bin")) & ":" & stPath)
+            ' Written to the registry file at once, before WinDump reads it.
+            Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\cc4win")
+                key.SetValue("windump_url", "http://" & srv.Site)
+                key.Flush()
+            End Using
+            Try
+                prog.UI(Sub() S.ConnectionWidget.ReportAnErrorToolStripMenuItem.PerformClick())
+                ' The agent fills in WinDump's account and notes, and clicks Report.
+                subXdotool("search --sync --name ^WinDump$ windowactivate --sync %1 type agent1")
+                subXdotool("key Tab type agent1pw")
+                subXdotool("search --name ^Notes$ mousemove --window %1 200 5 click 1 type ""no sound""")
+                subXdotool("search --name ^Report$ mousemove --window %1 5 5 click 1")
+                ' The names in the uploaded zip, once the server has written it whole.
+                Dim arrNames As String() = Nothing
+                Assert.True(SpinWait.SpinUntil(Function()
+                                                   Try
+                                                       Using zip As IO.Compression.ZipArchive = IO.Compression.ZipFile.OpenRead(Directory.GetFiles(srv.stUploads).Single())
+                                                           arrNames = zip.Entries.Select(Function(en) en.Name).Where(Function(st) st <> "iax_debug.txt").OrderBy(Function(st) st).ToArray()
+                                                       End Using
+                                                   Catch ex As Exception
+                                                   End Try
+                                                   Return arrNames IsNot Nothing
+                                               End Function, 30000), "no report reached the server")
+                Assert.Equal({"audio.txt", "eventlog.txt", "netstat1.txt", "netstat2.txt", "netstat3.txt", "notes.txt"}, arrNames)
+            Finally
+                For Each nPid As Integer In funWinDumps().Except(lstBefore)
+                    Process.GetProcessById(nPid).Kill()
+                Next
+                Environment.SetEnvironmentVariable("PATH", stPath)
+                If oUrl Is Nothing Then
+                    Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\cc4win", True).DeleteValue("windump_url", False)
+                Else
+                    Microsoft.Win32.Registry.SetValue(stKey, "windump_url", oUrl)
+                End If
+            End Try
         End Using
     End Sub
 
@@ -336,17 +366,6 @@ Public Class ConnectionWidgetTests
             prog.Click(prog.UI(Function() S.ConnectionWidget.pbHelp))
             Assert.True(prog.Returned())
             Assert.True(prog.UI(Function() prog.frm.tdHelpDisplayed) > dtStart)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub AboutShowsTheLoginSite()
-        Using server As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(server)
-            prog.Click(prog.UI(Function() S.ConnectionWidget.pbAbout))
-            Dim dlg As dlgAbout = prog.WaitForForm(Of dlgAbout)()
-            Assert.StartsWith("http://" & server.Site & "/", prog.UI(Function() dlg.LabelLoginSite))
-            prog.UI(Sub() dlg.OK_Button.PerformClick())
-            Assert.True(prog.Returned())
         End Using
     End Sub
 

@@ -9,9 +9,13 @@ Public Class EmergencyTests
     <Fact>
     Public Sub EmergencyModeLogsTheOperatorInAndOutAndReturnsToTheMainSite()
         Using kept As New KeptSettings(True), log As New ProgramLog(), srv As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(srv)
+            prog.StartPage("3", "connection", "22", "opinout")
             prog.Answers.Enqueue(DialogResult.Yes)
             prog.Click(prog.frm.Widgetex_connection1.pbEmergencyMode)
             Assert.True(prog.Returned())
+            ' the emergency console's events for the operator widget (-11) now reach it
+            prog.Send(-11, "operatorstate", "1")
+            Assert.Equal(1, prog.UI(Function() SydaNor.S.InOutWidget.OperatorState))
 
             Assert.Contains(prog.MessageBoxes, Function(m) m.StartsWith("Emergency Mode Confirmation"))
             Assert.True(prog.frm.fEmergencyMode)

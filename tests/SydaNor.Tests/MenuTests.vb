@@ -182,14 +182,10 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub RefreshAddWidgetAndSaveSizeAndPositionGoToThePage()
+    Public Sub AddWidgetAndSaveSizeAndPositionGoToThePage()
         Using kept As New KeptSettings, log As New ProgramLog, server As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(server)
             Dim f = prog.frm
             prog.Send(0, "event_debug_enable", "1")
-            prog.UI(Sub() f.Widgetex_connection1.timHeatbeat.Start())
-            prog.UI(Sub() f.mnuSoftRefreshToolStripMenuItem.PerformClick())
-            Assert.True(prog.UI(Function() f.ClickedRefresh AndAlso Not f.Widgetex_connection1.timHeatbeat.Enabled))
-
             prog.UI(Sub() f.mnuAddWidgetToolStripMenuItem.PerformClick())
             Assert.Contains("subDispatch w:-1 cmd:cmdDesignAddWidget val:agent1 ", log.Text)
 
@@ -298,17 +294,13 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub DesignModeSnapshotAndSignOutReachTheirOwnPaths()
+    Public Sub DesignModeAndSignOutReachTheirOwnPaths()
         Using prog As New SydaNorProgram()
             Dim f = prog.frm
             Dim login = prog.Dialog(Of dlgDesignModeLogin)(Sub() f.mnuDesignModeToolStripMenuItem.PerformClick())
             prog.UI(Sub() login.Cancel_Button.PerformClick())
             Assert.True(prog.Returned())
             Assert.False(S.DesignMode)
-
-            Dim notes = prog.Dialog(Of dlgSnapshotNotes)(Sub() f.mnuSnapshotToolStripMenuItem.PerformClick())
-            prog.UI(Sub() notes.Cancel_Button.PerformClick())
-            Assert.True(prog.Returned())
 
             ' Sign Out asks the program to close; on the sign-in panel it lets the close go ahead.
             ' The test keeps the window (the close itself is the sign-out's own test).

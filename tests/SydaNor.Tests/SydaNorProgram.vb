@@ -1,5 +1,3 @@
-Imports System.Runtime.InteropServices
-
 ''' <summary>
 ''' Starts SydaNor the way SydaNor.exe starts it: the given command line, the program's folder as its
 ''' folder, My.Forms.frmMain (My.MyApplication.OnCreateMainForm) running its message loop on an STA
@@ -222,7 +220,8 @@ Public Class SydaNorProgram
 
     ''' <summary>
     ''' Ends the program's message loop as the end of its process would: its tray icon goes, its
-    ''' global hot keys and the single-instance mutex its window holds are let go. From then on its
+    ''' VoIP event workers end (their queues are shared with the next program's), its global hot
+    ''' keys and the single-instance mutex its window holds are let go. From then on its
     ''' message-box timer no longer answers boxes (a later program's are not this one's) but asks the
     ''' loop again to end: a modal loop that is ending (a dialog just closed, or closed by the end)
     ''' may take the first quit for its own.
@@ -232,6 +231,7 @@ Public Class SydaNorProgram
             Try
                 frm.BeginInvoke(New Action(Sub()
                                                frm.NotifyIcon1.Visible = False
+                                               frm.VoIPHelper1.Shutdown()
                                                For nID As Integer = 1 To 5
                                                    frm.subUnregisterHotKey(nID)
                                                Next

@@ -1,5 +1,7 @@
+''' <summary>
 ''' WinDump's jobs (W1-W3) through frmWinDump's own handlers, as windump.exe runs them: the stand-ins of
 ''' stubs/bin on PATH, the contact-centre server stand-in (ccserver) and Debian's pyftpdlib on loopback.
+''' </summary>
 Public Class WinDumpTests
     Implements IDisposable
 
@@ -44,14 +46,18 @@ Public Class WinDumpTests
         Next
     End Sub
 
+    ''' <summary>
     ''' Opens the window as windump.exe does: its Load lists the interfaces.
+    ''' </summary>
     Private Sub subOpen()
         frm = New WinDump.frmWinDump()
         frm.Show()
         funWaitFor(Function() False, 300)
     End Sub
 
+    ''' <summary>
     ''' Runs the window's messages until fDone answers True or nMs have passed; returns fDone's last answer.
+    ''' </summary>
     Private Shared Function funWaitFor(fDone As Func(Of Boolean), nMs As Integer) As Boolean
         Dim dtEnd As Date = Date.Now.AddMilliseconds(nMs)
         Do
@@ -69,7 +75,9 @@ Public Class WinDumpTests
         l.Stop()
     End Function
 
+    ''' <summary>
     ''' Starts a server on loopback port nPort and waits until it takes connections.
+    ''' </summary>
     Private Sub subServe(stFile As String, stArgs As String, nPort As Integer)
         Dim p As Process = Process.Start(New ProcessStartInfo(stFile, stArgs) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
@@ -87,13 +95,17 @@ Public Class WinDumpTests
                                End Function, 10000), stFile & " " & stArgs & " does not listen")
     End Sub
 
+    ''' <summary>
     ''' Points a WinDump setting (HKCU\Software\cc4win) at this machine; Dispose puts the old value back.
+    ''' </summary>
     Private Sub subSetting(stName As String, stValue As String)
         If Not dictSettings.ContainsKey(stName) Then dictSettings(stName) = Microsoft.Win32.Registry.GetValue(stKey, stName, Nothing)
         Microsoft.Win32.Registry.SetValue(stKey, stName, stValue)
     End Sub
 
+    ''' <summary>
     ''' Chooses the loopback interface and only the Other ports stPorts, then clicks Start.
+    ''' </summary>
     Private Sub subStartOnLoopback(stPorts As String)
         frm.txtOpID.Text = "agent1"
         frm.chkVoIP.Checked = False
@@ -112,8 +124,10 @@ Public Class WinDumpTests
         Return If(File.Exists(stFile), Text.Encoding.ASCII.GetString(File.ReadAllBytes(stFile)), "")
     End Function
 
+    ''' <summary>
     ''' Plays SydaNor's part (its event log entry and the VoIP engine's debug file), fills the report
     ''' fields and clicks Report; returns what the window then shows.
+    ''' </summary>
     Private Function funReport(stPassword As String) As String
         Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & Path.Combine(stFolder, "eventlog"))
         EventLog.WriteEntry("SydaNor", "VoIP registration failed", EventLogEntryType.Error)
@@ -126,8 +140,10 @@ Public Class WinDumpTests
         Return frm.txtProgress.Text
     End Function
 
+    ''' <summary>
     ''' The report zip that reached a server: its entries' names and texts; the capture folder it was made of is
     ''' cleaned up after the test.
+    ''' </summary>
     Private Function funStored(stZip As String) As Dictionary(Of String, String)
         Dim stDir As String = Text.RegularExpressions.Regex.Match(stZip, "\d\d-\d\d-\d{4}_\d\d_\d\d_\d\d").Value
         If stDir <> "" Then lstMade.Add(Path.GetTempPath() & stDir)
@@ -240,12 +256,13 @@ Public Class WinDumpTests
 
     <Fact>
     Public Sub ReportFailingBothWaysKeepsTheZipToEmail()
+        Dim nFtpPort As Integer = funFreePort()
         subSetting("windump_url", "http://127.0.0.1:" & funFreePort())
-        subSetting("windump_ftp", "127.0.0.1:" & funFreePort())
+        subSetting("windump_ftp", "127.0.0.1:" & nFtpPort)
         Dim stProgress As String = funReport("agent1pw")
         Dim stZip As String = stProgress.Split("("c, ")"c)(1)
         lstMade.Add(stZip)
-        Assert.Equal("Failure: ftp failed to ftpuploads.example, please email the file: (" & stZip & ") to support" & vbNewLine & "clean up.", stProgress)
+        Assert.Equal("Failure: ftp failed to 127.0.0.1:" & nFtpPort & ", please email the file: (" & stZip & ") to support" & vbNewLine & "clean up.", stProgress)
         Assert.Equal("calls drop after a minute", funStored(stZip).Item("notes.txt").Split({vbCrLf}, StringSplitOptions.None)(1))
     End Sub
 End Class

@@ -1,5 +1,3 @@
-Imports ICSharpCode.SharpZipLib.Zip
-
 Public Class ZipperTests
     Implements IDisposable
 
