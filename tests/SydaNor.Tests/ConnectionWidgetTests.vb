@@ -311,14 +311,17 @@ Public Class ConnectionWidgetTests
     Public Sub ReportAnErrorStartsWinDumpWhoseReportReachesTheServer()
         Const stKey As String = "HKEY_CURRENT_USER\Software\cc4win"
         Dim stPath As String = Environment.GetEnvironmentVariable("PATH")
-        Dim oUrl As Object = Microsoft.Win32.Registry.GetValue(stKey, "windump_url", Nothing)
+        Dim arrSettings As String() = {"windump_url", "windump_ftp"}
+        Dim arrKept As Object() = arrSettings.Select(Function(st) Microsoft.Win32.Registry.GetValue(stKey, st, Nothing)).ToArray()
         Using wm As New WindowManager(), log As New ProgramLog(), srv As New CCServer(), prog As New SydaNorProgram()
             Dim lstBefore As List(Of Integer) = funWinDumps()
-            ' As the README starts it: the stand-ins of stubs/bin on PATH, the report going to windump_url.
+            ' As the README starts it: the stand-ins of stubs/bin on PATH, the report going to windump_url
+            ' (and, should that fail, by FTP to a closed port of this machine).
             Environment.SetEnvironmentVariable("PATH", Path.GetFullPath(Path.Combine(SydaNorProgram.stFolder, "../../../../../stubs/bin")) & ":" & stPath)
             ' Written to the registry file at once, before WinDump reads it.
             Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\cc4win")
                 key.SetValue("windump_url", "http://" & srv.Site)
+                key.SetValue("windump_ftp", "127.0.0.1:1")
                 key.Flush()
             End Using
             Try
@@ -345,11 +348,13 @@ Public Class ConnectionWidgetTests
                     Process.GetProcessById(nPid).Kill()
                 Next
                 Environment.SetEnvironmentVariable("PATH", stPath)
-                If oUrl Is Nothing Then
-                    Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\cc4win", True).DeleteValue("windump_url", False)
-                Else
-                    Microsoft.Win32.Registry.SetValue(stKey, "windump_url", oUrl)
-                End If
+                For n As Integer = 0 To 1
+                    If arrKept(n) Is Nothing Then
+                        Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\cc4win", True).DeleteValue(arrSettings(n), False)
+                    Else
+                        Microsoft.Win32.Registry.SetValue(stKey, arrSettings(n), arrKept(n))
+                    End If
+                Next
             End Try
         End Using
     End Sub
