@@ -753,8 +753,8 @@ Partial Public Class VoIPHelper
     ''' <summary>
     ''' The body of each queue worker: until blThreadStop, takes the next event of its queue in
     ''' arrival order and hands it to subProcess, sleeping nQueueSleepTime ms while the queue is
-    ''' empty. The queue is read through funQueue on every pass, because Reset replaces the queues. The worker is a background thread, so it never
-    ''' keeps the program from ending.
+    ''' empty. The queue is read through funQueue on every pass, because Reset replaces the queues.
+    ''' The worker is a background thread, so it never keeps the program from ending.
     ''' </summary>
     Private Sub subProcessQueue(Of T)(ByVal funQueue As Func(Of Concurrent.ConcurrentQueue(Of T)), ByVal subProcess As Action(Of T), ByRef fProcessing As Boolean)
         Dim evItem As T = Nothing

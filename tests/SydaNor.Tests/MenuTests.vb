@@ -344,8 +344,7 @@ Friend NotInheritable Class Desk
 
     ''' <summary>Delivers a global hot key's WM_HOTKEY to the window, as Windows does (Linux never does).</summary>
     Public Shared Sub subHotKey(prog As SydaNorProgram, nID As Integer)
-        prog.UI(Sub() GetType(frmMain).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(
-                          prog.frm, {Message.Create(prog.frm.Handle, frmMain.WM_HOTKEY, New IntPtr(nID), IntPtr.Zero)}))
+        prog.WndProc(frmMain.WM_HOTKEY, New IntPtr(nID), IntPtr.Zero)
     End Sub
 
     ''' <summary>Raises one of the tray icon's events (OnClick: the icon; OnBalloonTipClicked: its balloon).</summary>

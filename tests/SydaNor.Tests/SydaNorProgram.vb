@@ -115,6 +115,12 @@ Public Class SydaNorProgram
         UI(Sub() GetType(Windows.Forms.Timer).GetMethod("OnTick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tim, {EventArgs.Empty}))
     End Sub
 
+    ''' <summary>Delivers a window message to the main window's WndProc on its UI thread, as Windows does.</summary>
+    Public Sub WndProc(nMsg As Integer, wParam As IntPtr, lParam As IntPtr)
+        UI(Sub() GetType(SydaNor.frmMain).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(
+                      frm, {Message.Create(frm.Handle, nMsg, wParam, lParam)}))
+    End Sub
+
     ''' <summary>True once fDone (run on the UI thread) answers True within nMs milliseconds.</summary>
     Public Function WaitFor(fDone As Func(Of Boolean), Optional nMs As Integer = 10000) As Boolean
         Dim dtEnd As Date = Date.Now.AddMilliseconds(nMs)

@@ -228,11 +228,10 @@ Public Class VoIPTests
             ' Windows' DBT_DEVICEREMOVECOMPLETE for a USB audio interface (Linux never sends it).
             Dim dev As New SydaNor.frmMain.DEV_BROADCAST_DEVICEINTERFACE With {.dbcc_size = 284, .dbcc_devicetype = 5, .dbcc_classguid = New Byte(15) {},
                 .dbcc_name = "\\?\USB#VID_0D8C&PID_000C#6&1#{65e8773d-8f56-11d0-a3b9-00a0c9223196}".PadRight(128, ChrW(0)).ToCharArray()}
-            Dim p As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(284)
-            Runtime.InteropServices.Marshal.StructureToPtr(dev, p, False)
-            prog.UI(Sub() GetType(SydaNor.frmMain).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(
-                              prog.frm, {Message.Create(prog.frm.Handle, &H219, New IntPtr(&H8004), p)}))
-            Runtime.InteropServices.Marshal.FreeHGlobal(p)
+            Dim p As IntPtr = Marshal.AllocHGlobal(284)
+            Marshal.StructureToPtr(dev, p, False)
+            prog.WndProc(&H219, New IntPtr(&H8004), p)
+            Marshal.FreeHGlobal(p)
             prog.Tick(prog.frm.timCheckDevices)
             Assert.Contains(prog.MessageBoxes, Function(m) m.StartsWith("Audio Device Removal Detection: Your Microphone, Speaker, Ringer device"))
         End Using
