@@ -25,6 +25,7 @@ Public Class frmWinDump
 
             End If
             If Not subStartCapture() Then
+                timSwitchFiles.Enabled = False
                 Exit Sub
             End If
         Else
@@ -110,7 +111,7 @@ Public Class frmWinDump
 
             stArg = "-s 65525"
             stArg += " -w " & Chr(34) & txtOutputFile.Text & Chr(34)
-            stArg += " -i " & clbNetworks.CheckedItems(0).ToString.Substring(0, 1)
+            stArg += " -i " & clbNetworks.CheckedItems(0).ToString.Split("."c)(0)
             If chkVoIP.Checked = True Then
                 stArg += " port 4569 or"
             End If
@@ -239,62 +240,66 @@ Public Class frmWinDump
             Dim dtEndTime As Date = DateTimePickerTo.Value
             'Display properties for each log.
             For Each el As EventLog In elArray
-                Dim nMaxSize As Long = 0
-                wtLogFile.WriteLine()
-                wtLogFile.WriteLine("{0}:", el.LogDisplayName)
-                wtLogFile.WriteLine("  Log name = " & vbTab & vbTab & " {0}", el.Log)
-                wtLogFile.WriteLine("  Number of event log entries = {0}", el.Entries.Count.ToString())
-                ' Has to be done the hard way as currently the system eventlog throws an error when this is accessed.
-                Dim elKey As Microsoft.Win32.RegistryKey = (Microsoft.Win32.Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\EventLog\" & el.Log))
+                Try
+                    Dim nMaxSize As Long = 0
+                    wtLogFile.WriteLine()
+                    wtLogFile.WriteLine("{0}:", el.LogDisplayName)
+                    wtLogFile.WriteLine("  Log name = " & vbTab & vbTab & " {0}", el.Log)
+                    wtLogFile.WriteLine("  Number of event log entries = {0}", el.Entries.Count.ToString())
+                    ' Has to be done the hard way as currently the system eventlog throws an error when this is accessed.
+                    Dim elKey As Microsoft.Win32.RegistryKey = (Microsoft.Win32.Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\EventLog\" & el.Log))
 
-                If (elKey IsNot Nothing) Then
-                    Dim objVar As Object = elKey.GetValue("File")
+                    If (elKey IsNot Nothing) Then
+                        Dim objVar As Object = elKey.GetValue("File")
 
-                    If objVar IsNot Nothing Then
-                        wtLogFile.WriteLine("  Log file path = " & vbTab & " {0}", objVar.ToString())
-                        Dim fiLog As FileInfo = New FileInfo(objVar.ToString())
-                        If (fiLog.Exists) Then
-                            nMaxSize = fiLog.Length \ 1024
-                            If (fiLog.Length Mod 1024) <> 0 Then nMaxSize += 1
-                            wtLogFile.WriteLine("  Current size = " & vbTab & " {0} kilobytes", nMaxSize.ToString())
+                        If objVar IsNot Nothing Then
+                            wtLogFile.WriteLine("  Log file path = " & vbTab & " {0}", objVar.ToString())
+                            Dim fiLog As FileInfo = New FileInfo(objVar.ToString())
+                            If (fiLog.Exists) Then
+                                nMaxSize = fiLog.Length \ 1024
+                                If (fiLog.Length Mod 1024) <> 0 Then nMaxSize += 1
+                                wtLogFile.WriteLine("  Current size = " & vbTab & " {0} kilobytes", nMaxSize.ToString())
+                            End If
+                        Else
+                            wtLogFile.WriteLine("  Log file path = " & vbTab & " <not set>")
                         End If
-                    Else
-                        wtLogFile.WriteLine("  Log file path = " & vbTab & " <not set>")
+
                     End If
+                    nMaxSize = el.MaximumKilobytes
+                    wtLogFile.WriteLine("  Maximum size = " & vbTab & " {0} kilobytes", nMaxSize.ToString())
+                    wtLogFile.WriteLine("  Overflow setting = " & vbTab & " {0}", el.OverflowAction.ToString())
 
-                End If
-                nMaxSize = el.MaximumKilobytes
-                wtLogFile.WriteLine("  Maximum size = " & vbTab & " {0} kilobytes", nMaxSize.ToString())
-                wtLogFile.WriteLine("  Overflow setting = " & vbTab & " {0}", el.OverflowAction.ToString())
+                    Select Case el.OverflowAction
+                        Case OverflowAction.OverwriteOlder
+                            wtLogFile.WriteLine(vbTab & " Entries are retained a minimum of {0} days.", el.MinimumRetentionDays)
+                        Case OverflowAction.DoNotOverwrite
+                            wtLogFile.WriteLine(vbTab & " Older entries are not overwritten.")
+                        Case OverflowAction.OverwriteAsNeeded
+                            wtLogFile.WriteLine(vbTab & " If number of entries equals max size limit, a new event log entry overwrites the oldest entry.")
+                    End Select
 
-                Select Case el.OverflowAction
-                    Case OverflowAction.OverwriteOlder
-                        wtLogFile.WriteLine(vbTab & " Entries are retained a minimum of {0} days.", el.MinimumRetentionDays)
-                    Case OverflowAction.DoNotOverwrite
-                        wtLogFile.WriteLine(vbTab & " Older entries are not overwritten.")
-                    Case OverflowAction.OverwriteAsNeeded
-                        wtLogFile.WriteLine(vbTab & " If number of entries equals max size limit, a new event log entry overwrites the oldest entry.")
-                End Select
-
-                ' Now at this point we have an event log open, search for all entries based on sent in time criteria
-                If (el.Entries.Count > 0) Then
-                    For Each entry As EventLogEntry In el.Entries
+                    ' Now at this point we have an event log open, search for all entries based on sent in time criteria
+                    If (el.Entries.Count > 0) Then
+                        For Each entry As EventLogEntry In el.Entries
 
 
-                        If entry.TimeGenerated >= dtStartTime And entry.TimeGenerated <= dtEndTime Then
-                            ' Date for entry  is in range.
-                            wtLogFile.WriteLine("   entry = {0}", entry.TimeGenerated.ToString("dd-MM-yyyy HH:mm:ss"))
-                            wtLogFile.WriteLine("           {0}", entry.TimeWritten.ToString("dd-MM-yyyy HH:mm:ss"))
-                            wtLogFile.WriteLine("           {0}", entry.Category)
-                            wtLogFile.WriteLine("           {0}", entry.EntryType)
-                            wtLogFile.WriteLine("           {0}", entry.Source)
-                            wtLogFile.WriteLine("           {0}", entry.Index)
-                            wtLogFile.WriteLine("           {0}", entry.Message)
-                            wtLogFile.WriteLine("    ----------")
-                            wtLogFile.WriteLine()
-                        End If
-                    Next
-                End If
+                            If entry.TimeGenerated >= dtStartTime And entry.TimeGenerated <= dtEndTime Then
+                                ' Date for entry  is in range.
+                                wtLogFile.WriteLine("   entry = {0}", entry.TimeGenerated.ToString("dd-MM-yyyy HH:mm:ss"))
+                                wtLogFile.WriteLine("           {0}", entry.TimeWritten.ToString("dd-MM-yyyy HH:mm:ss"))
+                                wtLogFile.WriteLine("           {0}", entry.Category)
+                                wtLogFile.WriteLine("           {0}", entry.EntryType)
+                                wtLogFile.WriteLine("           {0}", entry.Source)
+                                wtLogFile.WriteLine("           {0}", entry.Index)
+                                wtLogFile.WriteLine("           {0}", entry.Message)
+                                wtLogFile.WriteLine("    ----------")
+                                wtLogFile.WriteLine()
+                            End If
+                        Next
+                    End If
+                Catch ex As Exception
+                    wtLogFile.WriteLine("  Failed to read log {0}: {1}", el.Log, ex.Message)
+                End Try
 
             Next
 
@@ -473,7 +478,7 @@ Public Class frmWinDump
 
             txtProgress.Text = txtProgress.Text & vbNewLine & "clean up."
             stCaptureDir = ""
-            stCurrentDir = ""
+            If fRunning = False Then stCurrentDir = ""
             txtProgress.Focus()
             txtProgress.SelectionStart = txtProgress.Text.Length - 1
 
@@ -587,10 +592,12 @@ Public Class frmWinDump
         Try
             response = wr.GetResponse
             stRet = response.StatusCode & ":" & response.StatusDescription & ", "
+            response.Close()
             response = Nothing
 
         Catch exA As Net.WebException
             stRet = CType(exA.Response, Net.HttpWebResponse).StatusCode & ":" & CType(exA.Response, Net.HttpWebResponse).StatusDescription & ", trying to "
+            exA.Response.Close()
         Finally
             wr = Nothing
         End Try
@@ -613,7 +620,7 @@ Public Class frmWinDump
                 E = "http://recordingdownload.example"
             End If
 
-            stURL = E & "/auto_debug_file.asp?bindata=yes&" & "u=" & txtOpID.Text & "&p=" & txtPassword.Text
+            stURL = E & "/auto_debug_file.asp?bindata=yes&" & "u=" & Uri.EscapeDataString(txtOpID.Text) & "&p=" & Uri.EscapeDataString(txtPassword.Text)
 
 
             stResult = HttpUploadFile(stURL, stFile, "file-upload", "application/octet-stream", nvc)
@@ -709,7 +716,7 @@ Public Class frmWinDump
         DateTimePickerFrom.Value = fnow.Subtract(TimeSpan.FromMinutes(cDefEventLogTimeSpanMins))
         DateTimePickerTo.Value = fnow
 
-        DateTimePickerTo.MaxDate = DateTimePickerTo.Value
+        DateTimePickerTo.MaxDate = DateTimePicker.MaximumDateTime
         DateTimePickerFrom.MaxDate = DateTimePickerTo.Value
         DateTimePickerTo.MinDate = fnow.Subtract(TimeSpan.FromDays(30))
         DateTimePickerFrom.MinDate = fnow.Subtract(TimeSpan.FromHours(48))

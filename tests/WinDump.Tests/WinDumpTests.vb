@@ -120,19 +120,30 @@ Public Class WinDumpTests
         lstMade.Add(frm.txtOutputFile.Text.Substring(0, frm.txtOutputFile.Text.LastIndexOf("\")))
     End Sub
 
+    ''' <summary>
+    ''' Puts a tcpdump.exe running stScript first on PATH.
+    ''' </summary>
+    Private Sub subTcpdump(stScript As String)
+        File.WriteAllText(Path.Combine(stFolder, "tcpdump.exe"), "#!/bin/sh" & vbLf & stScript & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(stFolder, "tcpdump.exe")).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", stFolder & ":" & stStubs & ":" & stPath)
+    End Sub
+
     Private Shared Function funRead(stFile As String) As String
         Return If(File.Exists(stFile), Text.Encoding.ASCII.GetString(File.ReadAllBytes(stFile)), "")
     End Function
 
     ''' <summary>
-    ''' Plays SydaNor's part (its event log entry and the VoIP engine's debug file), fills the report
-    ''' fields and clicks Report; returns what the window then shows.
+    ''' Opens the window unless it is open, plays SydaNor's part once it is (its event log entry, then the end
+    ''' time moved up to it, and the VoIP engine's debug file), fills the report fields and clicks Report;
+    ''' returns what the window then shows.
     ''' </summary>
     Private Function funReport(stPassword As String) As String
         Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & Path.Combine(stFolder, "eventlog"))
+        If frm Is Nothing Then subOpen()
         EventLog.WriteEntry("SydaNor", "VoIP registration failed", EventLogEntryType.Error)
+        frm.DateTimePickerTo.Value = Date.Now
         File.WriteAllText(stIaxDebug, "iax debug lines")
-        subOpen()
         frm.txtOpID.Text = "agent1"
         frm.txtPassword.Text = stPassword
         frm.txtNotes.Text = "calls drop after a minute"
@@ -168,13 +179,25 @@ Public Class WinDumpTests
     <Fact>
     Public Sub OnlyLoopbackLeavesStartDisabled()
         ' A machine whose only interface is loopback: the stand-in run in a network namespace of its own.
-        File.WriteAllText(Path.Combine(stFolder, "tcpdump.exe"), "#!/bin/sh" & vbLf & "exec unshare -n '" & stStubs & "/tcpdump.exe' ""$@""" & vbLf)
-        Process.Start("chmod", "+x " & Path.Combine(stFolder, "tcpdump.exe")).WaitForExit()
-        Environment.SetEnvironmentVariable("PATH", stFolder & ":" & stStubs & ":" & stPath)
+        subTcpdump("exec unshare -n '" & stStubs & "/tcpdump.exe' ""$@""")
         subOpen()
         Assert.Equal("Failed to find network devices, only loopback devices available.", frm.txtProgress.Text)
         Assert.Empty(frm.clbNetworks.Items)
         Assert.False(frm.btnStartStop.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub CaptureRunsOnTheChosenInterfaceOfATwoDigitNumber()
+        ' A machine listing twelve interfaces; the capture is asked for on the twelfth.
+        Dim stArgs As String = Path.Combine(stFolder, "args.txt")
+        subTcpdump("if [ ""$1"" = -D ]; then for n in $(seq 12); do printf '%s.eth%s\r\n' $n $n; done; else echo ""$@"" > '" & stArgs & "'; fi")
+        subOpen()
+        frm.clbNetworks.SetItemChecked(0, False)
+        frm.clbNetworks.SetItemChecked(11, True)
+        frm.txtOpID.Text = "agent1"
+        frm.btnStartStop.PerformClick()
+        lstMade.Add(frm.txtOutputFile.Text.Substring(0, frm.txtOutputFile.Text.LastIndexOf("\")))
+        Assert.True(funWaitFor(Function() funRead(stArgs).Contains(" -i 12 port 4569 or port 80 or port 443"), 5000), funRead(stArgs))
     End Sub
 
     <Fact>
@@ -202,7 +225,12 @@ Public Class WinDumpTests
     Public Sub TimerRollsToTheSecondTraceFileAfterThirtyMinutes()
         subOpen()
         subStartOnLoopback(funFreePort().ToString())
+        ' A report made during the capture starts it anew in a folder of its own; the roll stays in that folder.
+        subSetting("windump_url", "http://127.0.0.1:" & funFreePort())
+        subSetting("windump_ftp", "127.0.0.1:" & funFreePort())
+        lstMade.Add(funReport("agent1pw").Split("("c, ")"c)(1))
         Dim stFirst As String = frm.txtOutputFile.Text
+        lstMade.Add(stFirst.Substring(0, stFirst.LastIndexOf("\")))
         GetType(WinDump.frmWinDump).GetField("nTick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, 1799)
         Assert.True(funWaitFor(Function() frm.txtTime.Text.StartsWith("* "), 5000))
         Assert.Equal(stFirst.Replace("\trace1.pcap", "\trace2.pcap"), frm.txtOutputFile.Text)
@@ -221,9 +249,19 @@ Public Class WinDumpTests
     <Fact>
     Public Sub ReportZipsTheDataAndUploadsItOverHttp()
         Dim nPort As Integer = funFreePort()
-        subServe("mono", Path.Combine(stBin, "ccserver.exe") & " " & nPort & " " & Path.Combine(stFolder, "uploads"), nPort)
+        ' The server knows agent1 by a password of characters that a query string gives meanings of their own.
+        Dim stServer As String = Path.Combine(stFolder, "ccserver")
+        Directory.CreateDirectory(stServer)
+        For Each stFile As String In {"ccserver.exe", "cc4win.xml"}
+            File.Copy(Path.Combine(stBin, stFile), Path.Combine(stServer, stFile))
+        Next
+        File.WriteAllText(Path.Combine(stServer, "accounts.txt"), "agent1;agent1 & pw+1;false")
+        subServe("mono", Path.Combine(stServer, "ccserver.exe") & " " & nPort & " " & Path.Combine(stFolder, "uploads"), nPort)
         subSetting("windump_url", "http://127.0.0.1:" & nPort)
-        Dim stProgress As String = funReport("agent1pw")
+        ' One event log that cannot be read: an entry of it is damaged.
+        Directory.CreateDirectory(Path.Combine(stFolder, "eventlog", "Broken"))
+        File.WriteAllText(Path.Combine(stFolder, "eventlog", "Broken", "1.log"), "not an event log entry")
+        Dim stProgress As String = funReport("agent1 & pw+1")
         Assert.Contains("Sending via HTTP .... , result: 200:", stProgress)
         Assert.EndsWith(vbNewLine & "success: sent diags zip to support" & vbNewLine & "clean up.", stProgress)
         Dim stZip As String = Directory.GetFiles(Path.Combine(stFolder, "uploads")).Single()
@@ -231,6 +269,7 @@ Public Class WinDumpTests
         Assert.Equal({"audio.txt", "eventlog.txt", "iax_debug.txt", "netstat1.txt", "netstat2.txt", "netstat3.txt", "notes.txt"}, dictEntries.Keys.OrderBy(Function(k) k).ToArray())
         Assert.Equal("notes: " & vbCrLf & "calls drop after a minute" & vbCrLf, dictEntries("notes.txt"))
         Assert.Contains("VoIP registration failed", dictEntries("eventlog.txt"))
+        Assert.Contains("  Failed to read log Broken: ", dictEntries("eventlog.txt"))
         Assert.StartsWith("netstat -a -n:" & vbCrLf & "Active Internet connections", dictEntries("netstat1.txt"))
         Assert.StartsWith("Audio devices:" & vbCrLf, dictEntries("audio.txt"))
         Assert.Equal("iax debug lines", dictEntries("iax_debug.txt"))
