@@ -13,13 +13,13 @@ Public Class InternetControl
             ' Only WebException is caught. Any other exception reaches the caller.
             wrFirst = WebRequest.Create(strNewAddress).GetResponse()
 
-            ' ASCII decoding turns every byte above 127 into "?".
-            Dim strmReader As StreamReader = New StreamReader(wrFirst.GetResponseStream(), System.Text.Encoding.ASCII)
-            Dim nextline As String = ""
-            While strmReader.Peek >= 0
-                nextline = strmReader.ReadLine()
+            Dim strmReader As StreamReader = New StreamReader(wrFirst.GetResponseStream(), System.Text.Encoding.UTF8)
+            Dim nextline As String = strmReader.ReadLine()
+            ' ReadLine waits for the rest of a response that arrives in parts, and gives Nothing at its end.
+            While nextline IsNot Nothing
                 ' Every line, the last one included, ends in CRLF whatever the server sent.
                 fullText.Append(nextline + vbCrLf)
+                nextline = strmReader.ReadLine()
             End While
             strmReader.Close()
 

@@ -129,9 +129,10 @@ Public Class TraceRoute
 
                     Dim hostInfo As IPHostEntry
                     Try
-                        If reply.Address IsNot Nothing Then
+                        ' The router that answered any of the three probes is the hop.
+                        If currentAddress IsNot Nothing Then
                             Try
-                                hostInfo = Dns.GetHostEntry(reply.Address)
+                                hostInfo = Dns.GetHostEntry(currentAddress)
                             Catch ex As Sockets.SocketException
                                 hostInfo = New IPHostEntry()
                             End Try
@@ -139,10 +140,10 @@ Public Class TraceRoute
                             ' A failed reverse lookup leaves HostName as Nothing. VB's "=" treats
                             ' that as "", so an address never equals it and the result takes the
                             ' form "address:".
-                            If reply.Address.ToString() = hostInfo.HostName Then
-                                TR.ToHost = reply.Address.ToString()
+                            If currentAddress.ToString() = hostInfo.HostName Then
+                                TR.ToHost = currentAddress.ToString()
                             Else
-                                TR.ToHost = reply.Address.ToString() & ":" & hostInfo.HostName
+                                TR.ToHost = currentAddress.ToString() & ":" & hostInfo.HostName
                             End If
                         Else
                             If reply.Status = IPStatus.TimedOut Then
@@ -155,7 +156,7 @@ Public Class TraceRoute
                         If reply.Status = IPStatus.TimedOut Then
                             TR.ToHost = "Request timed out"
                         Else
-                            TR.ToHost = reply.Address.ToString()
+                            TR.ToHost = currentAddress.ToString()
                         End If
                     End Try
                     result.Add(TR)
@@ -229,13 +230,15 @@ Public Class TraceRoute
                     End If
 
                     Try
-                        If reply.Address IsNot Nothing Then
+                        If currentAddress IsNot Nothing Then
                             Try
-                                hostInfo = Dns.GetHostEntry(reply.Address)
+                                hostInfo = Dns.GetHostEntry(currentAddress)
                             Catch ex As Sockets.SocketException
                                 hostInfo = New IPHostEntry()
                             End Try
-                            hostName = hostInfo.HostName ' Might be an empty string.
+                            hostName = hostInfo.HostName
+                            ' Without a name from the reverse lookup the hop shows its address.
+                            If hostName = "" Then hostName = currentAddress.ToString()
                         Else
                             hostName = ""
                         End If
@@ -247,17 +250,17 @@ Public Class TraceRoute
                         End If
                     End Try
 
-                    Dim strA = If(reply.Address Is Nothing, "", reply.Address.ToString())
+                    Dim strA = If(currentAddress Is Nothing, "", currentAddress.ToString())
 
                     If hostName = "" Then
-                        ' An empty name covers a missing reply address. A time above the 5000 ms
+                        ' An empty name means no probe got a reply address. A time above the 5000 ms
                         ' probe timeout prints as "*".
                         sb.AppendLine(String.Format("{0}" & vbTab & "{1} ms" & vbTab & "{2} ms" & vbTab & "{3} ms" & vbTab & "Request timed out.", i, IIf(t1 > 5000, "*", t1), IIf(t2 > 5000, "*", t2), IIf(t3 > 5000, "*", t3)))
                     ElseIf strA = hostName Then
-                        sb.AppendLine(String.Format("{0}" & vbTab & "{1} ms" & vbTab & "{2} ms" & vbTab & "{3} ms" & vbTab & "{4}", i, t1, t2, t3, reply.Address))
+                        sb.AppendLine(String.Format("{0}" & vbTab & "{1} ms" & vbTab & "{2} ms" & vbTab & "{3} ms" & vbTab & "{4}", i, t1, t2, t3, currentAddress))
                     Else
                         ' The name is printed first, with the address in brackets after it.
-                        sb.AppendLine(String.Format("{0}" & vbTab & "{1} ms" & vbTab & "{2} ms" & vbTab & "{3} ms" & vbTab & "{5} [{4}]", i, t1, t2, t3, reply.Address, hostName))
+                        sb.AppendLine(String.Format("{0}" & vbTab & "{1} ms" & vbTab & "{2} ms" & vbTab & "{3} ms" & vbTab & "{5} [{4}]", i, t1, t2, t3, currentAddress, hostName))
                     End If
 
                     If reply.Status = IPStatus.Success Then

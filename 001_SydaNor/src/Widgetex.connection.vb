@@ -255,6 +255,7 @@ CloseAfterMessage:
     End Sub 'subRollup
 
     Public Sub subRolldown()
+        Dim fWasExpanded As Boolean = blExpanded
         lblHeartbeat.Visible = False
         pbxClose.Visible = True
         btnEndSession.Visible = True
@@ -289,7 +290,7 @@ CloseAfterMessage:
             S.frmMain.LoginStuff1.Top = nMaxHeight
             S.frmMain.LoginStuff1.Size = S.frmMain.LoginStuff1.BackgroundImage.Size
         End If
-        If S.frmMain.LoginStuff1.Visible = True And MenuStrip1.Visible = False Then
+        If S.frmMain.LoginStuff1.Visible = True And MenuStrip1.Visible = False And Not fWasExpanded Then
             Dim tmpSize As Size
             tmpSize = S.frmMain.Size
             tmpSize.Height += nMaxHeight
@@ -522,7 +523,8 @@ CloseAfterMessage:
             If lstTraceRouteThreads.Count > 0 Then
 
 
-                For Each threadItem As System.Threading.Thread In lstTraceRouteThreads
+                ' A copy, as each thread that ends takes itself off the list.
+                For Each threadItem As System.Threading.Thread In lstTraceRouteThreads.ToArray()
                     threadItem.Abort()
                 Next
                 lstTraceRouteThreads.Clear()

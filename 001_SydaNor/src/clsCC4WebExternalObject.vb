@@ -154,7 +154,7 @@ Public Class clsCC4WebExternalObject
     Friend Function CreateWidget(ByVal WidgetID As Integer, ByVal Action As String, ByVal WidgetTypeValue1 As String, ByVal value2 As String, ByVal value3 As String, ByVal value4 As String, ByVal value5 As String, ByVal value6 As String, ByVal value7 As String, ByVal value8 As String, ByVal value9 As String, ByVal value10 As String, ByVal value11 As String, ByVal value12 As String, ByVal value13 As String) As IWidgetExtension
         'allow flash to create the widgets because it knows them best
 
-        If Action <> "create" Then Exit Function
+        If Action.ToLower <> "create" Then Exit Function
         Dim Temp As IWidgetExtension
         Dim ArrayTemp() As String
         Dim Index As Integer
@@ -276,6 +276,7 @@ Public Class clsCC4WebExternalObject
             If My.Settings.Width > 0 Then Width = My.Settings.Width
             If My.Settings.Height > 0 Then Height = My.Settings.Height
         End If
+        If Left = 0 And Top = 0 And Width = 0 And Height = 0 Then Exit Sub
 
         Try
             frmMain.Size = New System.Drawing.Size(Width, Height)
@@ -283,6 +284,8 @@ Public Class clsCC4WebExternalObject
                 frmMain.Location = New Point(Left, Top)
             Else
                 frmMain.StartPosition = FormStartPosition.CenterScreen
+                ' The start position only counts before the window shows, so it is centred here too.
+                frmMain.Location = New Point(My.Computer.Screen.Bounds.Left + (My.Computer.Screen.Bounds.Width - frmMain.Width) \ 2, My.Computer.Screen.Bounds.Top + (My.Computer.Screen.Bounds.Height - frmMain.Height) \ 2)
             End If
         Catch Ex As Exception
             S.frmMain.LogEvent("SydaNor", ":MoveWindow " & Ex.Message & vbNewLine, EventLogEntryType.Error)

@@ -17,9 +17,8 @@ Public Class ctrlSideMenu
     Private Sub pbAdvanced_Click(sender As Object, e As EventArgs) Handles pbAdvanced.Click
         ' Load disables this menu, so it stays unusable until this button has been clicked once.
         Me.mnuAdvanced.Enabled = True
-        ' The button's location inside this control is used as the point on the main form, which
-        ' lines up because this control sits at Left 0.
-        Me.mnuAdvanced.Show(S.frmMain, pbAdvanced.Location)
+        ' The button's location is measured from this control, so the menu is shown on it.
+        Me.mnuAdvanced.Show(Me, pbAdvanced.Location)
         Call subRollin()
     End Sub
 
@@ -224,32 +223,32 @@ Public Class ctrlSideMenu
         End Try
     End Sub
     Private Sub pbRefresh_MouseHover(sender As Object, e As EventArgs) Handles pbRefresh.MouseHover
-        Dim toolTip1 As New ToolTip()
+        Static toolTip1 As New ToolTip()
         toolTip1.SetToolTip(Me.pbRefresh, "Refresh Application Screen")
     End Sub
     Private Sub pbSignOut_MouseHover(sender As Object, e As EventArgs) Handles pbSignOut.MouseHover
-        Dim toolTip1 As New ToolTip()
+        Static toolTip1 As New ToolTip()
         toolTip1.SetToolTip(Me.pbSignOut, "Sign out and close application")
     End Sub
     Private Sub pbAdvanced_MouseHover(sender As Object, e As EventArgs) Handles pbAdvanced.MouseHover
-        Dim toolTip1 As New ToolTip()
+        Static toolTip1 As New ToolTip()
         toolTip1.SetToolTip(Me.pbAdvanced, "Advanced options")
     End Sub
     Private Sub pbHelp_MouseHover(sender As Object, e As EventArgs) Handles pbHelp.MouseHover
-        Dim toolTip1 As New ToolTip()
+        Static toolTip1 As New ToolTip()
         toolTip1.SetToolTip(Me.pbHelp, "Launch Help window")
     End Sub
     Private Sub pbAbout_MouseHover(sender As Object, e As EventArgs) Handles pbAbout.MouseHover
-        Dim toolTip1 As New ToolTip()
+        Static toolTip1 As New ToolTip()
         toolTip1.SetToolTip(Me.pbAbout, "About")
     End Sub
 
     Private Sub pbVolume_MouseHover(sender As Object, e As EventArgs) Handles pbVolume.MouseHover
-        Dim toolTip1 As New ToolTip()
+        Static toolTip1 As New ToolTip()
         toolTip1.SetToolTip(Me.pbVolume, "VoIP Volume control")
     End Sub
     Private Sub pbCloseMenu_MouseHover(sender As Object, e As EventArgs) Handles pbCloseMenu.MouseHover
-        Dim toolTip1 As New ToolTip()
+        Static toolTip1 As New ToolTip()
         toolTip1.SetToolTip(Me.pbCloseMenu, "Close Toolbar")
     End Sub
 
@@ -266,11 +265,11 @@ Public Class ctrlSideMenu
     End Sub
 
     Private Sub pbAnswer_MouseHover(sender As Object, e As EventArgs) Handles pbAnswer.MouseHover
-        Dim toolTip1 As New ToolTip()
+        Static toolTip1 As New ToolTip()
         toolTip1.SetToolTip(Me.pbAnswer, "Emergency Answer")
     End Sub
     Private Sub pbHangup_MouseHover(sender As Object, e As EventArgs) Handles pbHangup.MouseHover
-        Dim toolTip1 As New ToolTip()
+        Static toolTip1 As New ToolTip()
         toolTip1.SetToolTip(Me.pbHangup, "Emergency Hangup")
     End Sub
 

@@ -14,6 +14,8 @@ Public Class frmCustomZoom
     End Property
     Public fSave As Boolean = False
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
+        ' OK takes only a whole number; other text leaves the dialog open.
+        If Not Integer.TryParse(txtPercent.Text, Nothing) Then Exit Sub
         fSave = True
         ' A DialogResult ends ShowDialog without disposing the form, so fSave and Percent stay
         ' readable afterwards.

@@ -271,7 +271,7 @@ Partial Public Class frmMain
             blStop = funGetJSVariableInteger("intPendingCommands", True, False)
             stButtonPressed = Convert.ToString(funRunJSFunction("subWaitingCommandsToSend", 0, "", "", "", ""))
 
-            If stButtonPressed <> "0|" And blStop = 0 Then
+            If stButtonPressed <> "" And stButtonPressed <> "0|" And blStop = 0 Then
                 ' the the number of commands waiting is giving as a string in front of the command being completed
                 ' because we have only loaded in one at a time and we already have the top one
                 blStop = CInt(stButtonPressed.Substring(0, stButtonPressed.IndexOf("|")))

@@ -41,7 +41,7 @@ Partial Public Class frmMain
                 If S.CurrentLoginURL.Length > 0 Then
                     ' A current URL that starts with the starting URL is shown alone. Otherwise
                     ' the starting URL follows in brackets on a new line.
-                    If S.CurrentLoginURL.Substring(0, S.StartingLoginURL.Length) = S.StartingLoginURL Then
+                    If S.CurrentLoginURL.StartsWith(S.StartingLoginURL) Then
                         ' URLs over 40 characters are cut at their last "/".
                         If S.CurrentLoginURL.Length > 40 Then
                             ' The suffix is " B" plus the backup position when a backup URL is in
@@ -52,7 +52,7 @@ Partial Public Class frmMain
                         End If
                     Else
                         If S.CurrentLoginURL.Length > 40 Then
-                            ab.LabelLoginSite = S.CurrentLoginURL.Substring(0, S.CurrentLoginURL.LastIndexOf("/") - 1) & vbCrLf & "(" & S.StartingLoginURL & ")" & IIf(S.UsingBackupURL, " B" + S.LoginBackupURLPos.ToString(), " " + S.LoginURLPos.ToString())
+                            ab.LabelLoginSite = S.CurrentLoginURL.Substring(0, S.CurrentLoginURL.LastIndexOf("/")) & vbCrLf & "(" & S.StartingLoginURL & ")" & IIf(S.UsingBackupURL, " B" + S.LoginBackupURLPos.ToString(), " " + S.LoginURLPos.ToString())
                         Else
                             ab.LabelLoginSite = S.CurrentLoginURL & vbCrLf & " (" & S.StartingLoginURL & ")" & IIf(S.UsingBackupURL, " B" + S.LoginBackupURLPos.ToString(), " " + S.LoginURLPos.ToString())
                         End If

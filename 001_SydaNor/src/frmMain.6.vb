@@ -151,11 +151,11 @@ Partial Public Class frmMain
 
                 If GetLastInputInfo(lInfo) Then
 
-                    ' Environment.TickCount turns negative after about 24.9 days of uptime, so
-                    ' masking off the sign bit keeps it non-negative before the subtraction. Both
-                    ' values are milliseconds; TickCount 90000 and dwTime 30000 give 60000 ms
-                    ' idle.
-                    nIdleTime = (Environment.TickCount And Int32.MaxValue) - lInfo.dwTime
+                    ' Environment.TickCount and dwTime are the same 32-bit tick count, and both
+                    ' turn negative after about 24.9 days of uptime, so the difference is taken
+                    ' modulo 2^32. Both values are milliseconds; TickCount 90000 and dwTime 30000
+                    ' give 60000 ms idle.
+                    nIdleTime = (CLng(Environment.TickCount) - lInfo.dwTime) And UInt32.MaxValue
 
                     ' The break is dispatched once per idle spell. bIdle blocks repeats on later
                     ' ticks, and only OperatorState 1 qualifies. An idle time exactly equal to
@@ -314,8 +314,8 @@ Partial Public Class frmMain
         Try
             'what if style is empty?
             strStyle = WebBrowser1.Document.Body.Style
-            ' A body with no style string gets no zoom.
-            If strStyle Is Nothing Then Exit Sub
+            ' A body with no style string gets the zoom as its only style.
+            If strStyle Is Nothing Then strStyle = ""
             Dim nIndex As Int32 = strStyle.IndexOf("zoom: ", StringComparison.InvariantCultureIgnoreCase)
             If nIndex > -1 Then
                 Dim nEnd As Int32 = strStyle.IndexOf("%", nIndex)

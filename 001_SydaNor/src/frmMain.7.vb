@@ -461,8 +461,8 @@ skipFail:
         End If
 
         If Not fSwitchReturned Then
-            'IF WE DIDNT ASK IF WE WANTED TO SWITCH BACK
-            fAskEmergencySwitchAfterCall = False
+            'IF WE DIDNT ASK IF WE WANTED TO SWITCH BACK (A QUESTION PUT OFF UNTIL THE CALL ENDS STAYS)
+            If Not S.VoipHelper.InCall Then fAskEmergencySwitchAfterCall = False
             LoginStuff1.DoLoginViaEmergencyURL(True)
         End If
 
@@ -607,6 +607,7 @@ skipFail:
 
         If hDevNotify = IntPtr.Zero Then
             MsgBox("RegisterDeviceNotification failed: " & Err.LastDllError, MsgBoxStyle.SystemModal Or MsgBoxStyle.MsgBoxSetForeground)
+            Marshal.FreeHGlobal(devBroadcastDeviceInterface)
             DoRegisterDeviceInterface = False
         Else
             Marshal.FreeHGlobal(devBroadcastDeviceInterface)

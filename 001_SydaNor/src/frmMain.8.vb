@@ -44,6 +44,7 @@ Partial Public Class frmMain
                             strName = value.ToString
                         End If
                     End If
+                    objRegistryKey.Close()
                 End If
             End If
 

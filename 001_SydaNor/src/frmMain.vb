@@ -125,7 +125,7 @@ Partial Public Class frmMain
     ''' minus dwTime: 120000 - 90000 = 30 seconds. Both values wrap after about 49.7 days.
     ''' </summary>
     Public Declare Auto Function GetLastInputInfo Lib "user32.dll" (ByRef plii As LASTINPUTINFO) As Boolean
-    Private Declare Auto Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Long
+    Private Declare Auto Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Integer
     Private Declare Auto Function ShowWindow Lib "user32.dll" (ByVal hwnd As IntPtr, ByVal nCmdShow As ShowWindowCommands) As Boolean
 
     ''' <summary>
@@ -135,7 +135,7 @@ Partial Public Class frmMain
     Public Shared Function UnregisterDeviceNotification(ByVal Handle As IntPtr) As Boolean
     End Function
 
-    Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vkey As Long) As Integer
+    Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vkey As Integer) As Integer
     'WM_HOTKEY for hotkey
     ''' <summary>
     ''' This returns False when the key combination is already registered elsewhere. The id must be

@@ -636,13 +636,13 @@ Partial Public Class widgetex_VoIPphone
             ' The number is recorded before the second-call check, so it is kept even for a call
             ' that gets rejected.
             stLastNumber = rnumber
-            ' A ringing event for a different number during a call is dropped: call 0 is selected
-            ' and dumped, and nothing is sent to the web side. The same number ringing again
-            ' passes through.
+            ' A ringing event for a different number during a call is dropped: the ringing call is
+            ' selected and dumped, and nothing is sent to the web side. The same number ringing
+            ' again passes through.
             If S.VoipHelper.InCall And (state And IAXC_CALL_STATE_RINGING) = IAXC_CALL_STATE_RINGING And S.VoipHelper.CallID <> rnumber Then
                 ' already in a call, reject the second one
                 If (state And IAXC_CALL_STATE_RINGING) = IAXC_CALL_STATE_RINGING Then
-                    ptrVoIP.IAXC_select_call(0)
+                    ptrVoIP.IAXC_select_call(callNo)
                     ptrVoIP.IAXC_dump_call()
                     nRejectedCalls += 1
                 End If
@@ -2052,8 +2052,8 @@ ErrorHandler:
             Dim newRegistrations(Registrations.Length - 1) As RegistrationDetails
             nRemoves = 0
             nLen = 0
-            ' Entries marked remove are left out of the copy. Those that hold a RegNumber are
-            ' unregistered first, and only those are counted in nRemoves for the final size.
+            ' Entries marked remove are left out of the copy, and counted in nRemoves for the final
+            ' size. Those that hold a RegNumber are unregistered first.
             For nArrayPosition = LBound(Registrations) To UBound(Registrations)
                 If Registrations(nArrayPosition).enumState = RegistrationState.remove Then
                     If Registrations(nArrayPosition).RegNumber > 0 Then
@@ -2071,8 +2071,8 @@ ErrorHandler:
                         End If
                         Registrations(nArrayPosition).RegNumber = 0
                         Registrations(nArrayPosition).LastResult = -999
-                        nRemoves += 1
                     End If
+                    nRemoves += 1
                 Else
                     newRegistrations(nLen) = Registrations(nArrayPosition)
                     nLen += 1
@@ -2697,7 +2697,7 @@ ErrorHandler:
             If stAsterisk.Length = 2 Then
                 If stAsterisk(1) <> "0.0.0.0" And stAsterisk(1) <> "" Then
                     retnumb = ptrVoIP.IAXC_call(phoneNumber)
-                    If retnumb <= 0 Then
+                    If retnumb >= 0 Then
                         ptrVoIP.IAXC_select_call(retnumb)
                     End If
                 Else

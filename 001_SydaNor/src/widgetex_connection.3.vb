@@ -75,9 +75,7 @@ Partial Public Class widgetex_connection
             ' (yellow) and nLevel 2 gives at least 6 (red).
             intPing = IIf(S.VoipHelper.nLevel * 3 > intPing, S.VoipHelper.nLevel * 3, intPing)
         Else
-            ' Without a VoIP helper the level is forced to 0, so the icon shows green whatever the
-            ' checks above found.
-            intPing = 0
+            ' Without a VoIP helper there is no VoIP level, and the checks above stand.
         End If
 
         ' Folds the step into a triangle wave running from 255 down to 128 and back, so the 32

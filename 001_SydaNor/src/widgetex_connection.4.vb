@@ -147,9 +147,8 @@ Partial Public Class widgetex_connection
             Return
         End If
         Me.mnuRefreshStages.Enabled = True
-        ' The menu is shown on S.frmMain at the button's Location, which is measured from the
-        ' button's own parent.
-        Me.mnuRefreshStages.Show(S.frmMain, Me.pbRefresh.Location)
+        ' The menu is shown on this widget, from which the button's Location is measured.
+        Me.mnuRefreshStages.Show(Me, Me.pbRefresh.Location)
     End Sub
     Private Sub pbAdvanced_Click(sender As Object, e As EventArgs) Handles pbAdvanced.Click
         ' The advanced menu has two copies of the design and snapshot items (with and without the
@@ -174,7 +173,7 @@ Partial Public Class widgetex_connection
         ' The menu is enabled again on every open, so any disabling done elsewhere does not last
         ' past the next click.
         Me.mnuAdvanced.Enabled = True
-        Me.mnuAdvanced.Show(S.frmMain, Me.pbAdvanced.Location)
+        Me.mnuAdvanced.Show(Me, Me.pbAdvanced.Location)
     End Sub
 
     Private Sub pbVolume_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbVolume.Click
@@ -229,8 +228,8 @@ Partial Public Class widgetex_connection
         pbRefresh.Image = My.Resources.refresh_d
     End Sub
     Private Sub pbRefresh_MouseHover(sender As Object, e As EventArgs) Handles pbRefresh.MouseHover
-        ''create new instance of tooltip
-        Dim ToolTip1 As New ToolTip
+        ''the tooltip is made on the first hover and kept
+        Static ToolTip1 As New ToolTip
         ''create tooltip for refresh button
         ToolTip1.SetToolTip(pbRefresh, "Refresh Application Screen")
     End Sub
@@ -238,8 +237,8 @@ Partial Public Class widgetex_connection
         pbSignOut.Image = My.Resources.log_out_d
     End Sub
     Private Sub pbSignOut_MouseHover(sender As Object, e As EventArgs) Handles pbSignOut.MouseHover
-        ''create new instance of tooltip
-        Dim ToolTip1 As New ToolTip
+        ''the tooltip is made on the first hover and kept
+        Static ToolTip1 As New ToolTip
         ''create tooltip for signout button
         ToolTip1.SetToolTip(pbSignOut, "Sign out and close application")
     End Sub
@@ -247,8 +246,8 @@ Partial Public Class widgetex_connection
         pbAdvanced.Image = My.Resources.advance_d
     End Sub
     Private Sub pbAdvanced_MouseHover(sender As Object, e As EventArgs) Handles pbAdvanced.MouseHover
-        ''create new instance of tooltip
-        Dim ToolTip1 As New ToolTip
+        ''the tooltip is made on the first hover and kept
+        Static ToolTip1 As New ToolTip
         ''create tooltip for advanced button
         ToolTip1.SetToolTip(pbAdvanced, "Advanced options")
     End Sub
@@ -262,8 +261,8 @@ Partial Public Class widgetex_connection
         pbHelp.Image = My.Resources.help_d
     End Sub
     Private Sub pbHelp_MouseHover(sender As Object, e As EventArgs) Handles pbHelp.MouseHover
-        ''create new instance of tooltip
-        Dim ToolTip1 As New ToolTip
+        ''the tooltip is made on the first hover and kept
+        Static ToolTip1 As New ToolTip
         ''create tooltip for help button
         ToolTip1.SetToolTip(pbHelp, "Launch Help window")
     End Sub
@@ -271,8 +270,8 @@ Partial Public Class widgetex_connection
         pbAbout.Image = My.Resources.about_d
     End Sub
     Private Sub pbAbout_MouseHover(sender As Object, e As EventArgs) Handles pbAbout.MouseHover
-        ''create new instance of tooltip
-        Dim ToolTip1 As New ToolTip
+        ''the tooltip is made on the first hover and kept
+        Static ToolTip1 As New ToolTip
         ''create tooltip for about button
         ToolTip1.SetToolTip(pbAbout, "About")
     End Sub
@@ -280,8 +279,8 @@ Partial Public Class widgetex_connection
         pbVolume.Image = My.Resources.volume_d
     End Sub
     Private Sub pbVolume_MouseHover(sender As Object, e As EventArgs) Handles pbVolume.MouseHover
-        ''create new instance of tooltip
-        Dim ToolTip1 As New ToolTip
+        ''the tooltip is made on the first hover and kept
+        Static ToolTip1 As New ToolTip
         ''create tooltip for volume button
         ToolTip1.SetToolTip(pbVolume, "VoIP Volume control")
     End Sub
@@ -289,8 +288,8 @@ Partial Public Class widgetex_connection
         pbAnswer.Image = My.Resources.answer_d
     End Sub
     Private Sub pbAnswer_MouseHover(sender As Object, e As EventArgs) Handles pbAnswer.MouseHover
-        ''create new instance of tooltip
-        Dim ToolTip1 As New ToolTip
+        ''the tooltip is made on the first hover and kept
+        Static ToolTip1 As New ToolTip
         ''create tooltip for answer button
         ToolTip1.SetToolTip(pbAnswer, "Emergency Answer")
     End Sub
@@ -298,8 +297,8 @@ Partial Public Class widgetex_connection
         pbHangup.Image = My.Resources.hangup_d
     End Sub
     Private Sub pbHangup_MouseHover(sender As Object, e As EventArgs) Handles pbHangup.MouseHover
-        ''create new instance of tooltip
-        Dim ToolTip1 As New ToolTip
+        ''the tooltip is made on the first hover and kept
+        Static ToolTip1 As New ToolTip
         ''create tooltip for hangup button
         ToolTip1.SetToolTip(pbHangup, "Emergency Hangup")
     End Sub
@@ -357,8 +356,8 @@ Partial Public Class widgetex_connection
         pbEmergencyMode.Image = My.Resources.emergency_mode_d
     End Sub
     Private Sub pbEmergencyMode_MouseHover(sender As Object, e As EventArgs) Handles pbEmergencyMode.MouseHover
-        ''create new instance of tooltip
-        Dim ToolTip1 As New ToolTip
+        ''the tooltip is made on the first hover and kept
+        Static ToolTip1 As New ToolTip
         ''create tooltip for Emergency Mode button
         ToolTip1.SetToolTip(pbEmergencyMode, "Enter Emergency Mode")
     End Sub

@@ -132,15 +132,21 @@ Public Class Zipper
     Public Function ZipFolder(ByVal stZipFileName As String, ByVal stFolder As String) As Integer
 
         Create(stZipFileName)
-        AddFolder(stFolder, "", "")
-        Close()
+        Try
+            AddFolder(stFolder, "", "")
+        Finally
+            Close()
+        End Try
 
     End Function
     Public Function Zipfile(ByVal stZipFileName As String, ByVal stFile As String) As Integer
 
         Create(stZipFileName)
-        AddFile(stFile)
-        Close()
+        Try
+            AddFile(stFile)
+        Finally
+            Close()
+        End Try
 
     End Function
     Public Function Close() As Integer

@@ -66,21 +66,22 @@ int32_t UnregisterDeviceNotification(void *handle)
     return handle != 0;
 }
 
-/* LASTINPUTINFO: cbSize, dwTime (tick count of the last input: now, as no idle time is seen). */
+/* LASTINPUTINFO: cbSize, dwTime (tick count of the last input: now, as no idle time is seen).
+   The tick count is read from the coarse clock that Mono's Environment.TickCount reads. */
 int32_t GetLastInputInfo(int32_t *plii)
 {
     struct timespec ts;
-    clock_gettime(CLOCK_MONOTONIC, &ts);
+    clock_gettime(CLOCK_MONOTONIC_COARSE, &ts);
     plii[1] = (int32_t)(ts.tv_sec * 1000 + ts.tv_nsec / 1000000);
     return 1;
 }
 
-int32_t GetAsyncKeyState(int64_t vkey)
+int32_t GetAsyncKeyState(int32_t vkey)
 {
     return 0;
 }
 
-int64_t SetForegroundWindow(void *hwnd)
+int32_t SetForegroundWindow(void *hwnd)
 {
     return 1;
 }

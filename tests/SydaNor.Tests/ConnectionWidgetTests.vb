@@ -204,6 +204,19 @@ Public Class ConnectionWidgetTests
     End Sub
 
     <Fact>
+    Public Sub OnTheSignInPanelASecondClickKeepsTheWindowsHeight()
+        Using prog As New SydaNorProgram()
+            Dim w As widgetex_connection = prog.UI(Function() S.ConnectionWidget)
+            prog.Click(w, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 1, 0))
+            Assert.True(prog.WaitFor(Function() w.blExpanded))
+            Dim nHeight As Integer = prog.UI(Function() prog.frm.Height)
+            prog.Click(w, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 1, 0))
+            Assert.True(prog.Returned())
+            Assert.Equal(nHeight, prog.UI(Function() prog.frm.Height))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RefreshStagesStopTheTimersAndStageThreeReloadsTheConsole()
         Using log As New ProgramLog(), server As New CCServer(), prog As SydaNorProgram = SydaNorProgram.SignedIn(server)
             Dim w As widgetex_connection = prog.UI(Function() S.ConnectionWidget)

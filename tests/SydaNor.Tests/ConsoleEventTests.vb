@@ -57,6 +57,9 @@ Public Class ConsoleEventTests
                     End Sub)
             prog.Send(0, "placement", "40", "30", "700", "500")
             Assert.Equal(New Drawing.Rectangle(40, 30, 700, 500), prog.UI(Function() prog.frm.Bounds))
+            ' All zeros leave the window as it is.
+            prog.Send(0, "placement", "0", "0", "0", "0")
+            Assert.Equal(New Drawing.Rectangle(40, 30, 700, 500), prog.UI(Function() prog.frm.Bounds))
             prog.UI(Sub()
                         SydaNor.My.MySettings.Default.Left = 60 : SydaNor.My.MySettings.Default.Top = 50
                         SydaNor.My.MySettings.Default.Width = 650 : SydaNor.My.MySettings.Default.Height = 480

@@ -48,6 +48,12 @@ Public Class MenuTests
             prog.UI(Sub() f.mnuZoom150.PerformClick())
             Dim dlg = prog.Dialog(Of frmCustomZoom)(Sub() f.mnuZoomCustom.PerformClick())
             Assert.Equal("150", prog.UI(Function() dlg.txtPercent.Text))
+            ' OK refuses a percent that is no number and leaves the dialog open.
+            Assert.False(prog.UI(Function()
+                                     dlg.txtPercent.Text = ""
+                                     dlg.btnOk.PerformClick()
+                                     Return dlg.fSave OrElse dlg.DialogResult <> DialogResult.None
+                                 End Function))
             prog.UI(Sub() dlg.txtPercent.Text = "90")
             ' The bar is upside down: 90% is 400 - 90 from its top.
             Assert.Equal(310, prog.UI(Function() dlg.vsbPercent.Value))
