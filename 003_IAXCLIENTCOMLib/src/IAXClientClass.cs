@@ -9,7 +9,7 @@ namespace IAXCLIENTCOMLib
     /// </summary>
     [global::System.Runtime.InteropServices.ComImportAttribute()]
     [global::System.Runtime.InteropServices.GuidAttribute("B6403A58-DE0C-4408-BC22-49F10E0361E1")]
-    [global::System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(2)))]
+    [global::System.Runtime.InteropServices.TypeLibTypeAttribute(global::System.Runtime.InteropServices.TypeLibTypeFlags.FCanCreate)]
     [global::System.Runtime.InteropServices.ClassInterfaceAttribute(global::System.Runtime.InteropServices.ClassInterfaceType.None)]
     [global::System.Runtime.InteropServices.ComSourceInterfacesAttribute("IAXCLIENTCOMLib.IIAXClientEvent\0\0")]
     public class IAXClientClass : IIAXClient, IAXClient, IIAXClientEvent_Event

@@ -31,12 +31,9 @@ namespace IAXCLIENTCOMLib
 		/// </summary>
 		private void Init()
 		{
-			IConnectionPoint tmp = null;
-			Guid ng = new Guid(new byte[] { 0xbe, 0x1e, 0x26, 0x35, 0x2d, 0x40, 0xad, 0x43, 0x91, 0x87, 0x51, 0x6f, 0x9, 0x8d, 0x19, 0x26 });
-			// Looks up the connection point for the event interface identified by this IID. The
-			// result is kept only through tmp.
-			m_ConnectionPointContainer.FindConnectionPoint( ref ng , out tmp );
-			m_ConnectionPoint = tmp;
+			Guid iid = typeof(IIAXClientEvent).GUID;
+			// Looks up the connection point for the event interface identified by this IID.
+			m_ConnectionPointContainer.FindConnectionPoint( ref iid , out m_ConnectionPoint );
 
 			// A fresh list replaces any old one. This is safe because Init only runs while
 			// m_ConnectionPoint is null, which happens before the first add and after the last
