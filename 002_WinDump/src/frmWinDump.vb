@@ -24,7 +24,7 @@ Public Class frmWinDump
                 Exit Sub
 
             End If
-            If Not subStartCapture() Then
+            If Not funStartCapture() Then
                 timSwitchFiles.Enabled = False
                 Exit Sub
             End If
@@ -63,7 +63,7 @@ Public Class frmWinDump
 
         End If
     End Sub
-    Private Function subStartCapture(Optional fResetTime As Boolean = True) As Boolean
+    Private Function funStartCapture(Optional fResetTime As Boolean = True) As Boolean
 
         Dim fRetval As Boolean = False
         Dim stArg As String
@@ -345,8 +345,7 @@ Public Class frmWinDump
             End If
 
             If String.IsNullOrEmpty(stCurrentDir) Then
-                Dim stTempDir As String = System.IO.Path.GetTempPath()
-                stCurrentDir = stTempDir & Date.Now.ToString("dd-MM-yyyy_HH_mm_ss")
+                stCurrentDir = System.IO.Path.GetTempPath() & Date.Now.ToString("dd-MM-yyyy_HH_mm_ss")
                 IO.Directory.CreateDirectory(stCurrentDir)
                 stCaptureDir = stCurrentDir
             End If
@@ -360,7 +359,7 @@ Public Class frmWinDump
                     txtProgress.Text = "Starting new capture."
                 End If
 
-                subStartCapture()
+                funStartCapture()
 
             End If
             txtProgress.Text = txtProgress.Text & " - Collecting Data 1 "
@@ -447,8 +446,8 @@ Public Class frmWinDump
             Me.Update()
 
             ' Zip it all up and send it to support
-            Dim objDisp As Object = funZipIt(stCaptureDir)
-            If objDisp = "" Then
+            Dim objZipFile As Object = funZipIt(stCaptureDir)
+            If objZipFile = "" Then
                 Me.Cursor = Cursors.Default
                 Exit Sub
             Else
@@ -456,22 +455,22 @@ Public Class frmWinDump
                 txtProgress.Text = txtProgress.Text & "Sending via HTTP .... "
                 Me.Update()
 
-                Dim fHttpUploadSuccess As Boolean = funHTTPIt(objDisp)
+                Dim fHttpUploadSuccess As Boolean = funHTTPIt(objZipFile)
 
                 If fHttpUploadSuccess = False Then
                     txtProgress.Text = txtProgress.Text & "Sending via FTP .... "
                     Me.Update()
-                    If funFTPIt(objDisp) = True Then
-                        IO.File.Delete(objDisp)
+                    If funFTPIt(objZipFile) = True Then
+                        IO.File.Delete(objZipFile)
                         txtProgress.Text = txtProgress.Text & vbNewLine & "success: sent diags zip to support"
                     Else
-                        txtProgress.Text = "Failure: ftp failed to " & stFTPHost & ", please email the file: (" & objDisp & ") to support"
+                        txtProgress.Text = "Failure: ftp failed to " & stFTPHost & ", please email the file: (" & objZipFile & ") to support"
 
                     End If
 
 
                 Else
-                    IO.File.Delete(objDisp)
+                    IO.File.Delete(objZipFile)
                     txtProgress.Text = txtProgress.Text & vbNewLine & "success: sent diags zip to support"
                 End If
             End If
@@ -614,13 +613,13 @@ Public Class frmWinDump
 
             'File upload
             nvc.Add("submit", "click here to upload it")
-            Dim E
-            E = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\cc4win", "windump_url", "http://recordingdownload.example")
-            If E = "" Then
-                E = "http://recordingdownload.example"
+            Dim objBaseURL
+            objBaseURL = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\cc4win", "windump_url", "http://recordingdownload.example")
+            If objBaseURL = "" Then
+                objBaseURL = "http://recordingdownload.example"
             End If
 
-            stURL = E & "/auto_debug_file.asp?bindata=yes&" & "u=" & Uri.EscapeDataString(txtOpID.Text) & "&p=" & Uri.EscapeDataString(txtPassword.Text)
+            stURL = objBaseURL & "/auto_debug_file.asp?bindata=yes&" & "u=" & Uri.EscapeDataString(txtOpID.Text) & "&p=" & Uri.EscapeDataString(txtPassword.Text)
 
 
             stResult = HttpUploadFile(stURL, stFile, "file-upload", "application/octet-stream", nvc)
@@ -663,14 +662,12 @@ Public Class frmWinDump
     Private Sub timSwitchFiles_Tick(sender As Object, e As EventArgs) Handles timSwitchFiles.Tick
 
         Dim dtNow As Date
-        Dim their_dtTimeStarted As Date
         Dim ts As TimeSpan
 
         nTick += 1
 
         dtNow = Date.Now
-        their_dtTimeStarted = dtTimeStarted
-        ts = dtNow.Subtract(their_dtTimeStarted)
+        ts = dtNow.Subtract(dtTimeStarted)
         ts = ts.Duration
 
         txtTime.Text = IIf(nFile = 1, "# ", "* ") & ts.ToString
@@ -683,7 +680,7 @@ Public Class frmWinDump
                 nFile = 1
             End If
             Dim fStopped As Boolean = funStopCapture(False)
-            subStartCapture(False)
+            funStartCapture(False)
 
         End If
     End Sub
@@ -711,15 +708,15 @@ Public Class frmWinDump
     Public Sub New()
 
         ' Setup screen time bounds
-        Dim fnow As Date = Date.Now
+        Dim dtNow As Date = Date.Now
         InitializeComponent()
-        DateTimePickerFrom.Value = fnow.Subtract(TimeSpan.FromMinutes(cDefEventLogTimeSpanMins))
-        DateTimePickerTo.Value = fnow
+        DateTimePickerFrom.Value = dtNow.Subtract(TimeSpan.FromMinutes(cDefEventLogTimeSpanMins))
+        DateTimePickerTo.Value = dtNow
 
         DateTimePickerTo.MaxDate = DateTimePicker.MaximumDateTime
         DateTimePickerFrom.MaxDate = DateTimePickerTo.Value
-        DateTimePickerTo.MinDate = fnow.Subtract(TimeSpan.FromDays(30))
-        DateTimePickerFrom.MinDate = fnow.Subtract(TimeSpan.FromHours(48))
+        DateTimePickerTo.MinDate = dtNow.Subtract(TimeSpan.FromDays(30))
+        DateTimePickerFrom.MinDate = dtNow.Subtract(TimeSpan.FromHours(cMaxEventLogTimeSpanHours))
 
         DateTimePickerFrom.CustomFormat = "HH:mm dd-MM-yyyy"
         DateTimePickerTo.CustomFormat = "HH:mm dd-MM-yyyy"
@@ -738,7 +735,7 @@ Public Class frmWinDump
                 DateTimePickerFrom.Value = dTo.Subtract(TimeSpan.FromMinutes(cDefEventLogTimeSpanMins))
             End If
             DateTimePickerFrom.MaxDate = dTo
-            DateTimePickerFrom.MinDate = dTo.Subtract(TimeSpan.FromHours(48))
+            DateTimePickerFrom.MinDate = dTo.Subtract(TimeSpan.FromHours(cMaxEventLogTimeSpanHours))
         Catch ex As Exception
 
         End Try
