@@ -24,7 +24,7 @@ Public Class widgetex_currentCall
 
     ''' <summary>
     ''' Called when the widgets are deleted. This program holds no screen recorder (the
-    ''' ScreenCaptureStream that frmMain.8.vb imports is not part of it), so no recording is ever
+    ''' ScreenCaptureStream that frmMain imports is not part of it), so no recording is ever
     ''' running and there is nothing to stop.
     ''' </summary>
     Public Sub subStopScreenRecording(ByVal nReason As Integer)
