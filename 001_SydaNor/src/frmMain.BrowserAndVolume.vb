@@ -20,7 +20,7 @@ Partial Public Class frmMain
     Public Sub LaunchExternalBrowser(ByVal nBrowser As Integer, ByVal strUrl As String)
 
         Dim strBrowserName As String = ""
-        Dim strUrl1 As String = "http"
+        Dim strHttpPrefix As String = "http"
         Dim strTemp As String = ""
         Dim proc As System.Diagnostics.Process = Nothing
 
@@ -33,10 +33,10 @@ Partial Public Class frmMain
             ' The comparison is case-insensitive and covers "https" as well. A URL shorter than
             ' four characters throws here and ends up in the catch, which retries through the
             ' shell.
-            If strUrl.Substring(0, 4).ToLower <> strUrl1.ToLower Then
+            If strUrl.Substring(0, 4).ToLower <> strHttpPrefix.ToLower Then
                 LogEvent("SydaNor", "error in launching external web browiser with '" & strUrl & "', incomplete url" & vbNewLine, EventLogEntryType.Error)
                 strTemp = "error in launching external web browiser with '" & strUrl & "', incomplete url. Need a bespoke URL beginning with 'http' defined."
-                subDispatch(-3, "cc4win_error", EscapeURL(strTemp), "error", "1", "", "", False)
+                subDispatch(-redirect_to_connection_widget, "cc4win_error", EscapeURL(strTemp), "error", "1", "", "", False)
                 Exit Sub
             End If
 
@@ -90,7 +90,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             LogEvent("SydaNor", "error in launching " & strBrowserName & " web browiser with '" & strUrl & "' and error '" & ex.Message & "'" & vbNewLine, EventLogEntryType.Error)
             strTemp = "error in launching " & strBrowserName & " web browiser with '" & strUrl & "' and error '" & ex.Message & "'"
-            subDispatch(-3, "cc4win_error", EscapeURL(strTemp), "error", "1", "", "", False)
+            subDispatch(-redirect_to_connection_widget, "cc4win_error", EscapeURL(strTemp), "error", "1", "", "", False)
             'try other, if you can?
 
             Try
@@ -101,7 +101,7 @@ Partial Public Class frmMain
             Catch ex1 As Exception
                 LogEvent("SydaNor", "error in launching " & strBrowserName & " web browiser with '" & strUrl & "' and error '" & ex1.Message & "'" & vbNewLine, EventLogEntryType.Error)
                 strTemp = "error in launching " & strBrowserName & " web browiser with '" & strUrl & "' and error '" & ex1.Message & "'"
-                subDispatch(-3, "cc4win_error", EscapeURL(strTemp), "error", "1", "", "", False)
+                subDispatch(-redirect_to_connection_widget, "cc4win_error", EscapeURL(strTemp), "error", "1", "", "", False)
                 Exit Sub
             End Try
         End Try
@@ -539,13 +539,13 @@ Partial Public Class frmMain
 
     Private Sub RollinVolume()
         ' 24 is the collapsed size, the same one ShowVolumeControl sets.
-        If pnlVolume.Width > 24 Then
-            While pnlVolume.Width <> 24
+        If pnlVolume.Width > nMinVolumeWidth Then
+            While pnlVolume.Width <> nMinVolumeWidth
                 pnlVolume.Width = pnlVolume.Width - 1
             End While
         End If
-        If pnlVolume.Height > 24 Then
-            While pnlVolume.Height <> 24
+        If pnlVolume.Height > nMinVolumeHeight Then
+            While pnlVolume.Height <> nMinVolumeHeight
                 pnlVolume.Height = pnlVolume.Height - 1
             End While
         End If
@@ -554,8 +554,8 @@ Partial Public Class frmMain
     End Sub
     Public Sub ShowVolumeControl(ByVal blShow As Boolean)
         pnlVolume.Visible = blShow
-        pnlVolume.Width = 24
-        pnlVolume.Height = 24
+        pnlVolume.Width = nMinVolumeWidth
+        pnlVolume.Height = nMinVolumeHeight
     End Sub
     Private Sub pbxVolume_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbxVolume.MouseEnter
 

@@ -51,15 +51,15 @@ Partial Public Class frmMain
     Function funGetEmergencyURLSiteName(nSite As Integer) As String
         funGetEmergencyURLSiteName = ""
         Try
-            Dim nResult As String = ""
+            Dim stResult As String = ""
             If S.EmergencyURL.Count < nSite Then
-                nResult = "Unknown with " + CStr(nSite)
+                stResult = "Unknown with " + CStr(nSite)
             ElseIf nSite = -1 Then
-                nResult = "Unk"
+                stResult = "Unk"
             Else
-                nResult = S.EmergencyURL.Item(nSite).Abbreviation
+                stResult = S.EmergencyURL.Item(nSite).Abbreviation
             End If
-            funGetEmergencyURLSiteName = nResult
+            funGetEmergencyURLSiteName = stResult
         Catch Ex As Exception
             funGetEmergencyURLSiteName = "Unknown with " + CStr(nSite)
         End Try
@@ -508,12 +508,8 @@ skipFail:
                         LogEvent("SydaNor", "switching to good main url " & If(strMainUrl.Length > 29, strMainUrl.Substring(1, 28), strMainUrl), EventLogEntryType.Information)
                         S.LoginURL = strMainUrl
 
-                        Dim stMethod As String
-                        Dim fCloseBrowser As Boolean
                         Dim fResponse As Boolean
-                        stMethod = "blStop"
-                        fCloseBrowser = True
-                        CommunicationWithServer.funGetJSVariableInteger(stMethod, fCloseBrowser, fResponse)
+                        CommunicationWithServer.funGetJSVariableInteger("blStop", True, fResponse)
                         S.WebBroswerArea.Stop()
                         S.ConnectionWidget.Reload(LoginStuff1.funGetFullLoginURL(False) + "&switchSession=1&SessionWLSID=" & S.SessionWLSID & "&lic=" & S.LicenceID)
 
@@ -541,12 +537,8 @@ skipFail:
                         End If
                         S.LoginBackupURL = strBackupUrl
 
-                        Dim stMethod As String
-                        Dim fCloseBrowser As Boolean
                         Dim fResponse As Boolean
-                        stMethod = "blStop"
-                        fCloseBrowser = True
-                        CommunicationWithServer.funGetJSVariableInteger(stMethod, fCloseBrowser, fResponse)
+                        CommunicationWithServer.funGetJSVariableInteger("blStop", True, fResponse)
                         S.WebBroswerArea.Stop()
 
                         S.ConnectionWidget.Reload(LoginStuff1.funGetFullLoginURL(False) + "&switchSession=1&SessionWLSID=" & S.SessionWLSID & "&lic=" & S.LicenceID)
@@ -590,7 +582,6 @@ skipFail:
     End Function
 
     Public Function DoRegisterDeviceInterface(hWnd As IntPtr, ByRef hDevNotify As IntPtr) As Boolean
-        Const DBT_DEVTYP_DEVICEINTERFACE = &H5
         Dim size As Integer
 
         Dim dbi As New DEV_BROADCAST_DEVICEINTERFACE

@@ -25,14 +25,14 @@ Partial Public Class frmMain
         Dim ab As New dlgAbout
         Dim IaxLib As Long
         Try
-            Dim tst As String = GetVoipVersion(IaxLib)
+            Dim stVoipVersion As String = GetVoipVersion(IaxLib)
             ' Network-deployed installs also show the deployment version after a colon.
             If Not ApplicationDeployment.IsNetworkDeployed Then
                 ab.Version = My.Application.Info.Version.ToString & " - " + stBitVersion + " bit"
-                ab.VoIPVersion = tst
+                ab.VoIPVersion = stVoipVersion
             Else
                 ab.Version = My.Application.Info.Version.ToString & ":" & ApplicationDeployment.CurrentDeployment.CurrentVersion.ToString + " - " + stBitVersion + " bit"
-                ab.VoIPVersion = tst
+                ab.VoIPVersion = stVoipVersion
             End If
 
             LogEvent("SydaNor", "AboutBox: " & ab.Version + " = " + My.Application.Info.Version.ToString & vbCrLf, EventLogEntryType.Information)
@@ -609,31 +609,31 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub DaldaviaTest1MenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaTest1MenuItem.Click, GeordiTest1MenuItem.Click
+    Private Sub DaldaviaTest1MenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaTest1MenuItem.Click
         If Not S.VoIPPhone Is Nothing Then
             S.VoIPPhone.Test1()
         End If
     End Sub
 
-    Private Sub DaldaviaTest2MenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaTest2MenuItem.Click, GeordiTest2MenuItem.Click
+    Private Sub DaldaviaTest2MenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaTest2MenuItem.Click
         If Not S.VoIPPhone Is Nothing Then
             S.VoIPPhone.Test2()
         End If
     End Sub
 
-    Private Sub DaldaviaDtmf1SecToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaDtmf1SecToolStripMenuItem.Click, GeordiDtmf1SecToolStripMenuItem.Click
+    Private Sub DaldaviaDtmf1SecToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaDtmf1SecToolStripMenuItem.Click
         If Not S.VoIPPhone Is Nothing Then
             S.VoIPPhone.SetDTMFInterval(8000)
         End If
     End Sub
 
-    Private Sub DaldaviaDtmf2SecToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaDtmf2SecToolStripMenuItem.Click, GeordiDtmf2SecToolStripMenuItem.Click
+    Private Sub DaldaviaDtmf2SecToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaDtmf2SecToolStripMenuItem.Click
         If Not S.VoIPPhone Is Nothing Then
             S.VoIPPhone.SetDTMFInterval(16000)
         End If
     End Sub
 
-    Private Sub DaldaviaDtmf3SecToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaDtmf3SecToolStripMenuItem.Click, GeordiDtmf3SecToolStripMenuItem.Click
+    Private Sub DaldaviaDtmf3SecToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DaldaviaDtmf3SecToolStripMenuItem.Click
         If Not S.VoIPPhone Is Nothing Then
             S.VoIPPhone.SetDTMFInterval(24000)
         End If

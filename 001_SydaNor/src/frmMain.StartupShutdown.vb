@@ -526,10 +526,10 @@ Partial Public Class frmMain
 
                 ' All four page flags are read before any branch depends on them.
                 ' funGetJSVariableInteger is called with False for both flags.
-                nConfirmSessionClose = CInt(funGetJSVariableInteger("intConfirmSessionClose", False, False))
-                nLogoutOnClose = CInt(funGetJSVariableInteger("intLogoutOnClose", False, False))
-                nLoggedIn = CInt(funGetJSVariableInteger("intLoggedIn", False, False))
-                nAutoSaveScript = CInt(funGetJSVariableInteger("intAutoSaveScript", False, False))
+                nConfirmSessionClose = funGetJSVariableInteger("intConfirmSessionClose", False, False)
+                nLogoutOnClose = funGetJSVariableInteger("intLogoutOnClose", False, False)
+                nLoggedIn = funGetJSVariableInteger("intLoggedIn", False, False)
+                nAutoSaveScript = funGetJSVariableInteger("intAutoSaveScript", False, False)
 
                 SaveWindow()
                 ' While the login panel is showing, no operator is signed in, so only the VoIP

@@ -26,7 +26,7 @@ Partial Public Class frmMain
         Try
             Dim blLogin As Boolean = obj
 
-            Dim blStop As Integer = funGetJSVariableInteger("intPendingCommands", True, False)
+            Dim intPending As Integer = funGetJSVariableInteger("intPendingCommands", True, False)
 
             Dim stButtonPressed As String = Convert.ToString(funRunJSFunction("subWaitingCommandsToSend", 0, "", "", "", ""))
 
@@ -45,7 +45,7 @@ Partial Public Class frmMain
                     End If
                 Else
                     If Not S.InOutWidget Is Nothing Then
-                        subDispatch(-11, "cmdLogOut", "OUT", "", "", "", "", True)
+                        subDispatch(-redirect_to_opinout_widget, "cmdLogOut", "OUT", "", "", "", "", True)
                     End If
                 End If
                 ' log agent out 
@@ -183,7 +183,7 @@ Partial Public Class frmMain
     Private Function funWaitForRequestInProgess() As Boolean
         Dim timStart As Date
         Dim blStop As Integer
-        Dim blReloadCount As Integer
+        Dim intReloadCount As Integer
         Dim intPending As Integer
         Dim intCurrentCount As Integer
         Dim intSkippedRequests As Integer
@@ -193,7 +193,7 @@ Partial Public Class frmMain
         blStop = funGetJSVariableInteger("blStop", False, False)
 
         ' reload count
-        blReloadCount = funGetJSVariableInteger("intReloadCount", False, False)
+        intReloadCount = funGetJSVariableInteger("intReloadCount", False, False)
 
         intPending = funGetJSVariableInteger("intPendingCommands", True, False)
         Dim stButtonPressed As String = Convert.ToString(funRunJSFunction("subWaitingCommandsToSend", 0, "", "", "", ""))
@@ -208,7 +208,7 @@ Partial Public Class frmMain
 
         Do While intCurrentCount > 0 Or intPending > 0
             LogEvent("SydaNor",
-                     "waiting for a request to finish, blStop" & blStop & ", rc:" & blReloadCount & ", sr:" &
+                     "waiting for a request to finish, blStop" & blStop & ", rc:" & intReloadCount & ", sr:" &
                      intSkippedRequests & vbCrLf, EventLogEntryType.Information)
 
             ' Pumps messages between checks so the form and the hosted page keep handling events
@@ -239,9 +239,9 @@ Partial Public Class frmMain
     ''' </summary>
     Public Function funWaitForPendingCommands() As Boolean
         Dim timStart As Date
-        Dim blStop As Integer
+        Dim intPending As Integer
         timStart = Now()
-        blStop = funGetJSVariableInteger("intPendingCommands", True, False)
+        intPending = funGetJSVariableInteger("intPendingCommands", True, False)
         Dim stButtonPressed As String = Convert.ToString(funRunJSFunction("subWaitingCommandsToSend", 0, "", "", "", ""))
 
         ' subWaitingCommandsToSend replies as "<count>|...". For example, "2|..." gives 2 waiting
@@ -250,16 +250,16 @@ Partial Public Class frmMain
         If stButtonPressed = "" Then
             ' bad request from java script
             ' clear it
-            blStop = 0
-        ElseIf stButtonPressed <> "0|" And blStop = 0 Then
+            intPending = 0
+        ElseIf stButtonPressed <> "0|" And intPending = 0 Then
             ' the the number of commands waiting is giving as a string in front of the first waiting command
             ' because we have only loaded in one at a time and we already have the top one
-            blStop = CInt(stButtonPressed.Substring(0, stButtonPressed.IndexOf("|")))
+            intPending = CInt(stButtonPressed.Substring(0, stButtonPressed.IndexOf("|")))
         End If
 
-        Do While blStop > 0
+        Do While intPending > 0
             LogEvent("SydaNor",
-                     "unloading with " & blStop & " waiting to process in SydaNor (" & stButtonPressed & ")" &
+                     "unloading with " & intPending & " waiting to process in SydaNor (" & stButtonPressed & ")" &
                      vbCrLf, EventLogEntryType.Information)
 
             System.Threading.Thread.Sleep(1000)
@@ -268,13 +268,13 @@ Partial Public Class frmMain
                 Exit Function
             End If
 
-            blStop = funGetJSVariableInteger("intPendingCommands", True, False)
+            intPending = funGetJSVariableInteger("intPendingCommands", True, False)
             stButtonPressed = Convert.ToString(funRunJSFunction("subWaitingCommandsToSend", 0, "", "", "", ""))
 
-            If stButtonPressed <> "" And stButtonPressed <> "0|" And blStop = 0 Then
+            If stButtonPressed <> "" And stButtonPressed <> "0|" And intPending = 0 Then
                 ' the the number of commands waiting is giving as a string in front of the command being completed
                 ' because we have only loaded in one at a time and we already have the top one
-                blStop = CInt(stButtonPressed.Substring(0, stButtonPressed.IndexOf("|")))
+                intPending = CInt(stButtonPressed.Substring(0, stButtonPressed.IndexOf("|")))
             End If
         Loop
 
@@ -445,9 +445,9 @@ Partial Public Class frmMain
 
         funGetKeyModifers = 0
 
-        If (nKey And 262144L) = 262144L Then funGetKeyModifers = 1
-        If (nKey And 131072L) = 131072L Then funGetKeyModifers = funGetKeyModifers Or 2
-        If (nKey And 65536L) = 65536L Then funGetKeyModifers = funGetKeyModifers Or 4
+        If (nKey And Keys.Alt) = Keys.Alt Then funGetKeyModifers = MOD_ALT
+        If (nKey And Keys.Control) = Keys.Control Then funGetKeyModifers = funGetKeyModifers Or MOD_CONTROL
+        If (nKey And Keys.Shift) = Keys.Shift Then funGetKeyModifers = funGetKeyModifers Or MOD_SHIFT
 
     End Function
 
@@ -695,7 +695,7 @@ Partial Public Class frmMain
                              "Web navigation to: " & stURL &
                              " from Main Frame or un-named frame and has been blocked", EventLogEntryType.Error)
 
-                    subDispatch(-3, "cc4win_error",
+                    subDispatch(-redirect_to_connection_widget, "cc4win_error",
                                 "Web navigation to: " & stURL &
                                 " from Main Frame or un-named frame and has been blocked", "web navigation", "", "", "", False)
 

@@ -177,7 +177,7 @@ Partial Public Class frmMain
 
     ''global hotkeys
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
-        Dim strDummy As String = ""
+        Dim strDeviceName As String = ""
 
         'hotkeys
         If (m.Msg = WM_HOTKEY) Then
@@ -215,7 +215,7 @@ Partial Public Class frmMain
                 ''just in case
             End Try
 
-        ElseIf m.Msg = &H10 Then
+        ElseIf m.Msg = WM_CLOSEBTN Then
             ''WM_CLOSE received
             If (bAlreadyClosing) Then
                 ' Returning skips MyBase.WndProc, so once bAlreadyClosing is set, WM_CLOSE is
@@ -224,7 +224,6 @@ Partial Public Class frmMain
             End If
 
         ElseIf (m.Msg = WM_DEVICECHANGE) Then
-            Dim strc As DEV_BROADCAST_DEVICEINTERFACE
             Dim hdr As DEV_BROADCAST_HDR
             ' Only arrival and complete-removal events are handled. All other device-change
             ' messages still reach MyBase.WndProc below.
@@ -233,7 +232,7 @@ Partial Public Class frmMain
 
                 ' Type 5 is DBT_DEVTYP_DEVICEINTERFACE. The small header is read first because
                 ' only that device type may be read as the larger interface structure.
-                If hdr.dbch_devicetype = 5 Then
+                If hdr.dbch_devicetype = DBT_DEVTYP_DEVICEINTERFACE Then
                     Dim hdrv As DEV_BROADCAST_DEVICEINTERFACE = Marshal.PtrToStructure(m.LParam, GetType(DEV_BROADCAST_DEVICEINTERFACE))
                     strLastDeviceArrival = GetDeviceName(hdrv)
                     dtLastDeviceArrival = Date.UtcNow
@@ -241,14 +240,13 @@ Partial Public Class frmMain
             ElseIf m.WParam.ToInt32 = DBT_DEVICEREMOVECOMPLETE Then
                 hdr = Marshal.PtrToStructure(m.LParam, GetType(DEV_BROADCAST_HDR))
 
-                If hdr.dbch_devicetype = 5 Then
+                If hdr.dbch_devicetype = DBT_DEVTYP_DEVICEINTERFACE Then
                     Dim hdrv As DEV_BROADCAST_DEVICEINTERFACE = Marshal.PtrToStructure(m.LParam, GetType(DEV_BROADCAST_DEVICEINTERFACE))
-                    strc = hdrv
-                    strDummy = GetDeviceName(strc)
+                    strDeviceName = GetDeviceName(hdrv)
                     ' A removal is recorded only when DateDiff counts more than one second since
                     ' the last recorded one, and only when the name has no "@".
                     If (DateDiff(DateInterval.Second, dtLastDeviceRemoval, Date.UtcNow) > 1 And
-                        strDummy.IndexOf("@") = -1) Then
+                        strDeviceName.IndexOf("@") = -1) Then
                         strLastDeviceRemoval = GetDeviceName(hdrv)
                         dtLastDeviceRemoval = Date.UtcNow
                     End If
@@ -480,7 +478,7 @@ Partial Public Class frmMain
         If (bResult) Then
             If (nOriginalFontSmoothing > 0) Then
                 If (bResultType) Then
-                    If (nOriginalFontSmoothingType > 1) Then
+                    If (nOriginalFontSmoothingType > FE_FONTSMOOTHINGSTANDARD) Then
 
                         'Content smoothing enabled
                         Return True

@@ -9,7 +9,6 @@ Imports System.Runtime.InteropServices.Marshal
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 <PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
@@ -45,11 +44,9 @@ Partial Public Class frmMain
     ''' SystemParametersInfo is declared twice under different names. The getter passes its third
     ''' argument ByRef, so the OS writes the result back into the Integer. The setter passes the
     ''' value itself ByVal.
-    ''' The Get form passes the integer ByRef so the API writes into it. The Set form passes the
-    ''' value ByVal in pvParam, as SPI_SETFONTSMOOTHINGTYPE expects.
     ''' </summary>
-    Public Declare Auto Function SystemParametersInfoGet Lib "user32" Alias "SystemParametersInfo" (ByVal intAction As Integer, ByVal intParam As Integer, ByRef strParam As Integer, ByVal intWinIniFlag As Integer) As Boolean
-    Public Declare Auto Function SystemParametersInfoSet Lib "user32" Alias "SystemParametersInfo" (ByVal intAction As Integer, ByVal intParam As Integer, ByVal strParam As Integer, ByVal intWinIniFlag As Integer) As Boolean
+    Public Declare Auto Function SystemParametersInfoGet Lib "user32" Alias "SystemParametersInfo" (ByVal intAction As Integer, ByVal intParam As Integer, ByRef pvParam As Integer, ByVal intWinIniFlag As Integer) As Boolean
+    Public Declare Auto Function SystemParametersInfoSet Lib "user32" Alias "SystemParametersInfo" (ByVal intAction As Integer, ByVal intParam As Integer, ByVal pvParam As Integer, ByVal intWinIniFlag As Integer) As Boolean
 
     ' SystemParametersInfo Api constants / Enumerations
     Private Const SPI_GETFONTSMOOTHING As Int32 = 74
@@ -201,15 +198,9 @@ Partial Public Class frmMain
     Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents mnuAboutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuSnapshotToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents GeordiDebugToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents AudioLoopbackOffToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents AudioLoopbackNetToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents AudioLoopbackPortaudioToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents GeordiTest1MenuItem As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents GeordiTest2MenuItem As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents GeordiDtmf1SecToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents GeordiDtmf2SecToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents GeordiDtmf3SecToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuEnumerateAudioToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DebugInfoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuVoipDebugOnOffToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
