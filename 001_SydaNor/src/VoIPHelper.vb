@@ -227,32 +227,25 @@ Partial Public Class VoIPHelper
     ''' Snapshot counts. The queue can change as soon as the value is returned.
     ''' </summary>
     Public Function GetStateEventQueueCount() As Long
-        Dim nCount As Long = qStateQueue.Count
-        Return nCount
+        Return qStateQueue.Count
     End Function
     Public Function GetLevelEventQueueCount() As Long
-        Dim nCount As Long = qLevelQueue.Count
-        Return nCount
+        Return qLevelQueue.Count
     End Function
     Public Function GetNetStatsEventQueueCount() As Long
-        Dim nCount As Long = qNetStatsQueue.Count
-        Return nCount
+        Return qNetStatsQueue.Count
     End Function
     Public Function GetTextEventQueueCount() As Long
-        Dim nCount As Long = qTextQueue.Count
-        Return nCount
+        Return qTextQueue.Count
     End Function
     Public Function GetRegEventQueueCount() As Long
-        Dim nCount As Long = qRegQueue.Count
-        Return nCount
+        Return qRegQueue.Count
     End Function
     Public Function GetErrorEventQueueCount() As Long
-        Dim nCount As Long = qErrorQueue.Count
-        Return nCount
+        Return qErrorQueue.Count
     End Function
     Public Function GetLoopstatsEventQueueCount() As Long
-        Dim nCount As Long = qLoopstatsQueue.Count
-        Return nCount
+        Return qLoopstatsQueue.Count
     End Function
     ''' <summary>
     ''' Replaces each queue instead of draining it. Items still waiting are never handed out, and a

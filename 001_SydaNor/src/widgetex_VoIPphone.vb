@@ -298,12 +298,12 @@ Partial Public Class widgetex_VoIPphone
     Public Sub State(ByVal callNo As Integer, ByVal State As Integer, ByVal format As Integer, _
                     ByVal rnumber As String, ByVal rname As String, _
                     ByVal lnumber As String, ByVal lcontext As String) Implements IAXCLIENTCOMLib.IIAXClientEvent.State
-        S.VoipHelper.EventStateHandler(callNo, State, format, Convert.ToString(rnumber), _
-                             Convert.ToString(rname), Convert.ToString(lnumber), _
-                             Convert.ToString(lcontext))
+        S.VoipHelper.EventStateHandler(callNo, State, format, rnumber, _
+                             rname, lnumber, _
+                             lcontext)
     End Sub
     Public Sub Text(ByVal type As Integer, ByVal callNo As Integer, ByVal msg As String) Implements IAXCLIENTCOMLib.IIAXClientEvent.Text
-        S.VoipHelper.EventTextHandler(type, callNo, Convert.ToString(msg))
+        S.VoipHelper.EventTextHandler(type, callNo, msg)
     End Sub
 
 
@@ -419,25 +419,25 @@ Partial Public Class widgetex_VoIPphone
                 fUseContigencyVoIPNumber = value1
                 S.frmMain.SetContingencyNumberMenu()
             Case "request_updated_list"
-                CommunicationWithServer.subDispatch(-12, "server_list_update", "", "", "", "", "", True)
+                CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "server_list_update", "", "", "", "", "", True)
         End Select
     End Sub
     ''' <summary>
-    ''' Warn level and maximum bit rate are read and then discarded.
+    ''' Bitrate and ABR are read and then discarded.
     ''' </summary>
     Public Sub subGetSpeexSettings(ByRef nDecodeEnhance As Integer, ByRef sQuality As Single, ByRef nVBR As Integer, ByRef nComplexity As Integer)
-        Dim nWarnLevel As Integer
-        Dim nMaxBitRate As Integer
-        ptrVoIP.IAXC_get_speex_settings(nDecodeEnhance, sQuality, nWarnLevel, nVBR, nMaxBitRate, nComplexity)
+        Dim nBitrate As Integer
+        Dim nABR As Integer
+        ptrVoIP.IAXC_get_speex_settings(nDecodeEnhance, sQuality, nBitrate, nVBR, nABR, nComplexity)
     End Sub
 
     ''' <summary>
-    ''' Always writes a warn level of -1 and a maximum bit rate of 0.
+    ''' Always writes a bitrate of -1 and an ABR of 0.
     ''' </summary>
     Public Sub subSetSpeexSettings(ByVal nDecodeEnhance As Integer, ByVal sQuality As Single, ByVal nVBR As Integer, ByVal nComplexity As Integer)
-        Dim nWarnLevel As Integer = -1
-        Dim nMaxBitRate As Integer = 0
-        ptrVoIP.IAXC_set_speex_settings(nDecodeEnhance, sQuality, nWarnLevel, nVBR, nMaxBitRate, nComplexity)
+        Dim nBitrate As Integer = -1
+        Dim nABR As Integer = 0
+        ptrVoIP.IAXC_set_speex_settings(nDecodeEnhance, sQuality, nBitrate, nVBR, nABR, nComplexity)
     End Sub
 
     Public ReadOnly Property P() As clsWidgetExProperties Implements IWidgetExtension.P
@@ -550,7 +550,7 @@ Partial Public Class widgetex_VoIPphone
         If S.frmMain.EventDebug Then
             S.frmMain.LogEvent("SydaNor", "Text: " & msg, EventLogEntryType.Information)
         End If
-        CommunicationWithServer.subDispatch(-12, "iax_msg", msg, "", "", "", "", False)
+        CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_msg", msg, "", "", "", "", False)
         EventTextHandler = 1
     End Function
 
@@ -564,7 +564,7 @@ Partial Public Class widgetex_VoIPphone
                 ' decryption failure
                 If Not fDecryptFailure Then
                     S.frmMain.LogEvent("SydaNor", "error from IAX: decryption of packet from " & errorMsg, EventLogEntryType.Error)
-                    CommunicationWithServer.subDispatch(-12, "iax_error", "error from IAX: decryption of packet from " & errorMsg & vbCrLf, "decryption", "", "", "", False)
+                    CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_error", "error from IAX: decryption of packet from " & errorMsg & vbCrLf, "decryption", "", "", "", False)
                     DumpCallDueToError()
                     MsgBox("The incoming call has failed, " & vbCrLf & "Please check the event log and" & vbCrLf & "please contact customer services", MsgBoxStyle.SystemModal)
                     fDecryptFailure = True
@@ -576,9 +576,9 @@ Partial Public Class widgetex_VoIPphone
                 ' is sent.
                 If Not fUseContigencyVoIPNumber Then
                     If S.InOutWidget IsNot Nothing Then
-                        CommunicationWithServer.subDispatch(-11, "cmdLogOut", "OUT", "", "", "", "", True)
+                        CommunicationWithServer.subDispatch(-redirect_to_opinout_widget, "cmdLogOut", "OUT", "", "", "", "", True)
                     End If
-                    CommunicationWithServer.subDispatch(-12, "iax_error", "error from IAX: Audio device Error: " & errorMsg & ", so user logged out until fixed, to avoid incoming calls", "audio", "", "", "", False)
+                    CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_error", "error from IAX: Audio device Error: " & errorMsg & ", so user logged out until fixed, to avoid incoming calls", "audio", "", "", "", False)
                 End If
                 Dim nPendingCommands As Integer
                 nPendingCommands = CommunicationWithServer.funGetJSVariableInteger("intPendingCommands", True, False)
@@ -630,7 +630,7 @@ Partial Public Class widgetex_VoIPphone
                 If S.frmMain.EventDebug Then
                     S.frmMain.LogEvent("SydaNor", "4 - voip processing state: in design mode; date=" & Date.Now.ToString("dd-MM-yyyy hh:mm:ss.ffff"), EventLogEntryType.Information)
                 End If
-                CommunicationWithServer.subDispatch(-12, "iax_error", "Incoming VoIP call rejected as calls can not be taken whilst in Design mode.", "Design Mode: call rejection", "", "", "", False)
+                CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_error", "Incoming VoIP call rejected as calls can not be taken whilst in Design mode.", "Design Mode: call rejection", "", "", "", False)
                 Exit Function
             End If
             ' The number is recorded before the second-call check, so it is kept even for a call
@@ -652,7 +652,7 @@ Partial Public Class widgetex_VoIPphone
             End If
             ' Every state that is not rejected goes to the -12 target first. The free, ringing,
             ' completed and outgoing branches also send it to the call widget.
-            CommunicationWithServer.subDispatch(-12, "iax_stateEvent", CStr(state), CStr(callNo), lcontext, rname, "", True)
+            CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_stateEvent", CStr(state), CStr(callNo), lcontext, rname, "", True)
             nCurrentCallId = callNo
             If state = IAXC_CALL_STATE_FREE Then
                 If S.frmMain.fEmergencyMode Then
@@ -695,8 +695,8 @@ Partial Public Class widgetex_VoIPphone
                 If S.frmMain.EventDebug Then
                     S.frmMain.LogEvent("SydaNor", "4 - voip processing state free: muting, waitng for new call; date=" & Date.Now.ToString("dd-MM-yyyy hh:mm:ss.ffff"), EventLogEntryType.Information)
                 End If
-                ' The microphone stays muted while idle. Ringing also mutes and quelches at 561
-                ' and 562, so no audio is sent until a later unmute.
+                ' The microphone stays muted while idle. The ringing branch below also mutes and
+                ' quelches, so no audio is sent until a later unmute.
                 MuteCall("true")
                 S.VoipHelper.stCurCodec = ""
             Else
@@ -722,7 +722,7 @@ Partial Public Class widgetex_VoIPphone
                     End If
                     S.ConnectionWidget.mnuRefresh3.Enabled = False
                     ' A new ringing call clears the decryption latch, so a failure on this call is
-                    ' reported again. 538 does the same on free.
+                    ' reported again. The free branch above does the same.
                     fDecryptFailure = False
                     stCurrentState = "|Ringing"
                     S.VoipHelper.InCall = True
@@ -918,10 +918,10 @@ Partial Public Class widgetex_VoIPphone
                 ' The first report in a call is tagged "minor" and later ones "msg". The flag is
                 ' reset when a call ends or the state returns to free.
                 If fFirstLoopStatsErrorInCall Then
-                    CommunicationWithServer.subDispatch(-12, "iax_error", "audio loop errors: " & vbCrLf & stErrors, "audio", "minor", "", "", False)
+                    CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_error", "audio loop errors: " & vbCrLf & stErrors, "audio", "minor", "", "", False)
                     fFirstLoopStatsErrorInCall = False
                 Else
-                    CommunicationWithServer.subDispatch(-12, "iax_error", "audio loop errors: " & vbCrLf & stErrors, "audio", "msg", "", "", False)
+                    CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_error", "audio loop errors: " & vbCrLf & stErrors, "audio", "msg", "", "", False)
                 End If
             End If
         End If
@@ -1160,12 +1160,12 @@ Partial Public Class widgetex_VoIPphone
             Exit Sub
         End If
         ptrVoIP.IAXC_set_filters(nFilterFlag)
-        CommunicationWithServer.subDispatch(-12, "iax_audioDevices", CStr(intAGC), "agc", "", "", "", True)
-        CommunicationWithServer.subDispatch(-12, "iax_audioDevices", CStr(intNoiseReduction), "nc", "", "", "", True)
-        CommunicationWithServer.subDispatch(-12, "iax_audioDevices", CStr(intEchoCancel), "ec", "", "", "", True)
-        CommunicationWithServer.subDispatch(-12, "iax_audioDevices", CStr(intAAGC), "aagc", "", "", "", True)
-        CommunicationWithServer.subDispatch(-12, "iax_audioDevices", CStr(intCN), "cn", "", "", "", True)
-        CommunicationWithServer.subDispatch(-12, "iax_audioDevices", CStr(intDereverb), "dereverb", "", "", "", True)
+        CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_audioDevices", CStr(intAGC), "agc", "", "", "", True)
+        CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_audioDevices", CStr(intNoiseReduction), "nc", "", "", "", True)
+        CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_audioDevices", CStr(intEchoCancel), "ec", "", "", "", True)
+        CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_audioDevices", CStr(intAAGC), "aagc", "", "", "", True)
+        CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_audioDevices", CStr(intCN), "cn", "", "", "", True)
+        CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_audioDevices", CStr(intDereverb), "dereverb", "", "", "", True)
         InitialAudioSetupSuccess = True
         If S.InOutWidget Is Nothing Then
             Exit Sub
@@ -1421,9 +1421,9 @@ ErrorHandler:
         InAudio = My.Settings.MicDevice
         OutAudio = My.Settings.SpeakerDevice
         RingDevice = My.Settings.RingerDevice
-        CommunicationWithServer.subDispatch(-12, "iax_devices_speaker", OutAudio, "", "", "", "", False)
-        CommunicationWithServer.subDispatch(-12, "iax_devices_microphone", InAudio, "", "", "", "", False)
-        CommunicationWithServer.subDispatch(-12, "iax_devices_ring", RingDevice, "", "", "", "", False)
+        CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_devices_speaker", OutAudio, "", "", "", "", False)
+        CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_devices_microphone", InAudio, "", "", "", "", False)
+        CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_devices_ring", RingDevice, "", "", "", "", False)
         If S.frmMain.EventDebug Then
             S.frmMain.LogEvent("SydaNor", "InitIAX info: InitIAX start" & vbCrLf, EventLogEntryType.Information)
         End If
@@ -1546,9 +1546,9 @@ ErrorHandler:
                         End If
                         fDeviceErrorStopAutoLogin = True
                         If Not S.InOutWidget Is Nothing Then
-                            CommunicationWithServer.subDispatch(-11, "cmdLogOut", "OUT", "", "", "", "", True)
+                            CommunicationWithServer.subDispatch(-redirect_to_opinout_widget, "cmdLogOut", "OUT", "", "", "", "", True)
                         End If
-                        CommunicationWithServer.subDispatch(-12, "iax_error", "error from IAX: Audio device Error: there was no audio hardware, so user logged out until fixed, to avoid incoming calls", "audio", "", "", "", False)
+                        CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_error", "error from IAX: Audio device Error: there was no audio hardware, so user logged out until fixed, to avoid incoming calls", "audio", "", "", "", False)
                         If S.frmMain.EventDebug Then
                             S.frmMain.LogEvent("SydaNor", "InitIAX info: funGetAudioList sent iax_error" & vbCrLf, EventLogEntryType.Information)
                         End If
@@ -1569,9 +1569,9 @@ ErrorHandler:
                             End If
                             fDeviceErrorStopAutoLogin = True
                             If Not S.InOutWidget Is Nothing Then
-                                CommunicationWithServer.subDispatch(-11, "cmdLogOut", "OUT", "", "", "", "", True)
+                                CommunicationWithServer.subDispatch(-redirect_to_opinout_widget, "cmdLogOut", "OUT", "", "", "", "", True)
                             End If
-                            CommunicationWithServer.subDispatch(-12, "iax_error", "error from IAX: Audio device Error: missing hardware to handle " + strDeviceErrorList + ", so user logged out until fixed, to avoid incoming calls", "audio", "", "", "", False)
+                            CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_error", "error from IAX: Audio device Error: missing hardware to handle " + strDeviceErrorList + ", so user logged out until fixed, to avoid incoming calls", "audio", "", "", "", False)
                             If S.frmMain.EventDebug Then
                                 S.frmMain.LogEvent("SydaNor", "InitIAX info: SetAudioDevices  iax_error " & vbCrLf, EventLogEntryType.Information)
                             End If
@@ -1624,7 +1624,7 @@ ErrorHandler:
             intOutAudioDevices = 0
             ReDim colOutAudioDevices(intOutAudioDevices)
 
-            Dim strdev As String = ""
+            Dim strHostAPIName As String = ""
             If S.frmMain.EventDebug Then
                 S.frmMain.LogEvent("SydaNor", "InitIAX info: funGetAudioList start" & vbCrLf, EventLogEntryType.Information)
             End If
@@ -1634,15 +1634,15 @@ ErrorHandler:
             For n = 0 To nDeviceCount - 1
 
                 name = ""
-                strdev = ""
-                Dim strdev1 As String = ""
-                Dim strdev2 As String = ""
+                strHostAPIName = ""
+                Dim strGuid As String = ""
+                Dim strDevicePath As String = ""
                 If S.frmMain.EventDebug Then
                     S.frmMain.LogEvent("SydaNor", "InitIAX info: funGetAudioList get device " & n & vbCrLf, EventLogEntryType.Information)
                 End If
-                ptrVoIP.IAXC_AudioDevicesGetOne(n, name, capabilities, devID, hostAPI, strdev, strdev1, strdev2)
+                ptrVoIP.IAXC_AudioDevicesGetOne(n, name, capabilities, devID, hostAPI, strHostAPIName, strGuid, strDevicePath)
                 If S.frmMain.EventDebug Then
-                    S.frmMain.LogEvent("SydaNor", "InitIAX info: funGetAudioList get device " & name & ":" & capabilities & ":" & devID & ":" & hostAPI & ":" & strdev & ":" & strdev1 & vbCrLf, EventLogEntryType.Information)
+                    S.frmMain.LogEvent("SydaNor", "InitIAX info: funGetAudioList get device " & name & ":" & capabilities & ":" & devID & ":" & hostAPI & ":" & strHostAPIName & ":" & strGuid & vbCrLf, EventLogEntryType.Information)
                 End If
                 devInfo.capabilities = capabilities
                 devInfo.devID = devID
@@ -1816,7 +1816,7 @@ ErrorHandler:
             nRegisteredSiteStatus = 0
             ' Only the first call, or a call re-armed by RegisterSiteRetry, registers. Any other
             ' call just reports "0" to the web side and clears the error lists. blInitialStartup
-            ' is cleared at 1563, so a repeated request cannot start a second round.
+            ' is cleared below, so a repeated request cannot start a second round.
             If blInitialStartup Then
             Else
                 CommunicationWithServer.subDispatch(P.WidgetID, "iax_registrationEvent", "0", "", "", "", "", True)
@@ -1876,8 +1876,8 @@ ErrorHandler:
                     stAsteriskPassword = Password
                 End If
             End If
-            ' IAXC_register at 1827 sends stCurrentPassword, so from here on the Asterisk password
-            ' chosen above replaces the login password.
+            ' IAXC_register in subDoServerRegisteration sends stCurrentPassword, so from here on the
+            ' Asterisk password chosen above replaces the login password.
             stCurrentPassword = stAsteriskPassword
             If S.VoipHelper.frmDebug IsNot Nothing Then
                 S.VoipHelper.frmDebug.subUpdateText("Registering  " & SiteNames & vbCrLf & "    " & IPs & vbCrLf)
@@ -1933,7 +1933,7 @@ ErrorHandler:
                 intTotalRegisteredSitesSinceStartup = n
             Next n
             ReDim Preserve Registrations(nNewSite - 1)
-            dlgProgress.ProgressBar1.MarqueeAnimationSpeed = IAXC_REGISTRATION_REPLY_REJ
+            dlgProgress.ProgressBar1.MarqueeAnimationSpeed = 30
             CommunicationWithServer.subDispatch(P.WidgetID, "iax_user", stCurrentUser, stCurrentPassword, "", "", "", True)
             ' A stop or an unregister requested while the table was being built cancels the round.
             ' The table stays filled.
@@ -2126,7 +2126,7 @@ ErrorHandler:
             For n = LBound(Registrations) To UBound(Registrations)
                 If Registrations(n).enumState = RegistrationState.update Then
                     ' intRegisteredSites is a bit mask of array positions that still owe a reply;
-                    ' 1984 sets the same bit in nRegisteredSiteStatus as replies arrive, and 1985
+                    ' UpdateSiteRegister sets the same bit in nRegisteredSiteStatus as replies arrive, and
                     ' finishes the round when the two masks are equal. With pending entries at
                     ' positions 0, 1 and 2 the mask is 1 + 2 + 4 = 7. VB masks an Integer shift
                     ' count to its low five bits, so only positions 0 to 31 get distinct bits. The
@@ -2311,11 +2311,11 @@ ErrorHandler:
                             fMissingServer = True
                             stError = "unknown server:" & Registrations(n).IP
 
-                            ' A timed-out reply overwrites the result just stored at 1938 with
+                            ' A timed-out reply overwrites the result just stored above with
                             ' -999, so the site never counts as registered in
                             ' GetSiteRegisterationStatus, although RegNumber keeps the id. If an
                             ' unregister or a stop is under way the function returns here, before
-                            ' the error is recorded and before this position's bit is set at 1984.
+                            ' the error is recorded and before this position's bit is set below.
                             Registrations(n).LastResult = -999
 
 
@@ -2702,24 +2702,24 @@ ErrorHandler:
                     End If
                 Else
                     ' no active asterisk server for the dial
-                    CommunicationWithServer.subDispatch(-12, "iax_msg", "Select a voip server.", "", "", "", "", True)
+                    CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_msg", "Select a voip server.", "", "", "", "", True)
                 End If
             Else
                 ' incorrect format for dialling
-                CommunicationWithServer.subDispatch(-12, "iax_msg", "incorrect format to server", "", "", "", "", True)
+                CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_msg", "incorrect format to server", "", "", "", "", True)
             End If
         Else
             ' incorrect format to server
-            CommunicationWithServer.subDispatch(-12, "iax_msg", "incorrect format to server", "", "", "", "", True)
+            CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_msg", "incorrect format to server", "", "", "", "", True)
         End If
     End Sub
 
     Public Function SetAudioDevices(ByVal Mic As String, ByVal speaker As String, ByVal ring As String, ByVal host_mic As String, ByVal host_speaker As String, ByVal host_ring As String) As Boolean
 
-        Dim Miccount As Integer = -1
-        Dim Speakercount As Integer = -1
-        Dim Ringcount As Integer = -1
-        Dim Devices As Integer = 0
+        Dim nMicDevID As Integer = -1
+        Dim nSpeakerDevID As Integer = -1
+        Dim nRingDevID As Integer = -1
+        Dim nExclusiveMode As Integer = 0
         SetAudioDevices = False
         strDeviceErrorList = ""
         Dim fDeviceFound As Boolean = True
@@ -2735,69 +2735,69 @@ ErrorHandler:
             CurrentRingAudioHostAPI = host_ring
             ' These reports send the stored stInAudio, stOutAudio and stRingDevice fields with
             ' their host APIs, not the arguments of this call.
-            CommunicationWithServer.subDispatch(-12, "iax_audioDevices", stInAudio, "input", stInHostAPI, "", "", True)
-            CommunicationWithServer.subDispatch(-12, "iax_audioDevices", stOutAudio, "output", stOutHostAPI, "", "", True)
-            CommunicationWithServer.subDispatch(-12, "iax_audioDevices", stRingDevice, "ring", stRingHostAPI, "", "", True)
-            CommunicationWithServer.subDispatch(-12, "iax_audioDevices", stInAudio, "host_in", stInHostAPI, "", "", True)
-            CommunicationWithServer.subDispatch(-12, "iax_audioDevices", stOutAudio, "host_out", stOutHostAPI, "", "", True)
-            CommunicationWithServer.subDispatch(-12, "iax_audioDevices", stRingDevice, "host_ring", stRingHostAPI, "", "", True)
+            CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_audioDevices", stInAudio, "input", stInHostAPI, "", "", True)
+            CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_audioDevices", stOutAudio, "output", stOutHostAPI, "", "", True)
+            CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_audioDevices", stRingDevice, "ring", stRingHostAPI, "", "", True)
+            CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_audioDevices", stInAudio, "host_in", stInHostAPI, "", "", True)
+            CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_audioDevices", stOutAudio, "host_out", stOutHostAPI, "", "", True)
+            CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_audioDevices", stRingDevice, "host_ring", stRingHostAPI, "", "", True)
             For Each oDevice As AudioDevice In colInAudioDevices
                 ' Trim(Nothing) gives "", so this skips the empty trailing slot. Names are
                 ' compared trimmed and case-insensitive, and the host API must match too. And does
                 ' not short-circuit, so CInt(host_mic) runs for every device: an empty or
                 ' non-numeric host API throws into the Catch, and the result is False.
                 If Trim(oDevice.Name) <> "" And LCase(Trim(oDevice.Name)) = LCase(Trim(Mic)) And oDevice.HostAPI = CInt(host_mic) Then
-                    Miccount = oDevice.devID
+                    nMicDevID = oDevice.devID
                     Exit For
                 End If
             Next
             ' With no exact match, the device the library flags as default is used. The value
             ' stays -1 only when there is neither.
-            If Miccount = -1 Then
+            If nMicDevID = -1 Then
                 For Each oDevice As AudioDevice In colInAudioDevices
                     If oDevice.defaultDevice Then
-                        Miccount = oDevice.devID
+                        nMicDevID = oDevice.devID
                         Exit For
                     End If
                 Next
             End If
             For Each oDevice As AudioDevice In colOutAudioDevices
                 If Trim(oDevice.Name) <> "" And LCase(Trim(oDevice.Name)) = LCase(Trim(speaker)) And oDevice.HostAPI = CInt(host_speaker) Then
-                    Speakercount = oDevice.devID
+                    nSpeakerDevID = oDevice.devID
                     Exit For
                 End If
             Next
-            If Speakercount = -1 Then
+            If nSpeakerDevID = -1 Then
                 For Each oDevice As AudioDevice In colOutAudioDevices
                     If oDevice.defaultDevice Then
-                        Speakercount = oDevice.devID
+                        nSpeakerDevID = oDevice.devID
                         Exit For
                     End If
                 Next
             End If
             For Each oDevice As AudioDevice In colRingAudioDevices
                 If Trim(oDevice.Name) <> "" And LCase(Trim(oDevice.Name)) = LCase(Trim(ring)) And oDevice.HostAPI = CInt(host_ring) Then
-                    Ringcount = oDevice.devID
+                    nRingDevID = oDevice.devID
                     Exit For
                 End If
             Next
-            If Ringcount = -1 Then
+            If nRingDevID = -1 Then
                 For Each oDevice As AudioDevice In colRingAudioDevices
                     If oDevice.defaultDevice Then
-                        Ringcount = oDevice.devID
+                        nRingDevID = oDevice.devID
                         Exit For
                     End If
                 Next
             End If
-            If Miccount = -1 Then
+            If nMicDevID = -1 Then
                 fDeviceFound = False
                 strDeviceErrorList = strDeviceErrorList + ", Input(mic)"
             End If
-            If Speakercount = -1 Then
+            If nSpeakerDevID = -1 Then
                 fDeviceFound = False
                 strDeviceErrorList = strDeviceErrorList + ", Output(Speaker)"
             End If
-            If Ringcount = -1 Then
+            If nRingDevID = -1 Then
                 fDeviceFound = False
                 strDeviceErrorList = strDeviceErrorList + ", Output(Ringer)"
             End If
@@ -2810,8 +2810,8 @@ ErrorHandler:
             If fDeviceFound = False Then
                 Return False
             End If
-            ' Zero from the library means success. The Devices argument is always 0 here.
-            If ptrVoIP.IAXC_audio_devices_set(Miccount, Speakercount, Ringcount, Devices) = 0 Then
+            ' Zero from the library means success. The exclusive-mode argument is always 0 here.
+            If ptrVoIP.IAXC_audio_devices_set(nMicDevID, nSpeakerDevID, nRingDevID, nExclusiveMode) = 0 Then
                 SetAudioDevices = True
             Else
                 SetAudioDevices = False
@@ -2882,10 +2882,10 @@ ErrorHandler:
                         S.VoipHelper.frmDebug.subUpdateText("Unregistering site: " & Registrations(n).SiteName & " at " & Registrations(n).RegNumber & vbCrLf)
                     End If
                     If fUsePoke Then ptrVoIP.IAXC_stop_poke(Registrations(n).RegNumber)
-                    ' Sites whose last reply is neither -999 nor 6 (the
-                    ' IAXC_REGISTRATION_REPLY_TIMEOUT value) are unregistered with 0. Sites at
+                    ' Sites whose last reply is neither -999 nor
+                    ' IAXC_REGISTRATION_REPLY_TIMEOUT are unregistered with 0. Sites at
                     ' -999 get a second argument of 1. Timed-out sites get neither call.
-                    If Registrations(n).RegNumber > -1 And Not (Registrations(n).LastResult = -999) And Not (Registrations(n).LastResult = 6) Then
+                    If Registrations(n).RegNumber > -1 And Not (Registrations(n).LastResult = -999) And Not (Registrations(n).LastResult = IAXC_REGISTRATION_REPLY_TIMEOUT) Then
 
                         ptrVoIP.IAXC_unregister(Registrations(n).RegNumber, 0)
                     End If
@@ -2932,10 +2932,10 @@ ErrorHandler:
     Public Sub SetContingencyNumberUseage(Optional ByVal fUpdateWidget As Boolean = False)
         If fCanUseContingencyNumber Then
             If fUseContigencyVoIPNumber = False Then
-                CommunicationWithServer.subDispatch(-12, "use_contingency", 1, fUpdateWidget, "", "", "", True)
+                CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "use_contingency", 1, fUpdateWidget, "", "", "", True)
                 fUseContigencyVoIPNumber = True
             Else
-                CommunicationWithServer.subDispatch(-12, "use_contingency", 0, fUpdateWidget, "", "", "", True)
+                CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "use_contingency", 0, fUpdateWidget, "", "", "", True)
                 fUseContigencyVoIPNumber = False
             End If
         End If
@@ -2946,12 +2946,12 @@ ErrorHandler:
         ' "rtt_20". Errors are ignored.
         strData = strData.Replace(vbCrLf, "")
         strData = strData.Replace(" ", "_")
-        CommunicationWithServer.subDispatch(-12, "iax_netstats", strData, "", "", "", "", False)
+        CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_netstats", strData, "", "", "", "", False)
     End Sub
 
     Public Sub Test1()
-        CommunicationWithServer.subDispatch(-3, "cc4win_error", "error from SydaNor: Test" & vbCrLf, "test", S.OperatorID.ToString(), "", "", True)
-        CommunicationWithServer.subDispatch(-12, "iax_error", "error from IAX: decryption of packet from test" & vbCrLf, "test", S.OperatorID.ToString(), "", "", True)
+        CommunicationWithServer.subDispatch(-redirect_to_connection_widget, "cc4win_error", "error from SydaNor: Test" & vbCrLf, "test", S.OperatorID.ToString(), "", "", True)
+        CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_error", "error from IAX: decryption of packet from test" & vbCrLf, "test", S.OperatorID.ToString(), "", "", True)
     End Sub
     Public Sub Test2()
         Dim stError As String = ""
@@ -2963,7 +2963,7 @@ ErrorHandler:
         ' Needs at least two registrations, since index 1 is the second entry.
         stErrorSites = "," & Registrations(1).SiteName & "(" & stError & "|" & stServer & "|" & stRequestSite & ")"
         stRet = ",6"
-        CommunicationWithServer.subDispatch(-12, "iax_registrationEvent", stErrorSites, stRet, "Authenication error", "md5", "", True)
+        CommunicationWithServer.subDispatch(-redirect_to_default_phone_widget, "iax_registrationEvent", stErrorSites, stRet, "Authenication error", "md5", "", True)
     End Sub
 
     Friend WithEvents timRegisterationTimer As New System.Windows.Forms.Timer
