@@ -43,15 +43,15 @@ Public Class TraceRoute
                     If arristIP.Length < 4 Then
                         Return result
                     End If
-                    Dim dwYield As Long = CInt(arristIP(3))
-                    dwYield <<= 8
-                    dwYield = dwYield Or CInt(arristIP(2))
-                    dwYield <<= 8
-                    dwYield = dwYield Or CInt(arristIP(1))
-                    dwYield <<= 8
-                    dwYield = dwYield Or CInt(arristIP(0))
+                    Dim dwAddress As Long = CInt(arristIP(3))
+                    dwAddress <<= 8
+                    dwAddress = dwAddress Or CInt(arristIP(2))
+                    dwAddress <<= 8
+                    dwAddress = dwAddress Or CInt(arristIP(1))
+                    dwAddress <<= 8
+                    dwAddress = dwAddress Or CInt(arristIP(0))
 
-                    target = New IPAddress(dwYield)
+                    target = New IPAddress(dwAddress)
                 End If
             Catch ex As Exception
                 ' The lookup failed, so the host string is read as a dotted IPv4 literal. Fewer
@@ -62,15 +62,15 @@ Public Class TraceRoute
                 End If
                 ' A non-numeric octet makes CInt throw here, outside this inner Try. The outer
                 ' Catch then returns an empty list.
-                Dim dwYield As Long = CInt(arristIP(3))
-                dwYield <<= 8
-                dwYield = dwYield Or CInt(arristIP(2))
-                dwYield <<= 8
-                dwYield = dwYield Or CInt(arristIP(1))
-                dwYield <<= 8
-                dwYield = dwYield Or CInt(arristIP(0))
+                Dim dwAddress As Long = CInt(arristIP(3))
+                dwAddress <<= 8
+                dwAddress = dwAddress Or CInt(arristIP(2))
+                dwAddress <<= 8
+                dwAddress = dwAddress Or CInt(arristIP(1))
+                dwAddress <<= 8
+                dwAddress = dwAddress Or CInt(arristIP(0))
 
-                target = New IPAddress(dwYield)
+                target = New IPAddress(dwAddress)
             End Try
 
             Dim ipLocal As IPAddress() = Dns.GetHostEntry(Dns.GetHostName()).AddressList
@@ -250,13 +250,13 @@ Public Class TraceRoute
                         End If
                     End Try
 
-                    Dim strA = If(currentAddress Is Nothing, "", currentAddress.ToString())
+                    Dim strAddress = If(currentAddress Is Nothing, "", currentAddress.ToString())
 
                     If hostName = "" Then
                         ' An empty name means no probe got a reply address. A time above the 5000 ms
                         ' probe timeout prints as "*".
                         sb.AppendLine(String.Format("{0}" & vbTab & "{1} ms" & vbTab & "{2} ms" & vbTab & "{3} ms" & vbTab & "Request timed out.", i, IIf(t1 > 5000, "*", t1), IIf(t2 > 5000, "*", t2), IIf(t3 > 5000, "*", t3)))
-                    ElseIf strA = hostName Then
+                    ElseIf strAddress = hostName Then
                         sb.AppendLine(String.Format("{0}" & vbTab & "{1} ms" & vbTab & "{2} ms" & vbTab & "{3} ms" & vbTab & "{4}", i, t1, t2, t3, currentAddress))
                     Else
                         ' The name is printed first, with the address in brackets after it.

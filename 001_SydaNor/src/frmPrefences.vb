@@ -16,8 +16,7 @@ Public Class frmPrefences
             If (txtAudioLatency.Text.Length <> 0) Then
                 ' A value Convert.ToInt32 cannot take throws and goes to the Catch below, skipping
                 ' the remaining settings.
-                Dim Latency As Integer = Convert.ToInt32(S.frmMain.funExtractNumbers(txtAudioLatency.Text))
-                My.Settings.AudioLatency = Latency
+                My.Settings.AudioLatency = Convert.ToInt32(S.frmMain.funExtractNumbers(txtAudioLatency.Text))
                 ' With two arguments SetEnvironmentVariable changes only this process's
                 ' environment. It is set before ResetAudio so the value is in place when the audio
                 ' is reset.
@@ -239,18 +238,18 @@ Public Class frmPrefences
         Dim vbconv As New System.Windows.Forms.KeysConverter
         Dim szKey As String
         szKey = ""
-        If (nKey And &H20000) = &H20000 Then
+        If (nKey And Keys.Control) = Keys.Control Then
             szKey = szKey & "CTRL-"
         End If
-        If (nKey And &H10000) = &H10000 Then
+        If (nKey And Keys.Shift) = Keys.Shift Then
             szKey = szKey & "SHFT-"
         End If
-        If (nKey And &H40000) = &H40000 Then
+        If (nKey And Keys.Alt) = Keys.Alt Then
             szKey = szKey & "ALT-"
         End If
         ' A value of 0 gives "not set" with no prefix. A key code not listed in funKeyToString is
         ' shown as its number, so Escape shows as "27".
-        szKey = szKey & funKeyToString(nKey And &HFFFF)
+        szKey = szKey & funKeyToString(nKey And Keys.KeyCode)
         funKeysToString = szKey
     End Function
 

@@ -24,7 +24,7 @@ Partial Public Class widgetex_connection
             S.frmMain.mnuDesignModeToolStripMenuItem.Text = "Design - Enter"
             S.frmMain.mnuAddWidgetToolStripMenuItem.Visible = False
             S.frmMain.mnuSaveSizePositionToolStripMenuItem.Visible = False
-            CommunicationWithServer.subDispatch(-3, "cmdEndDesignMode", "go", "", "", "", "", True)
+            CommunicationWithServer.subDispatch(-redirect_to_connection_widget, "cmdEndDesignMode", "go", "", "", "", "", True)
             S.DesignMode = False
             S.AllowedToDesign = False
         Else
@@ -32,7 +32,7 @@ Partial Public Class widgetex_connection
             S.frmMain.mnuDesignModeToolStripMenuItem.Text = "Design - Exit"
             S.frmMain.mnuAddWidgetToolStripMenuItem.Visible = True
             S.frmMain.mnuSaveSizePositionToolStripMenuItem.Visible = True
-            CommunicationWithServer.subDispatch(-3, "cmdStartDesignMode", "go", "", "", "", "", True)
+            CommunicationWithServer.subDispatch(-redirect_to_connection_widget, "cmdStartDesignMode", "go", "", "", "", "", True)
             S.DesignMode = True
         End If
     End Sub 'DesignModeClick
@@ -351,7 +351,7 @@ CloseAfterMessage:
 
         If S.DebugMode = False Then
             If blFromServer = False Then
-                CommunicationWithServer.subDispatch(-3, "cmdEnterDebug", "go", "", "", "", "", True)
+                CommunicationWithServer.subDispatch(-redirect_to_connection_widget, "cmdEnterDebug", "go", "", "", "", "", True)
             End If
 
             DebugEnterToolStripMenuItem.Text = "Hide Javascript Debug"
@@ -359,7 +359,7 @@ CloseAfterMessage:
             S.DebugMode = True
         Else
             If blFromServer = False Then
-                CommunicationWithServer.subDispatch(-3, "cmdExitDebug", "go", "", "", "", "", True)
+                CommunicationWithServer.subDispatch(-redirect_to_connection_widget, "cmdExitDebug", "go", "", "", "", "", True)
             End If
 
             DebugEnterToolStripMenuItem.Text = "Show Javascript Debug"
@@ -512,9 +512,7 @@ CloseAfterMessage:
 
 
         If S.DesignMode = False Then
-            Dim stStats As String
-            stStats = S.frmMain.funGetStats()
-            CommunicationWithServer.subDispatch(-3, "cmdSendStats", stStats, "", "", "", "", False)
+            CommunicationWithServer.subDispatch(-redirect_to_connection_widget, "cmdSendStats", S.frmMain.funGetStats(), "", "", "", "", False)
         End If
     End Sub
 
@@ -545,11 +543,11 @@ CloseAfterMessage:
         Dim nForDBCounter As Integer = 0
         Dim blDBRemoved As Boolean = False
         Dim stCurDBString As String = ""
-        Dim stHop As String = ""
-        Dim stTime1 As String = ""
-        Dim stStatus1 As String = ""
-        Dim stTime2 As String = ""
-        Dim stStatus2 As String = ""
+        Dim stRows0 As String = ""
+        Dim stRows1 As String = ""
+        Dim stRows2 As String = ""
+        Dim stRows3 As String = ""
+        Dim stRows4 As String = ""
         Dim stTime3 As String = ""
         Dim stStatus3 As String = ""
         Dim stFromHost As String = ""
@@ -573,8 +571,8 @@ CloseAfterMessage:
             Try
 
 
-                Dim nRoute As List(Of TraceReply) = myTr.GetTraceRoute(stHostNameOrAddress, nTimeout)
-                For Each iRoute As TraceReply In nRoute
+                Dim lstRoute As List(Of TraceReply) = myTr.GetTraceRoute(stHostNameOrAddress, nTimeout)
+                For Each iRoute As TraceReply In lstRoute
                     If nForDBCounter < 5 Then
                         stCurDBString = S.SessionWLSID & "|" & iRoute.Hop & "|" & iRoute.Time1 & "|" & iRoute.Status1 & "|" & iRoute.Time2 & "|" & iRoute.Status2 & "|" & iRoute.Time3 & "|" & iRoute.Status3 & "|" & iRoute.FromHost & "|" & iRoute.ToHost & "|" & stHostNameOrAddress & "|" & stHostNameOrAddress & "-" & timeStarted.ToString("HH:mm:ss")
                     Else
@@ -585,27 +583,27 @@ CloseAfterMessage:
 
                     Select Case nForDBCounter Mod 5
                         Case Is = 0
-                            stHop &= stCurDBString
+                            stRows0 &= stCurDBString
                         Case 1
-                            stTime1 &= stCurDBString
+                            stRows1 &= stCurDBString
                         Case 2
-                            stStatus1 &= stCurDBString
+                            stRows2 &= stCurDBString
                         Case 3
-                            stTime2 &= stCurDBString
+                            stRows3 &= stCurDBString
                         Case 4
-                            stStatus2 &= stCurDBString
+                            stRows4 &= stCurDBString
 
                     End Select
                     nForDBCounter += 1
 
                     If nForDBCounter = 15 Then
-                        CommunicationWithServer.subDispatch(-3, "cmdTraceRouteStats", stHop, stTime1, stStatus1, stTime2, stStatus2, False)
+                        CommunicationWithServer.subDispatch(-redirect_to_connection_widget, "cmdTraceRouteStats", stRows0, stRows1, stRows2, stRows3, stRows4, False)
                         nForDBCounter = 0
-                        stHop = ""
-                        stTime1 = ""
-                        stStatus1 = ""
-                        stTime2 = ""
-                        stStatus2 = ""
+                        stRows0 = ""
+                        stRows1 = ""
+                        stRows2 = ""
+                        stRows3 = ""
+                        stRows4 = ""
 
 
                     End If
@@ -613,7 +611,7 @@ CloseAfterMessage:
                 Next
 
                 If nForDBCounter < 15 Then
-                    CommunicationWithServer.subDispatch(-3, "cmdTraceRouteStats", stHop, stTime1, stStatus1, stTime2, stStatus2, False)
+                    CommunicationWithServer.subDispatch(-redirect_to_connection_widget, "cmdTraceRouteStats", stRows0, stRows1, stRows2, stRows3, stRows4, False)
                 End If
                 lockTraceThreadRunningMutex.ReleaseMutex()
             Catch ex As Exception

@@ -16,8 +16,8 @@ Partial Public Class widgetex_connection
     ''' then sets the window icon to one of 32 animation frames in the matching colour.
     ''' </summary>
     Private Sub HeartBeat()
-        Dim intPing, intError As Int32
-        Dim dtUTCTime As DateTime
+        Dim intPing, intPulse As Int32
+        Dim dtNow As DateTime
         Dim stLastSuccessfulRequest As String
 
         If S.frmMain.CC4WebV2 Then
@@ -31,10 +31,10 @@ Partial Public Class widgetex_connection
             If funGetJSVariableInteger("intPendingCommands", True, False) > 5 Then
                 intPing = 4
             End If
-            dtUTCTime = DateTime.Now
+            dtNow = DateTime.Now
             stLastSuccessfulRequest = funGetJSVariable("dtLastSuccessfulRequest.toUTCString()", True)
             If stLastSuccessfulRequest Is Nothing Then  ' mostly for debug reasons
-                S.frmMain.dtLastSuccessfulRequest = dtUTCTime
+                S.frmMain.dtLastSuccessfulRequest = dtNow
             Else
                 Try
                     ' Replacing the " UTC" suffix with "Z" lets DateTime.Parse read the string as
@@ -43,14 +43,14 @@ Partial Public Class widgetex_connection
                     S.frmMain.dtLastSuccessfulRequest = DateTime.Parse(stLastSuccessfulRequest.Replace(" UTC", "Z"))
                 Catch ex As Exception
                     S.frmMain.LogEvent("SydaNor", "dtLastSuccessfulRequest is invalid:" + stLastSuccessfulRequest, EventLogEntryType.Error)
-                    S.frmMain.dtLastSuccessfulRequest = dtUTCTime
+                    S.frmMain.dtLastSuccessfulRequest = dtNow
                 End Try
             End If
             ' When the last success is more than 40 seconds old, this overwrites the poll-time and
             ' pending-command values. Otherwise those values stay.
-            If S.frmMain.dtLastSuccessfulRequest.AddSeconds(80) < dtUTCTime Then
+            If S.frmMain.dtLastSuccessfulRequest.AddSeconds(80) < dtNow Then
                 intPing = 6  ' more than 80 seconds late
-            ElseIf S.frmMain.dtLastSuccessfulRequest.AddSeconds(40) < dtUTCTime Then
+            ElseIf S.frmMain.dtLastSuccessfulRequest.AddSeconds(40) < dtNow Then
                 intPing = 4  ' more than 40 seconds late
             End If
         Else
@@ -81,13 +81,13 @@ Partial Public Class widgetex_connection
         ' Folds the step into a triangle wave running from 255 down to 128 and back, so the 32
         ' icon frames play forward and then backward. Step 0 gives 255 (frame 0) and step 127
         ' gives 128 (the last frame).
-        intError = Math.Abs(intHeartbeatStep - 127) + 128
+        intPulse = Math.Abs(intHeartbeatStep - 127) + 128
         ' Levels below 3 show green with health 1, levels 3 to 5 show yellow with health 2, and 6
         ' or above shows red with health 3.
         Select Case intPing
             Case < 3
                 CC4WebHealth = 1
-                Select Case intError
+                Select Case intPulse
                     Case 252 To 255
                         S.frmMain.Icon = arrGreenIcons(0)
                     Case 248 To 251
@@ -155,7 +155,7 @@ Partial Public Class widgetex_connection
                 End Select
             Case < 6
                 CC4WebHealth = 2
-                Select Case intError
+                Select Case intPulse
                     Case 252 To 255
                         S.frmMain.Icon = My.Resources.yellow1
                     Case 248 To 251
@@ -223,7 +223,7 @@ Partial Public Class widgetex_connection
                 End Select
             Case Else
                 CC4WebHealth = 3
-                Select Case intError
+                Select Case intPulse
                     Case 252 To 255
                         S.frmMain.Icon = My.Resources.red1
                     Case 248 To 251
@@ -669,7 +669,7 @@ Partial Public Class widgetex_connection
     End Sub
 
     Public Sub EndSession()
-        subDispatch(-3, "cmdFinishSession", "go", "", "", "", "", True)
+        subDispatch(-redirect_to_connection_widget, "cmdFinishSession", "go", "", "", "", "", True)
     End Sub
 
 #End Region
